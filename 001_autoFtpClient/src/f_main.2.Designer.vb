@@ -1,0 +1,53 @@
+Partial Class f_main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tsc_main As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents ts_con As System.Windows.Forms.ToolStrip
+    Friend WithEvents ts_connect_cnn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_connect_cut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer3 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ss_mainStatus As System.Windows.Forms.StatusStrip
+    Friend WithEvents lv_local As System.Windows.Forms.ListView
+    Friend WithEvents ss_text As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ss_progBar As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents ts_opre As System.Windows.Forms.ToolStrip
+    Friend WithEvents ts_opre_creDir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_opre_del As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_connect_manag As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_bookmark As System.Windows.Forms.ToolStrip
+    Friend WithEvents ts_bookmark_addRem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_bookmark_addLocal As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_bookmark_addDubl As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_bookmark_manag As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_trf As System.Windows.Forms.ToolStrip
+    Friend WithEvents ts_trf_bynary As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_trf_ascii As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_trf_auto As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_autoftp As System.Windows.Forms.ToolStrip
+    Friend WithEvents ts_autoftp_info As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_autoftp_accUp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_autoftp_addNum As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_autoftp_la_num As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents tsm_kihon As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_kihon_close As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_disp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_disp_con As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_disp_opr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_disp_trf As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_disp_autoftp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_con As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_con_connect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_con_unconnect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_con_servSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_opr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_opr_maekDir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_opr_del As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_bookmaerk As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_bookmaerk_addRim As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_bookmaerk_addLocal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_bookmaerk_addDuble As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_trf As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_trf_ascii As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,53 @@
+Partial Class f_main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tsm_trf_bynary As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_trf_auto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_autoftp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_autoftp_accDate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_autoftp_accCheang As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_autoftp_addIndNum As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_setting_setting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_help As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_help_manual As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsm_help_about As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ts_autoftp_login As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsm_autoftp_login As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents ToolStrip3 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ts_local_modoru As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cb_loclBookMark As System.Windows.Forms.ComboBox
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsm_autoftp_autoftpMode As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_autoftp_autoftpMode As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ts_connect_cbServer As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents tsm_autoftp_logout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_autoftp_logout As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsm_disp_bookmaerk As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tb_localDir As System.Windows.Forms.TextBox
+    Friend WithEvents il_dirAndFileLarge As System.Windows.Forms.ImageList
+    Friend WithEvents il_dirAndFileSmorle As System.Windows.Forms.ImageList
+    Friend WithEvents ts_local_dispIcon As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_local_dispLisp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents wb_ad As System.Windows.Forms.WebBrowser
+    Friend WithEvents ts_autoftp_la_indNum As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ts_autoftp_manag As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsm_setting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_bookmaerk_manag As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsm_autoftp_scheManag As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents tb_remDir As System.Windows.Forms.TextBox
+    Friend WithEvents ToolStrip2 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ts_rem_modoru As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_rem_dispIcon As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ts_rem_dispList As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cb_remBookMark As System.Windows.Forms.ComboBox
+    Friend WithEvents lv_rem As System.Windows.Forms.ListView
+    Friend WithEvents cm_list_rClick As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cm_del As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,104 @@
+using System.IO;
+using Ftp.PathString;
+using Ftp.Net.DataConnection;
+
+namespace Ftp.Net.Command
+{
+    /// <summary>
+    /// リスト取得用情報を保持するクラス
+    /// </summary>
+    internal class ListCommand : FtpCommand
+    {
+        private DataCommand _sender;
+        private MemoryStream _stream;
+        private IPathString _file;
+
+        public ListCommand(
+            DataCommand sender,
+            IPathString file
+        )
+        {
+            this._sender  = sender;
+            this._stream  = new MemoryStream();
+            this._file    = file;
+        }
+
+        protected override bool Execute5()
+        {
+            // Default argument is the path key; the two checks below may replace it, and the later
+            // check wins when both match.
+            string rmt = string.Concat("LIST ", this._file.Key);
+            // A Unix path whose parent is the current directory is sent by its full path instead
+            // of its key.
+            if(this._file is UnixPath && this._file.ParentPath.Equals(PathConstants.Current))
+            {
+                rmt = string.Concat("LIST ", this._file.FullPath);
+            }
+            if(this._file is DirectoryPath && this._file.Equals(PathConstants.Current))
+            {
+                // Listing the current directory sends a bare LIST with no argument.
+                rmt = "LIST";
+            }
+            this.Send(rmt);
+
+            string buf;
+            switch(this.Reply.ResultCode)
+            {
+            case ResponseCode.OpenDataConnection:
+            case ResponseCode.FileActionStarting:
+                // The preliminary reply is cleared so the next Send reads the completion reply
+                // that follows the data transfer.
+                this.Reply.Clear();
+                // The whole listing is read into the memory stream before the closing reply is
+                // awaited.
+                if(this._sender.Connection.ConnectStream(this._stream))
+                {
+                    // Sending null transmits nothing and only waits for the server's next reply.
+                    this.Send(null);
+                    switch(this.Reply.ResultCode)
+                    {
+                    case ResponseCode.ClosingDataConnection:
+                        return true;
+                    case ResponseCode.TimeOut:
+                        this.Error = new FtpResponseError(
+                            this.Reply,
+                            rmt,
+                            "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
+                        );
+                        return false;
+                    default:
+                        this.Error = new FtpResponseError(
+                            this.Reply,
+                            rmt
+                        );
+                        return false;
+                    }
+                }
+                else
+                {
+                    // A failed data transfer is reported as a timeout even though no timeout reply
+                    // code was received.
+                    buf = "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。\r\n";
+                    this.Error = new FtpResponseError(
+                        ResponseCode.TimeOut,
+                        buf
+                    );
+                    return false;
+                }
+            case ResponseCode.TimeOut:
+                this.Error = new FtpResponseError(
+                    this.Reply,
+                    rmt,
+                    "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
+                );
+                return false;
+            default:
+                this.Error = new FtpResponseError(
+                    this.Reply,
+                    rmt
+                );
+                return false;
+            }
+        }
+    }
+}

@@ -1,0 +1,87 @@
+using System;
+using Ftp.PathString;
+
+namespace Ftp.Net.Command
+{
+    /// <summary>
+    /// タイムスタンプ更新通信を司るクラス
+    /// </summary>
+    internal class ModifyTimeCommand : TimestampedCommand
+    {
+        public ModifyTimeCommand(
+            IPathString file,
+            DateTime time,
+            ListCache cache
+        ) : base (file, time, cache)
+        { }
+
+        # region 基本機能
+
+        /// <summary>
+        /// タイムスタンプ変更手順
+        /// </summary>
+        protected override bool Execute()
+        {
+            string rmt;
+
+            // Files in the current directory are named by full path; others by key.
+            if(this.targetPath.ParentPath.Equals(PathConstants.Current))
+            {
+                rmt = string.Concat(
+                    "MDTM ",
+                    this.timestamp.ToString("yyyyMMddHHmmss"),
+                    " ",
+                    this.targetPath.FullPath
+                );
+            }
+            else
+            {
+                rmt = string.Concat(
+                    "MDTM ",
+                    this.timestamp.ToString("yyyyMMddHHmmss"),
+                    " ",
+                    this.targetPath.Key
+                );
+            }
+
+            this.Send(rmt);
+            switch(this.Reply.ResultCode)
+            {
+            // The file being unavailable gets a specific message naming the target path.
+            case ResponseCode.FileUnavailable:
+                this.Error = new FtpResponseError(
+                    this.Reply,
+                    rmt,
+                    string.Concat("時刻の変更に失敗しました。\r\n", this.targetPath.Key)
+                );
+                return false;
+            case ResponseCode.TimeOut:
+                this.Error = new FtpResponseError(
+                    this.Reply,
+                    rmt,
+                    "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
+                );
+                return false;
+            default:
+                this.Error = new FtpResponseError(
+                    this.Reply,
+                    rmt
+                );
+                return false;
+            // Placed after default, but switch order does not matter; only these two codes count
+            // as success.
+            case ResponseCode.FileStatus:
+            case ResponseCode.FileActionOkay:
+                // The trimmed reply text is computed and discarded; the cache update below depends
+                // only on the reply code.
+                this.Reply.GetMessage(213).Trim();
+                // The cached entry is updated with the time that was sent, not with a time read
+                // back from the server.
+                this.state.SetEntry(this.targetPath, this.timestamp);
+                return true;
+            }
+        }
+
+        # endregion
+    }
+}

@@ -1,0 +1,109 @@
+using Ftp.PathString;
+using Ftp.Net.DataConnection;
+
+namespace Ftp.Net.Command
+{
+    /// <summary>
+    /// ファイル名リスト取得用情報を保持するクラス
+    /// </summary>
+    internal class NlstCommand : FtpCommand
+    {
+        private DataCommand _sender;
+        private System.IO.MemoryStream _stream;
+        private IPathString _file;
+        private string dir;
+
+        public NlstCommand(
+            DataCommand sender,
+            string mode,
+            IPathString file
+        )
+        {
+            this._sender = sender;
+            this._stream = new System.IO.MemoryStream();
+            this._file   = file;
+            this.dir = mode;
+        }
+
+        /// <summary>
+        /// 送信手順
+        /// </summary>
+        protected override bool Execute3()
+        {
+            // The mode goes between the verb and the path, so an empty mode leaves two spaces in
+            // the command.
+            string rmt = string.Concat("NLST ", this.dir, " ", this._file.Key);
+            // A Unix path whose parent is the current directory is sent by full path rather than
+            // by key.
+            if(this._file is UnixPath && this._file.ParentPath.Equals(PathConstants.Current))
+            {
+                rmt = string.Concat("NLST ", this.dir, " ", this._file.FullPath);
+            }
+            if(this._file is DirectoryPath && this._file.Equals(PathConstants.Current))
+            {
+                // For the current directory only the mode is sent, with no path argument.
+                rmt = string.Concat("NLST ", this.dir);
+            }
+            this.Send(rmt);
+
+            switch(this.Reply.ResultCode)
+            {
+            case ResponseCode.OpenDataConnection:
+            case ResponseCode.FileActionStarting:
+                // The preliminary reply is discarded so the following Send picks up the completion
+                // reply sent after the data.
+                this.Reply.Clear();
+                // Names arrive on the data connection into the memory stream; the control
+                // connection only carries status.
+                if(this._sender.Connection.ConnectStream(this._stream))
+                {
+                    // Null sends no command and just waits for the reply that closes the data
+                    // connection.
+                    this.Send(null);
+
+                    switch(this.Reply.ResultCode)
+                    {
+                    case ResponseCode.ClosingDataConnection:
+                        return true;
+                    case ResponseCode.TimeOut:
+                        this.Error = new FtpResponseError(
+                            this.Reply,
+                            rmt,
+                            "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
+                        );
+                        return false;
+                    default:
+                        this.Error = new FtpResponseError(
+                            this.Reply,
+                            rmt
+                        );
+                        return false;
+                    }
+                }
+                else
+                {
+                    // A failed data transfer is turned into a timeout error even though the server
+                    // gave no timeout reply.
+                    this.Error = new FtpResponseError(
+                        ResponseCode.TimeOut,
+                        "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
+                    );
+                    return false;
+                }
+            case ResponseCode.TimeOut:
+                this.Error = new FtpResponseError(
+                    this.Reply,
+                    rmt,
+                    "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
+                );
+                return false;
+            default:
+                this.Error = new FtpResponseError(
+                    this.Reply,
+                    rmt
+                );
+                return false;
+            }
+        }
+    }
+}

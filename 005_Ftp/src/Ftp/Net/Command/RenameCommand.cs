@@ -1,0 +1,71 @@
+using System;
+
+using Ftp.PathString;
+
+using Ftp.Net.DataConnection;
+
+namespace Ftp.Net.Command
+{
+    internal  class RenameCommand : FtpCommand
+    {
+        private readonly IPathString source;
+        private readonly IPathString destination;
+
+        public RenameCommand(IPathString source, IPathString destination)
+        {
+            this.source = source;
+            this.destination = destination;
+        }
+
+        protected override bool Execute()
+        {
+            string sourceName;
+            string destinationName;
+            if (source.ParentPath.Equals(Session.WorkingDirectory))
+            {
+                sourceName = source.FullPath;
+                destinationName = destination.FullPath;
+            }
+            else
+            {
+                sourceName = source.Key;
+                destinationName = destination.Key;
+            }
+
+            string command = "RNFR " + sourceName;
+
+            SendCommand(command);
+            ResponseCode code = Reply.Code;
+
+            if (code != ResponseCode.FileActionPending)
+            {
+                if (code == ResponseCode.NoResponse)
+                {
+                    Error = new FtpResponseError(Reply, command, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
+                    return false;
+                }
+                Error = new FtpResponseError(Reply ,command);
+                return false;
+            }
+
+            Reply.Reset();
+
+            command = "RNTO " + destinationName;
+            
+            SendCommand(command);
+
+            switch (Reply.Code)
+            {
+                case( ResponseCode.FileActionCompleted):
+                    return true;
+                case( ResponseCode.NoResponse):
+                    Error = new FtpResponseError(Reply, command, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
+                    return false;
+                default:
+                    Error = new FtpResponseError(Reply, command);
+                    return false;
+            }
+        }
+
+    }
+}

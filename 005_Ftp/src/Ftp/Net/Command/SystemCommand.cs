@@ -1,0 +1,50 @@
+namespace Ftp.Net.Command
+{
+    internal class SystemCommand : FtpCommand
+    {
+        /// <summary>
+        /// Null until a successful SYST reply has been received.
+        /// </summary>
+        private string systemName;
+
+        public string SystemType
+        {
+            get
+            {
+                return this.systemName;
+            }
+        }
+
+        public SystemCommand() : base()
+        {}
+
+        protected override bool Execute6()
+        {
+            string rmt = "SYST";
+            this.Send(rmt);
+            switch(this.Reply.ResultCode)
+            {
+            case ResponseCode.SystemName:
+                // The text after the 215 code is trimmed and kept as the server's system type;
+                // other replies leave it unchanged.
+                this.systemName = this.Reply.GetMessage(215).Trim();
+                return true;
+            // A timeout gets its own message; every other reply code becomes a generic response
+            // error.
+            case ResponseCode.TimeOut:
+                this.Error = new FtpResponseError(
+                    this.Reply,
+                    rmt,
+                    "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
+                );
+                return false;
+            default:
+                this.Error = new FtpResponseError(
+                    this.Reply,
+                    rmt
+                );
+                return false;
+            }
+        }
+    }
+}

@@ -1,0 +1,470 @@
+using System;
+using System.Net;
+using System.Net.Sockets;
+
+using Ftp.Net.DataConnection;
+
+using Ftp.Net.Command;
+
+using Timer = System.Timers.Timer;
+using Ftp.PathString;
+using MELVALOR.IO;
+
+namespace MELVALOR.Net
+{
+    internal class TransferSettings
+    {
+        /// <summary>
+        /// 送信バッファの既定値を参照します
+        /// </summary>
+        public const int DefaultSendBufferSize = 2048;
+
+        /// <summary>
+        /// 受信バッファの既定値を参照します
+        /// </summary>
+        public const int DefaultReceiveBufferSize = 2048;
+
+        private EncryptionHolder encryption;
+
+        /// <summary>
+        /// ファイル転送のみ、暗号化を行う時のフラグです。
+        /// </summary>
+        public bool FileTransferEncrypted
+        {
+            get
+            {
+                return fileTransferEncrypted;
+            }
+            set
+            {
+                fileTransferEncrypted = value;
+            }
+        }
+        private bool fileTransferEncrypted;
+
+        /// <summary>
+        /// Nlst、ListCommandsのみ、暗号化を行う時のフラグです。
+        /// </summary>
+        public bool ListTransferEncrypted
+        {
+            get
+            {
+                return listTransferEncrypted;
+            }
+            set
+            {
+                listTransferEncrypted = value;
+            }
+        }
+        private bool listTransferEncrypted;
+
+        /// <summary>
+        /// データコネクションに何を使うかの指定です。
+        /// </summary>
+        public ConnectionModes ConnectionMode
+        {
+            get
+            {
+                return connectionMode;
+            }
+            set
+            {
+                connectionMode = value;
+            }
+        }
+        private ConnectionModes connectionMode;
+
+        /// <summary>
+        /// Nlst、ListCommandsの使用方法の設定です。
+        /// </summary>
+        public ListType ListType
+        {
+            get
+            {
+                return listType;
+            }
+            set
+            {
+                listType = value;
+            }
+        }
+        private ListType listType;
+
+        /// <summary>
+        /// NLST、LIST属性指定情報文字列です。
+        /// </summary>
+        public string NlstOption
+        {
+            get
+            {
+                return nlstOption;
+            }
+            set
+            {
+                nlstOption = value;
+            }
+        }
+        private string nlstOption;
+
+        private PortEntry portEntry;
+
+        /// <summary>
+        /// ポート情報のプロパティーです。
+        /// </summary>
+        public PortEntry PortEntryValue
+        {
+            get
+            {
+                return portEntry;
+            }
+        }
+
+        private FtpConnection connection;
+        /// <summary>
+        /// コントロールコネクション情報を設定します。
+        /// </summary>
+        public FtpConnection Session
+        {
+            set
+            {
+                connection = value;
+                encryption.Stage = EncryptionStage.None;
+            }
+        }
+
+        private int sendBufferSize;
+
+        /// <summary>
+        /// 送信用バッファのサイズです。
+        /// </summary>
+        public int SendBufferSize
+        {
+            get
+            {
+                return sendBufferSize;
+            }
+            set
+            {
+                sendBufferSize = value;
+            }
+        }
+        
+        private int receiveBufferSize;
+
+        /// <summary>
+        /// 受信用バッファのサイズです。
+        /// </summary>
+        public int ReceiveBufferSize
+        {
+            get
+            {
+                return receiveBufferSize;
+            }
+            set
+            {
+                receiveBufferSize = value;
+            }
+        }
+
+        private Logger logger;
+
+        private ListCache listCache;
+        /// <summary>
+        /// Listコマンドのキャッシュの管理クラスです。
+        /// </summary>
+        public ListCache ListCache
+        {
+            get
+            {
+                return listCache;
+            }
+            set
+            {
+                listCache = value;
+            }
+        }
+
+        private long sendDataLength;
+
+        /// <summary>
+        /// 送信データ量の累計です。
+        /// </summary>
+        public long SendDataLength
+        {
+            get
+            {
+                return sendDataLength;
+            }
+            set
+            {
+                sendDataLength = value;
+            }
+        }
+
+        private long receiveDataLength;
+
+        /// <summary>
+        /// 受信データ量の累計です。
+        /// </summary>
+        public long ReceiveDataLength
+        {
+            get
+            {
+                return receiveDataLength;
+            }
+            set
+            {
+                receiveDataLength = value;
+            }
+        }
+
+        private SessionState session;
+
+        private bool passiveModeIPHold;
+        /// <summary>
+        /// パッシブモード時のIPアドレス保持の指定です。
+        /// </summary>
+        public bool PassiveModeIPHold
+        {
+            get
+            {
+                return passiveModeIPHold;
+            }
+            set
+            {
+                passiveModeIPHold = value;
+            }
+        }
+
+        private IPAddress activeModeLocalAddress;
+
+        /// <summary>
+        /// アクティブモードで使用するローカルアドレスです。
+        /// </summary>
+        public IPAddress ActiveModeLocalAddress
+        {
+            get
+            {
+                return activeModeLocalAddress;
+            }
+            set
+            {
+                activeModeLocalAddress = value;
+            }
+        }
+
+        private TransferRateLimiter limitRate;
+        /// <summary>
+        /// 帯域制限の設定です。
+        /// </summary>
+        public TransferRateLimiter LimitRate
+        {
+            get
+            {
+                return limitRate;
+            }
+            set
+            {
+                limitRate = value;
+            }
+        }
+
+        private TimeSpan timeDifference;
+
+        /// <summary>
+        /// ファイルの取得、設定時にずれがあればその差
+        /// </summary>
+        public TimeSpan TimeDifference
+        {
+            get
+            {
+                return timeDifference;
+            }
+            set
+            {
+                timeDifference = value;
+            }
+        }
+        /// <summary>
+        /// TransferSettingsクラスのインスタンスを初期化します
+        /// </summary>
+        public TransferSettings(PortEntry e, Logger logger, SessionState session)
+        {
+            connectionMode = ConnectionModes.Active;
+            portEntry = e;
+            sendBufferSize = DefaultSendBufferSize;
+            receiveBufferSize = DefaultReceiveBufferSize;
+            nlstOption = "-al";
+            this.logger = logger;
+            listCache = new ListCache();
+            this.session = session;
+
+            timeDifference = TimeSpan.Zero;
+
+            passiveModeIPHold = false;
+            activeModeLocalAddress = null;
+
+            encryption = new EncryptionHolder();
+
+            listTransferEncrypted = false;
+            fileTransferEncrypted = false;
+            limitRate = new TransferRateLimiter();
+        }
+
+        internal FtpCommand CreateListProtectionCommand()
+        {
+            return CreateProtectionCommand(listTransferEncrypted);
+        }
+
+        internal FtpCommand CreateFileProtectionCommand()
+        {
+            return CreateProtectionCommand(fileTransferEncrypted);
+        }
+
+        private FtpCommand CreateProtectionCommand(bool e)
+        {
+            if (connection.IsSecure)
+            {
+                if (e)
+                {
+                    return new SetDataProtectionCommand(encryption, true);
+                }
+                return new SetDataProtectionCommand(encryption, false);
+            }
+            return new InitialResponseCommand();
+        }
+
+        internal DataCommand CreateFileDataCommand(ConnectionModes e)
+        {
+            return CreateDataCommand(e, fileTransferEncrypted);
+        }
+
+        internal DataCommand CreateListDataCommand()
+        {
+            return CreateDataCommand(connectionMode, listTransferEncrypted);
+        }
+
+        private DataCommand CreateDataCommand(ConnectionModes e, bool encrypted)
+        {
+            DataCommand command = null;
+            ConnectionModes mode;
+            if (e == ConnectionModes.Client)
+            {
+                mode = connectionMode;
+            }
+            else
+            {
+                mode = e;
+            }
+            
+            DataConnectionOptions options = new DataConnectionOptions(portEntry, connection.LocalEndPoint.Address, connection.RemoteEndPoint.Address, sendBufferSize, receiveBufferSize, connection.Timeout, passiveModeIPHold, activeModeLocalAddress, encrypted ? connection.SslProtocol : System.Security.Authentication.SslProtocols.None, limitRate);
+
+            switch (mode)
+            {
+                case(  ConnectionModes.Active):
+                    command = new PortCommand(options);
+                    break;
+                case( ConnectionModes.Passive):
+                    command = new PassiveModeCommand(options);
+                    break;
+                case(  ConnectionModes.Client):
+                default:
+                    return null;
+            }
+
+            command.Progress += OnProgress;
+            command.Completed += OnCompleted;
+
+            return command;
+        }
+
+        internal ListCommand2 CreateListCommand(DirectoryPath e)
+        {
+            switch(listType)
+            {
+                case( ListType.NLSTExtend):
+                    return new NamedTransferCommand(CreateListDataCommand(), nlstOption, true, e, listCache, logger);
+                case( ListType.NLST):
+                    return new NamedTransferCommand(CreateListDataCommand(), nlstOption, false, e, listCache, logger);
+                case( ListType.LIST):default:
+                    return new PassiveTransferCommand(CreateListDataCommand(), e, listCache, logger);
+            }
+        }
+
+        internal ListCommand2 CreateListCommand(UnixPath e)
+        {
+            switch (listType)
+            {
+                case( ListType.NLST):
+                case(  ListType.NLSTExtend):
+                    return new NamedTransferCommand(CreateListDataCommand(), nlstOption, false, e, listCache, logger);
+                case( ListType.LIST):default:
+                    return new PassiveTransferCommand(CreateListDataCommand(), e, listCache, logger);
+            }
+        }
+
+        internal FtpCommand CreateChmodCommand(Permission e, IPathString path)
+        {
+            FtpCommand changeDirectory = new ChangeDirectoryCommand(path.ParentPath);
+            string command = "CHMOD " + e.DigitCode + " " + path.FullPath;
+            FtpCommand site = new SiteCommand(command);
+
+            FtpCommand[] commands = new FtpCommand[] { changeDirectory, site };
+
+            return new CommandGroup(commands);
+        }
+
+        internal FtpCommand CreateChangeDirectoryCommand(DirectoryPath e)
+        {
+            if (session.IsLoggedIn)
+            {
+                return new ChangeDirectoryCommand(e);
+            }
+            else
+            {
+                return new InitialResponseCommand();
+            }
+        }
+
+        internal TimedCommandBase CreateTimeCommand(IPathString e)
+        {
+            TimedCommandBase command = new TimedCommand(e, timeDifference, listCache);
+
+            return command;
+        }
+
+        internal TimestampedCommand CreateModifyTimeCommand(IPathString e, DateTime time)
+        {
+            TimestampedCommand command = new ModifyTimeCommand(e, time - timeDifference, listCache);
+
+            return command;
+        }
+
+        private void OnProgress(object e, ProgressArgs args)
+        {
+            sendDataLength += args.BytesTransferred;
+        }
+
+        private void OnCompleted(object e, ProgressArgs args)
+        {
+            receiveDataLength += args.BytesTransferred;
+        }
+
+        public class EncryptionHolder
+        {
+            public EncryptionStage Stage;
+
+            public EncryptionHolder()
+            {
+                Stage = EncryptionStage.None;
+            }
+        }
+
+        public enum EncryptionStage
+        {
+            None,
+            Requested,
+            Active
+        }
+    }
+}
