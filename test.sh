@@ -1,0 +1,26 @@
+#!/usr/bin/env bash
+# Builds every project of All.sln and runs every test, with the local servers and one Xvfb.
+set -e
+cd "$(dirname "$0")"
+pkgs="mono-complete ca-certificates-mono xvfb fonts-ipafont-gothic locales postgresql-15 postfix dovecot-core dovecot-pop3d vsftpd chrony openssl"
+missing=$(for p in $pkgs; do dpkg -s $p >/dev/null 2>&1 || echo $p; done)
+if [ -n "$missing" ]; then
+  export DEBIAN_FRONTEND=noninteractive
+  made=; [ -e /usr/sbin/policy-rc.d ] || { printf '#!/bin/sh\nexit 101\n' >/usr/sbin/policy-rc.d; chmod +x /usr/sbin/policy-rc.d; made=1; }
+  echo "postfix postfix/main_mailer_type select No configuration" | debconf-set-selections
+  apt-get update -q
+  apt-get install -y -q --no-install-recommends $missing
+  [ -z "$made" ] || rm -f /usr/sbin/policy-rc.d
+fi
+grep -q '^ja_JP.UTF-8 UTF-8' /etc/locale.gen 2>/dev/null || { echo 'ja_JP.UTF-8 UTF-8' >> /etc/locale.gen; locale-gen >/dev/null; }
+bash servers/start.sh
+export DOTNET_CLI_UI_LANGUAGE=en LANG=ja_JP.UTF-8 MONO_IOMAP=all MONO_REGISTRY_PATH=$PWD/stubs/registry
+if [ -z "$DISPLAY" ]; then
+  n=99; while [ -e /tmp/.X11-unix/X$n ]; do n=$((n+1)); done
+  Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+  trap "kill $! 2>/dev/null" EXIT
+  export DISPLAY=:$n
+  sleep 1
+fi
+dotnet build All.sln
+dotnet test All.sln --no-build
