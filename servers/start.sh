@@ -174,7 +174,8 @@ fi
 for p in 25 465 587 110 995 21 990; do wait_tcp $p; done
 for i in $(seq 100); do ss -Hlun 'sport = :123' | grep -q . && break; sleep 0.05; done
 
-# PostgreSQL: the program's database tdb (role tuser / tpass123), schema from 001_autoFtpClient/db/schema.sql
+# PostgreSQL: the program's database tdb (role tuser / tpass123), made anew from 001_autoFtpClient/db/schema.sql
+# when that file changes
 chown postgres:postgres $RUN/pg
 if [ ! -s $RUN/pg/data/PG_VERSION ]; then
   runuser -u postgres -- $PG/initdb -D $RUN/pg/data --locale=C.UTF-8 -E UTF8 -U postgres --auth-local=trust --auth-host=scram-sha-256 >/dev/null
@@ -184,9 +185,11 @@ if ! runuser -u postgres -- $PG/pg_ctl -D $RUN/pg/data status >/dev/null 2>&1; t
 fi
 psql() { runuser -u postgres -- $PG/psql -h $RUN/pg -U postgres -v ON_ERROR_STOP=1 -qtA "$@"; }
 [ "$(psql -d postgres -c "SELECT 1 FROM pg_roles WHERE rolname='tuser'")" = 1 ] || psql -d postgres -c "CREATE ROLE tuser LOGIN PASSWORD 'tpass123'"
-if [ "$(psql -d postgres -c "SELECT 1 FROM pg_database WHERE datname='tdb'")" != 1 ]; then
-  psql -d postgres -c "CREATE DATABASE tdb OWNER tuser"
-  schema=$here/../001_autoFtpClient/db/schema.sql
+schema=$here/../001_autoFtpClient/db/schema.sql
+sum=$(cat $schema 2>/dev/null | md5sum)
+if [ "$(psql -d postgres -c "SELECT 1 FROM pg_database WHERE datname='tdb'")" != 1 ] || [ "$sum" != "$(cat $RUN/pg/schema.md5 2>/dev/null)" ]; then
+  psql -d postgres -c "DROP DATABASE IF EXISTS tdb WITH (FORCE)" -c "CREATE DATABASE tdb OWNER tuser"
   [ ! -f $schema ] || runuser -u postgres -- $PG/psql -h $RUN/pg -U tuser -d tdb -v ON_ERROR_STOP=1 -q -f $schema
+  echo "$sum" > $RUN/pg/schema.md5
 fi
 echo "servers up in $RUN"
