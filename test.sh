@@ -2,7 +2,7 @@
 # Builds every project of All.sln and runs every test, with the local servers and one Xvfb.
 set -e
 cd "$(dirname "$0")"
-pkgs="mono-complete ca-certificates-mono xvfb fonts-ipafont-gothic locales postgresql-15 postfix dovecot-core dovecot-pop3d vsftpd chrony openssl"
+pkgs="mono-complete ca-certificates-mono xvfb xdotool fonts-ipafont-gothic locales postgresql-15 postfix dovecot-core dovecot-pop3d vsftpd chrony openssl"
 missing=$(for p in $pkgs; do dpkg -s $p >/dev/null 2>&1 || echo $p; done)
 if [ -n "$missing" ]; then
   export DEBIAN_FRONTEND=noninteractive
@@ -23,4 +23,4 @@ if [ -z "$DISPLAY" ]; then
   sleep 1
 fi
 dotnet build All.sln
-dotnet test All.sln --no-build
+dotnet test All.sln --no-build -m:1

@@ -54,6 +54,20 @@ Public Class caldeza
         End Property
     End Structure
     ''' <summary>
+    ''' マウスのボタンが押されたときに発生するイベント処理
+    ''' </summary>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
+
+        If (e.Button And MouseButtons.Left) = MouseButtons.Left Then
+            Me.mouseDownPoint = New Point(e.X, e.Y)
+            Me.dragDropNode = Me.GetNodeAt(e.X, e.Y)
+        End If
+        MyBase.OnMouseDown(e)
+
+    End Sub
+    ''' <summary>
     ''' マウスのボタンが離されたときに発生するイベント処理
     ''' </summary>
     ''' <param name="e"></param>
@@ -61,6 +75,7 @@ Public Class caldeza
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
 
         Me.mouseDownPoint = Point.Empty
+        Me.dragDropNode = Nothing
         MyBase.OnMouseUp(e)
 
     End Sub
@@ -145,7 +160,7 @@ Public Class caldeza
             End If
             targetIndex = targetCollection.IndexOf(targetNode)
             ' A node belongs to one collection at a time, so it must be detached before Insert.
-            Nodes.Remove(ddndata.Node)
+            ddndata.Node.Remove()
             targetCollection.Insert(targetIndex, ddndata.Node)
             SelectedNode = ddndata.Node
         End If

@@ -1,8 +1,9 @@
 using System;
-using IO = MELVALOR.IO;
 
 namespace Ftp.PathString
 {
+	using IO = MELVALOR.IO;
+
 	/// <summary>
 	/// UnixPathはUnixの絶対パスを表す文字列です。
 	/// </summary>
@@ -12,6 +13,8 @@ namespace Ftp.PathString
 		public string Value { get { return this.m_Path; } }
 
 		string IPathString.Key { get { return this.Value; } }
+
+		public string FullPath { get { return this.Value; } }
 
 		public DirectoryPath Parent
 		{

@@ -80,7 +80,7 @@ namespace MELVALOR.IO
             get
             {
                 EnsureListing();
-                return listingCache.Exists;
+                return listingCache.Value;
             }
         }
 
@@ -186,7 +186,7 @@ namespace MELVALOR.IO
         {
             ApplyListData(ListData, ParentPath);
             filePath = new UnixPath(ParentPath, ListData.Name);
-            listingCache.SetExists(true);
+            listingCache.SetValue(true);
         }
 
 

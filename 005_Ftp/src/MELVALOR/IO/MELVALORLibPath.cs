@@ -144,7 +144,7 @@ namespace MELVALOR.IO
 		/// <param name="ParentPath"></param>
 		internal void ApplyListData(ListData Data, Ftp.PathString.DirectoryPath ParentPath)
 		{
-			this.attributeCache.CachenizeOK(Data.Permission, Data.OwnerUser, Data.OwnerGroup, Data.Date, Data.Length);
+			this.attributeCache.SetData(Data.Permission, Data.OwnerUser, Data.OwnerGroup, Data.Date, Data.Length);
 		}
 
 		/// <summary>

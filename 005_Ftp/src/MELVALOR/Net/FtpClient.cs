@@ -328,6 +328,14 @@ namespace MELVALOR.Net
             }
         }
 
+        internal Logger DebugLogger
+        {
+            get
+            {
+                return logger;
+            }
+        }
+
         private IListDataLoader listDataLoader;
 
         /// <summary>
@@ -878,7 +886,7 @@ namespace MELVALOR.Net
 
             if (e is UnixPath || !((DirectoryPath)e).IsRoot)
             {
-                transferSettings.ListCache.RemoveEntry(e.ParentPath);
+                transferSettings.ListCache.RemoveEntry(e.Parent);
             }
             transferSettings.ListCache.SetCacheFlag(e,false);
         }
@@ -889,7 +897,7 @@ namespace MELVALOR.Net
 
             if (e is UnixPath || !((DirectoryPath)e).IsRoot)
             {
-                transferSettings.ListCache.RemoveEntry(e.ParentPath);
+                transferSettings.ListCache.RemoveEntry(e.Parent);
             }
             transferSettings.ListCache.SetCacheFlag(e,true);
         }

@@ -27,6 +27,12 @@ namespace MELVALOR.Net
 			if(m_MessageReceive != null)
 				m_MessageReceive(this, e);
 		}
+		private void OnMessageReceive(object sender, MessageArgs e)
+		{
+			m_MessageLog.Enqueue(e);
+			m_Logger.LogReceive(e.Message);
+			OnMessageReceive(e);
+		}
 
 		private MessageSendHandler m_MessageSend;
 		internal event MessageSendHandler MessageSent
@@ -38,6 +44,12 @@ namespace MELVALOR.Net
 		{
 			if(m_MessageSend != null)
 				m_MessageSend(this, e);
+		}
+		private void OnMessageSend(object sender, MessageArgs e)
+		{
+			m_MessageLog.Enqueue(e);
+			m_Logger.LogSend(e.Message);
+			OnMessageSend(e);
 		}
 
 		private System.EventHandler m_CommandTimeout;
@@ -224,8 +236,7 @@ namespace MELVALOR.Net
             m_Thread.Start();
 
             SystemTypeCommand reading = new SystemTypeCommand();
-            // Send only enqueues the command. This relies on the command itself waiting for its
-            // reply before IsFailed is checked.
+            // Send waits until the worker thread has run the command, so IsFailed is final here.
             Send(reading);
             if (reading.IsFailed)
             {
@@ -264,7 +275,22 @@ namespace MELVALOR.Net
 				// Wakes the worker thread blocked in Monitor.Wait.
 				Monitor.PulseAll(m_lockobj);
 			}
-			OnMessageSend(Object);
+			lock(m_lockSendCommandFinish)
+			{
+				// Waits for the worker thread to finish the command; a worker that has ended never will.
+				while(!Object.IsReady && m_Thread.IsAlive)
+					Monitor.Wait(m_lockSendCommandFinish, 100);
+			}
+		}
+
+		/// <summary>
+		/// 実行中のコマンドを中止します。
+		/// </summary>
+		public void Cancel()
+		{
+			FtpCommand command = m_SendCommand;
+			if(command != null)
+				command.Close();
 		}
 
 		private void ThreadBody()
@@ -292,6 +318,8 @@ namespace MELVALOR.Net
                 m_SendCommand.Execute(m_ServerStream, m_Encoding, m_Session, this.m_Timeout);
 				m_SendCommand.SendMessage -= new MessageSendHandler(this.OnMessageSend);
 				m_SendCommand.MessageReceive -= new MessageReceiveHandler(this.OnMessageReceive);
+				if(m_MessageLog.HasNewMessage)
+					m_MessageLog.ClearNewFlag();
 
 				lock(m_lockSendCommandFinish) {
 					// Wakes any thread waiting for the current command to finish.

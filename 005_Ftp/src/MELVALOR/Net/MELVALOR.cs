@@ -386,6 +386,11 @@ return dataConnection;
 public DataCommand(Ftp.Net.DataConnection.DataConnectionOptions settings) {
 this.settings = settings;
 }
+public override void Close() {
+if (dataConnection!=null) {
+dataConnection.Close();
+}
+}
 protected void HandleDataProgress(object sender, ProgressArgs ex) {
 OnProgress(ex);
 }
@@ -533,7 +538,7 @@ Error = new FtpCommandException(ResponseCode.PortOpenFailed,"Activeポートの�
 return false;
 }
 string command = "PORT "+((Ftp.Net.DataConnection.ListeningDataConnection)dataConnection).GetPassiveAddress();
-DoSend(command);
+Execute(command);
 switch (Reply.Code) {
 case ResponseCode.SyntaxError:
 Error = new FtpCommandException(Reply,command,"送信コマンドはサーバーに拒否されました。PORTコマンドによってローカルアドレスが通知された可能性があります。"+Reply.Text);
@@ -639,7 +644,7 @@ public NoopCommand() {
 }
 protected override bool Execute() {
 const string command = "NOOP";
-DoSend(command);
+Execute(command);
 switch (Reply.Code) {
 case ResponseCode.CommandOkay:
 return true;
@@ -701,7 +706,7 @@ if (directory != null) {
 return true;
 }
 }else {
-directory = cacher.GetListing(destination.ParentPath);
+directory = cacher.GetListing(destination.Parent);
 if (directory != null) {
 return true;
 }
@@ -814,7 +819,7 @@ while (reader.Peek()!= -1) {
 string line = reader.ReadLine();
 if (line.Length == 0) {
 ListCache.CachedListing cacheData;
-cacheData = new ListCache.CachedListing(key,(target is Ftp.PathString.DirectoryPath)?(Ftp.PathString.DirectoryPath)target:target.ParentPath);
+cacheData = new ListCache.CachedListing(key,(target is Ftp.PathString.DirectoryPath)?(Ftp.PathString.DirectoryPath)target:target.Parent);
 try {
 myLock.AcquireWriterLock(-1);
 foreach (ListCache.CachedListing subject in cache) {
@@ -1089,6 +1094,15 @@ this.MaxLiveSecond = MaxLiveSecond;
 }
 protected void Refresh() {
 writeTime = DateTime.Now.AddSeconds(MaxLiveSecond);
+}
+// A negative lifetime never caches; 0 keeps the value until ResetCache.
+public bool IsValid {
+get {
+return MaxLiveSecond==0 ? writeTime!=DateTime.MinValue : 0<MaxLiveSecond&&DateTime.Now<writeTime;
+}
+}
+public virtual void ResetCache() {
+writeTime = DateTime.MinValue;
 }
 }
 internal class ExpiringFlag : CacheItemBase {

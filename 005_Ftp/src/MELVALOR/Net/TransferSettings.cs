@@ -405,7 +405,7 @@ namespace MELVALOR.Net
 
         internal FtpCommand CreateChmodCommand(Permission e, IPathString path)
         {
-            FtpCommand changeDirectory = new ChangeDirectoryCommand(path.ParentPath);
+            FtpCommand changeDirectory = new ChangeDirectoryCommand(path.Parent);
             string command = "CHMOD " + e.DigitCode + " " + path.FullPath;
             FtpCommand site = new SiteCommand(command);
 

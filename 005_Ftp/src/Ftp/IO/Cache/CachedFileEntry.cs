@@ -80,6 +80,12 @@ namespace Ftp.IO.Cache
             Refresh();
         }
 
+        public override void ResetCache()
+        {
+            isDateKnown = false;
+            base.ResetCache();
+        }
+
         internal void SetModified(DateTime e)
         {
             isDateKnown = true;

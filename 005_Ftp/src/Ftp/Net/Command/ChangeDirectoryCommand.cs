@@ -64,7 +64,7 @@ namespace Ftp.Net.Command
 							this.Session.WorkingDirectory = new DirectoryPath(this.Session.WorkingDirectory, LastDirectory);
 					}
 					// Each intermediate reply is closed before the next CWD or CDUP is sent.
-					this.Reply.SendCommandFinish();
+					this.Reply.Reset();
 				}
 				return true;
 			}
@@ -111,15 +111,15 @@ namespace Ftp.Net.Command
 
 				case ResponseCode.SyntaxErrorInParameters:
 				case ResponseCode.FileUnavailable:
-					this.Error = new FtpResponseError(this.Reply, Commands, "存在しないディレクトリを参照しようとしました。\r\n" + this.m_Directory.FullPath2);
+					this.Error = new FtpCommandException(this.Reply, Commands, "存在しないディレクトリを参照しようとしました。\r\n" + this.m_Directory.FullPath2);
 					return false;
 				
 				case ResponseCode.NoResponse:
-					this.Error = new FtpResponseError(this.Reply, Commands, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
+					this.Error = new FtpCommandException(this.Reply, Commands, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
 					return false;
 
 				default:
-					this.Error = new FtpResponseError(this.Reply, Commands);
+					this.Error = new FtpCommandException(this.Reply, Commands);
 					return false;
 			}
 		}

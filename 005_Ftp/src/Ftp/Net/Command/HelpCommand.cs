@@ -2,6 +2,8 @@ using System.IO;
 using System.Collections;
 using Ftp.Net.DataConnection;
 
+using MELVALOR.Net;
+
 namespace Ftp.Net.Command
 {
     /// <summary>
@@ -43,14 +45,14 @@ namespace Ftp.Net.Command
         /// <summary>
         /// 送信手順
         /// </summary>
-        protected override bool Execute4()
+        protected override bool Execute()
         {
             string rmt = string.Concat("HELP", this.arg);
-            this.Send(rmt);
-            switch(this.Reply.ResultCode)
+            this.Execute(rmt);
+            switch(this.Reply.Code)
             {
             case ResponseCode.HelpMessage:
-                StringReader sr = new StringReader(this.Reply.ResultRecord);
+                StringReader sr = new StringReader(this.Reply.Text);
                 var lst = new ArrayList();
                 while(sr.Peek() != -1)
                 {
@@ -58,7 +60,7 @@ namespace Ftp.Net.Command
                     // Lines starting with the numeric reply code are the status lines framing the
                     // reply, not command names, so they are skipped.
                     if(buf.StartsWith(
-                        ((int)this.Reply.ResultCode).ToString(),
+                        ((int)this.Reply.Code).ToString(),
                         System.StringComparison.Ordinal
                     ) == false)
                     {
@@ -80,7 +82,7 @@ namespace Ftp.Net.Command
             // Any code other than the help message, including a timeout, is recorded as an error
             // and Commands is left unchanged.
             default:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt
                 );

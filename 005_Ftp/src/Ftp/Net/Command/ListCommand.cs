@@ -2,6 +2,8 @@ using System.IO;
 using Ftp.PathString;
 using Ftp.Net.DataConnection;
 
+using MELVALOR.Net;
+
 namespace Ftp.Net.Command
 {
     /// <summary>
@@ -23,14 +25,16 @@ namespace Ftp.Net.Command
             this._file    = file;
         }
 
-        protected override bool Execute5()
+        public MemoryStream Data { get { return this._stream; } }
+
+        protected override bool Execute()
         {
             // Default argument is the path key; the two checks below may replace it, and the later
             // check wins when both match.
             string rmt = string.Concat("LIST ", this._file.Key);
             // A Unix path whose parent is the current directory is sent by its full path instead
             // of its key.
-            if(this._file is UnixPath && this._file.ParentPath.Equals(PathConstants.Current))
+            if(this._file is UnixPath && this._file.Parent.Equals(PathConstants.Current))
             {
                 rmt = string.Concat("LIST ", this._file.FullPath);
             }
@@ -39,35 +43,35 @@ namespace Ftp.Net.Command
                 // Listing the current directory sends a bare LIST with no argument.
                 rmt = "LIST";
             }
-            this.Send(rmt);
+            this.Execute(rmt);
 
             string buf;
-            switch(this.Reply.ResultCode)
+            switch(this.Reply.Code)
             {
             case ResponseCode.OpenDataConnection:
             case ResponseCode.FileActionStarting:
                 // The preliminary reply is cleared so the next Send reads the completion reply
                 // that follows the data transfer.
-                this.Reply.Clear();
+                this.Reply.Reset();
                 // The whole listing is read into the memory stream before the closing reply is
                 // awaited.
                 if(this._sender.Connection.ConnectStream(this._stream))
                 {
                     // Sending null transmits nothing and only waits for the server's next reply.
-                    this.Send(null);
-                    switch(this.Reply.ResultCode)
+                    this.Execute(null);
+                    switch(this.Reply.Code)
                     {
                     case ResponseCode.ClosingDataConnection:
                         return true;
                     case ResponseCode.TimeOut:
-                        this.Error = new FtpResponseError(
+                        this.Error = new FtpCommandException(
                             this.Reply,
                             rmt,
                             "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                         );
                         return false;
                     default:
-                        this.Error = new FtpResponseError(
+                        this.Error = new FtpCommandException(
                             this.Reply,
                             rmt
                         );
@@ -79,21 +83,21 @@ namespace Ftp.Net.Command
                     // A failed data transfer is reported as a timeout even though no timeout reply
                     // code was received.
                     buf = "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。\r\n";
-                    this.Error = new FtpResponseError(
+                    this.Error = new FtpCommandException(
                         ResponseCode.TimeOut,
                         buf
                     );
                     return false;
                 }
             case ResponseCode.TimeOut:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt,
                     "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                 );
                 return false;
             default:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt
                 );

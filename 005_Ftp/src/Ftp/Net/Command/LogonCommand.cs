@@ -47,7 +47,7 @@ namespace Ftp.Net.Command
 				}
 				else
 				{
-					this.Error = new FtpResponseError(this.Reply, string.Empty, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
+					this.Error = new FtpCommandException(this.Reply, string.Empty, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
 					return false;
 				}
 

@@ -1,6 +1,8 @@
 using System;
 using Ftp.PathString;
 
+using MELVALOR.Net;
+
 namespace Ftp.Net.Command
 {
     /// <summary>
@@ -25,7 +27,7 @@ namespace Ftp.Net.Command
             string rmt;
 
             // Files in the current directory are named by full path; others by key.
-            if(this.targetPath.ParentPath.Equals(PathConstants.Current))
+            if(this.targetPath.Parent.Equals(PathConstants.Current))
             {
                 rmt = string.Concat(
                     "MDTM ",
@@ -44,26 +46,26 @@ namespace Ftp.Net.Command
                 );
             }
 
-            this.Send(rmt);
-            switch(this.Reply.ResultCode)
+            this.Execute(rmt);
+            switch(this.Reply.Code)
             {
             // The file being unavailable gets a specific message naming the target path.
             case ResponseCode.FileUnavailable:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt,
                     string.Concat("時刻の変更に失敗しました。\r\n", this.targetPath.Key)
                 );
                 return false;
             case ResponseCode.TimeOut:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt,
                     "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                 );
                 return false;
             default:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt
                 );
@@ -74,7 +76,7 @@ namespace Ftp.Net.Command
             case ResponseCode.FileActionOkay:
                 // The trimmed reply text is computed and discarded; the cache update below depends
                 // only on the reply code.
-                this.Reply.GetMessage(213).Trim();
+                this.Reply.GetLineText(213).Trim();
                 // The cached entry is updated with the time that was sent, not with a time read
                 // back from the server.
                 this.state.SetEntry(this.targetPath, this.timestamp);

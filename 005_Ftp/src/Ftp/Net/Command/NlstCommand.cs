@@ -1,6 +1,8 @@
 using Ftp.PathString;
 using Ftp.Net.DataConnection;
 
+using MELVALOR.Net;
+
 namespace Ftp.Net.Command
 {
     /// <summary>
@@ -25,17 +27,19 @@ namespace Ftp.Net.Command
             this.dir = mode;
         }
 
+        public System.IO.MemoryStream Data { get { return this._stream; } }
+
         /// <summary>
         /// 送信手順
         /// </summary>
-        protected override bool Execute3()
+        protected override bool Execute()
         {
             // The mode goes between the verb and the path, so an empty mode leaves two spaces in
             // the command.
             string rmt = string.Concat("NLST ", this.dir, " ", this._file.Key);
             // A Unix path whose parent is the current directory is sent by full path rather than
             // by key.
-            if(this._file is UnixPath && this._file.ParentPath.Equals(PathConstants.Current))
+            if(this._file is UnixPath && this._file.Parent.Equals(PathConstants.Current))
             {
                 rmt = string.Concat("NLST ", this.dir, " ", this._file.FullPath);
             }
@@ -44,36 +48,36 @@ namespace Ftp.Net.Command
                 // For the current directory only the mode is sent, with no path argument.
                 rmt = string.Concat("NLST ", this.dir);
             }
-            this.Send(rmt);
+            this.Execute(rmt);
 
-            switch(this.Reply.ResultCode)
+            switch(this.Reply.Code)
             {
             case ResponseCode.OpenDataConnection:
             case ResponseCode.FileActionStarting:
                 // The preliminary reply is discarded so the following Send picks up the completion
                 // reply sent after the data.
-                this.Reply.Clear();
+                this.Reply.Reset();
                 // Names arrive on the data connection into the memory stream; the control
                 // connection only carries status.
                 if(this._sender.Connection.ConnectStream(this._stream))
                 {
                     // Null sends no command and just waits for the reply that closes the data
                     // connection.
-                    this.Send(null);
+                    this.Execute(null);
 
-                    switch(this.Reply.ResultCode)
+                    switch(this.Reply.Code)
                     {
                     case ResponseCode.ClosingDataConnection:
                         return true;
                     case ResponseCode.TimeOut:
-                        this.Error = new FtpResponseError(
+                        this.Error = new FtpCommandException(
                             this.Reply,
                             rmt,
                             "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                         );
                         return false;
                     default:
-                        this.Error = new FtpResponseError(
+                        this.Error = new FtpCommandException(
                             this.Reply,
                             rmt
                         );
@@ -84,21 +88,21 @@ namespace Ftp.Net.Command
                 {
                     // A failed data transfer is turned into a timeout error even though the server
                     // gave no timeout reply.
-                    this.Error = new FtpResponseError(
+                    this.Error = new FtpCommandException(
                         ResponseCode.TimeOut,
                         "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                     );
                     return false;
                 }
             case ResponseCode.TimeOut:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt,
                     "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                 );
                 return false;
             default:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt
                 );

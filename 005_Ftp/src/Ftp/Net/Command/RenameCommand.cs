@@ -4,6 +4,8 @@ using Ftp.PathString;
 
 using Ftp.Net.DataConnection;
 
+using MELVALOR.Net;
+
 namespace Ftp.Net.Command
 {
     internal  class RenameCommand : FtpCommand
@@ -21,7 +23,7 @@ namespace Ftp.Net.Command
         {
             string sourceName;
             string destinationName;
-            if (source.ParentPath.Equals(Session.WorkingDirectory))
+            if (source.Parent.Equals(Session.WorkingDirectory))
             {
                 sourceName = source.FullPath;
                 destinationName = destination.FullPath;
@@ -34,17 +36,17 @@ namespace Ftp.Net.Command
 
             string command = "RNFR " + sourceName;
 
-            SendCommand(command);
+            Execute(command);
             ResponseCode code = Reply.Code;
 
             if (code != ResponseCode.FileActionPending)
             {
                 if (code == ResponseCode.NoResponse)
                 {
-                    Error = new FtpResponseError(Reply, command, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
+                    Error = new FtpCommandException(Reply, command, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
                     return false;
                 }
-                Error = new FtpResponseError(Reply ,command);
+                Error = new FtpCommandException(Reply ,command);
                 return false;
             }
 
@@ -52,17 +54,17 @@ namespace Ftp.Net.Command
 
             command = "RNTO " + destinationName;
             
-            SendCommand(command);
+            Execute(command);
 
             switch (Reply.Code)
             {
                 case( ResponseCode.FileActionCompleted):
                     return true;
                 case( ResponseCode.NoResponse):
-                    Error = new FtpResponseError(Reply, command, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
+                    Error = new FtpCommandException(Reply, command, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
                     return false;
                 default:
-                    Error = new FtpResponseError(Reply, command);
+                    Error = new FtpCommandException(Reply, command);
                     return false;
             }
         }

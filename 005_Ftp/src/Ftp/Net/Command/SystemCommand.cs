@@ -1,3 +1,5 @@
+using MELVALOR.Net;
+
 namespace Ftp.Net.Command
 {
     internal class SystemCommand : FtpCommand
@@ -18,28 +20,28 @@ namespace Ftp.Net.Command
         public SystemCommand() : base()
         {}
 
-        protected override bool Execute6()
+        protected override bool Execute()
         {
             string rmt = "SYST";
-            this.Send(rmt);
-            switch(this.Reply.ResultCode)
+            this.Execute(rmt);
+            switch(this.Reply.Code)
             {
             case ResponseCode.SystemName:
                 // The text after the 215 code is trimmed and kept as the server's system type;
                 // other replies leave it unchanged.
-                this.systemName = this.Reply.GetMessage(215).Trim();
+                this.systemName = this.Reply.GetLineText(215).Trim();
                 return true;
             // A timeout gets its own message; every other reply code becomes a generic response
             // error.
             case ResponseCode.TimeOut:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt,
                     "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                 );
                 return false;
             default:
-                this.Error = new FtpResponseError(
+                this.Error = new FtpCommandException(
                     this.Reply,
                     rmt
                 );

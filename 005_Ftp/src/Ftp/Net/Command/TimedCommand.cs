@@ -17,5 +17,34 @@ namespace Ftp.Net.Command
             base(File, QuitCacheTime, cache)
         {
 		}   
+
+		/// <summary>
+		/// 記録済みの時刻があればそれを使い、無ければ MDTM で問い合わせます。
+		/// </summary>
+		protected override bool Execute()
+		{
+			ListCache.CacheEntry entry = session.FindEntry(path);
+			if(entry != null)
+			{
+				lastUpdated = entry.Date;
+				return true;
+			}
+
+			string command = "MDTM " + path.Key;
+			Execute(command);
+			switch(Reply.Code)
+			{
+				case ResponseCode.FileStatus:
+					lastUpdated = DateTime.ParseExact(Reply.GetLineText(213).Trim(), "yyyyMMddHHmmss", System.Globalization.CultureInfo.InvariantCulture);
+					session.SetEntry(path, lastUpdated);
+					return true;
+				case ResponseCode.NoResponse:
+					Error = new MELVALOR.Net.FtpCommandException(Reply, command, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");
+					return false;
+				default:
+					Error = new MELVALOR.Net.FtpCommandException(Reply, command);
+					return false;
+			}
+		}
 	}
 }

@@ -18,11 +18,11 @@ namespace Ftp.Net.DataConnection
         {
             remoteEP = options.RemoteEndPoint;
             isActive = false;
-            // Marked connected before Open runs; Open reports the real outcome of the connect.
+            // Marked connected before TryConnect runs; TryConnect reports the real outcome of the connect.
             isConnected = true;
         }
 
-        public override bool Open()
+        public override bool TryConnect()
         {
             client = new TcpClient();
 
