@@ -180,6 +180,13 @@ Public Class cl_rootData
         操作
         転送モード
     End Enum
+    ''' <summary>
+    ''' Kind of a row in the server list: a database server or a server from the local file.
+    ''' </summary>
+    Public Enum e_type
+        s_server
+        s_local
+    End Enum
 
     Private _mainFroem As f_main
 

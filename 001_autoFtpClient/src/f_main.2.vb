@@ -140,9 +140,145 @@ Partial Public Class f_main
         fi_startUpGide.Owner = Me : fi_startUpGide._top = locationY : fi_startUpGide._left = locationX
         fi_startUpGide.Show()
     End Sub
+    Public Sub getLocalDirCont()
+        lv_local.Items.Clear()
+        If Not IO.Directory.Exists(tb_localDir.Text) Then Exit Sub
+        For Each d As String In IO.Directory.GetDirectories(tb_localDir.Text)
+            addLvItem(lv_local, IO.Path.GetFileName(d), IO.Directory.GetLastWriteTime(d).ToString("g"), "", "フォルダ", 1, d, listViewItemForAutoFtp.e_itemType.dirOfLocal)
+        Next
+        For Each f As String In IO.Directory.GetFiles(tb_localDir.Text)
+            addLvItem(lv_local, IO.Path.GetFileName(f), IO.File.GetLastWriteTime(f).ToString("g"), New IO.FileInfo(f).Length.ToString, "ファイル", 2, f, listViewItemForAutoFtp.e_itemType.fileOfLocal)
+        Next
+    End Sub
+    ''' <summary>
+    ''' Refills lv_rem with the folder in tb_remDir. Logged in on an autoFTP server, the uploads and
+    ''' folder creations queued for this folder are listed too, and server items with a queued
+    ''' delete are typed as scheduled. A folder that exists only as a schedule is not read from the
+    ''' server.
+    ''' </summary>
+    Public Sub getRemDirCont()
+        lv_rem.Items.Clear()
+        If IsNothing(cli_con._ftpClient) OrElse Not cli_con._ftpClient.isConnect Then Exit Sub
+        Dim dirSl As String = Replace(tb_remDir.Text & "/", "//", "/")
+        Dim pendDel As New Hashtable
+        Dim scheServer As New Hashtable
+        If cli_autoftp._isLogin AndAlso cli_con._isAutoFtpServer AndAlso Not IsNothing(cli_autoftp._scheData) AndAlso cli_autoftp._scheData(0, 0) <> "can" Then
+            For i = 0 To cli_autoftp._scheData.GetUpperBound(1)
+                scheServer(cli_autoftp._scheData(cl_rootData.e_schMasCol.c_スケジュールコード, i)) = cli_autoftp._scheData(cl_rootData.e_schMasCol.c_サーバーコード, i)
+            Next
+            Dim serverCode As String = cli_con._conedServerData(cl_rootData.e_servserMasCol.c_サーバーコード.ToString)
+            If Not IsNothing(cli_autoftp._fileData) AndAlso cli_autoftp._fileData(0, 0) <> "can" Then
+                For i = 0 To cli_autoftp._fileData.GetUpperBound(1)
+                    If scheServer(cli_autoftp._fileData(cl_rootData.e_fileMasCol.c_スケジュールコード, i)) <> serverCode OrElse CBool(cli_autoftp._fileData(cl_rootData.e_fileMasCol.c_削除フラグ, i)) _
+                        OrElse cli_autoftp._fileData(cl_rootData.e_fileMasCol.c_アップデートパス, i) <> dirSl Then Continue For
+                    Dim name As String = cli_autoftp._fileData(cl_rootData.e_fileMasCol.c_ファイル名, i)
+                    addLvItem(lv_rem, name, cli_autoftp._fileData(cl_rootData.e_fileMasCol.c_更新日時, i), "", "予定ファイル", 3, dirSl & name, listViewItemForAutoFtp.e_itemType.fileOfFileMas, cli_autoftp._fileData(cl_rootData.e_fileMasCol.c_ファイルコード, i))
+                Next
+            End If
+            If Not IsNothing(cli_autoftp._opeData) AndAlso cli_autoftp._opeData(0, 0) <> "can" Then
+                For i = 0 To cli_autoftp._opeData.GetUpperBound(1)
+                    If scheServer(cli_autoftp._opeData(cl_rootData.e_proMasCol.c_スケジュールコード, i)) <> serverCode OrElse CBool(cli_autoftp._opeData(cl_rootData.e_proMasCol.c_削除フラグ, i)) Then Continue For
+                    ' A step is "<command>,<path>": cd creates a folder; df and dd delete a file or folder.
+                    Dim proCont As String() = Split(cli_autoftp._opeData(cl_rootData.e_proMasCol.c_処理内容, i), ",", 2)
+                    If proCont(0) <> "cd" Then
+                        pendDel(proCont(1)) = proCont(0)
+                    ElseIf hs_lib.hs_file.getDirForFullPath(proCont(1), "/") = dirSl Then
+                        addLvItem(lv_rem, hs_lib.hs_file.getFileNameForFullPath(proCont(1), "/"), "", "", "予定フォルダ", 0, proCont(1), listViewItemForAutoFtp.e_itemType.diroprOfFileMas, cli_autoftp._opeData(cl_rootData.e_proMasCol.c_処理コード, i))
+                    End If
+                Next
+            End If
+        End If
+        If Not cli_autoftp.isInDir(tb_remDir.Text) Then Exit Sub
+        Dim dirList As String(,) = cli_con._ftpClient.getDirList(dirSl)
+        For i = 0 To dirList.GetUpperBound(1)
+            Dim isDir As Boolean = CBool(dirList(3, i))
+            If isDir Then
+                addLvItem(lv_rem, dirList(0, i), dirList(1, i), "", "フォルダ", 1, dirSl & dirList(0, i), If(pendDel(dirSl & dirList(0, i)) = "dd", listViewItemForAutoFtp.e_itemType.direopOfSchedule, listViewItemForAutoFtp.e_itemType.dirOfRem))
+            Else
+                addLvItem(lv_rem, dirList(0, i), dirList(1, i), dirList(2, i), "ファイル", 2, dirSl & dirList(0, i), If(pendDel(dirSl & dirList(0, i)) = "df", listViewItemForAutoFtp.e_itemType.fileOfSchedule, listViewItemForAutoFtp.e_itemType.fileOfRem))
+            End If
+        Next
+    End Sub
+    Private Sub addLvItem(lv As ListView, name As String, day As String, size As String, typeText As String, imgIndex As Integer, fullPath As String, itemType As listViewItemForAutoFtp.e_itemType, Optional code As String = "")
+        Dim item As New listViewItemForAutoFtp(name, imgIndex, fullPath, itemType, code)
+        item.SubItems.AddRange({day, size, typeText})
+        lv.Items.Add(item)
+    End Sub
+    ''' <summary>
+    ''' Uploads local files and folders (folders with all they hold) into tb_remDir. In calendar
+    ''' select, autoFTP or one-schedule mode they are queued as "ul"/"cd" steps of a schedule
+    ''' instead.
+    ''' </summary>
+    Public Sub ulObjyects(ByVal items() As ListViewItem)
+        If IsNothing(cli_con._ftpClient) OrElse Not cli_con._ftpClient.isConnect Then Exit Sub
+        Dim steps As List(Of String()) = Nothing
+        If ROOTDATE._isRemDirSelectMode OrElse cli_autoftp._isAutoFtpMode OrElse ROOTDATE._isOneScheMode Then steps = New List(Of String())
+        Try
+            For Each item As listViewItemForAutoFtp In items
+                If IsNothing(item) Then Continue For
+                ulObjyect(item._fullPath, tb_remDir.Text, item._itemType = listViewItemForAutoFtp.e_itemType.dirOfLocal, steps)
+            Next
+        Catch ex As Exception
+            MsgBox("アップロード中にサーバーがエラーを返しました。")
+        End Try
+        If IsNothing(steps) Then
+            cli_con._ftpClient.currntDirMove(tb_remDir.Text)
+        Else
+            ' One column per step: row 0 the command, row 1 its path ("local?,remote" for ul).
+            Dim stepArray(1, steps.Count - 1) As String
+            For i = 0 To steps.Count - 1
+                stepArray(0, i) = steps(i)(0) : stepArray(1, i) = steps(i)(1)
+            Next
+            Dim db As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+            cli_autoftp.setSchedule(stepArray, db)
+            db.Dispose()
+        End If
+        getRemDirCont()
+    End Sub
+    Private Sub ulObjyect(ByVal localPath As String, ByVal remDir As String, ByVal isDir As Boolean, ByVal steps As List(Of String()))
+        Dim remPath As String = Replace(remDir & "/" & IO.Path.GetFileName(localPath), "//", "/")
+        If Not isDir Then
+            If IsNothing(steps) Then cli_con._ftpClient.putFile(localPath, remPath) Else steps.Add({"ul", localPath & "?," & remPath})
+            Exit Sub
+        End If
+        If IsNothing(steps) Then
+            cli_con._ftpClient.currntDirMove(remDir) : cli_con._ftpClient.creDir(IO.Path.GetFileName(localPath))
+        Else
+            steps.Add({"cd", remPath})
+        End If
+        For Each d As String In IO.Directory.GetDirectories(localPath)
+            ulObjyect(d, remPath, True, steps)
+        Next
+        For Each f As String In IO.Directory.GetFiles(localPath)
+            ulObjyect(f, remPath, False, steps)
+        Next
+    End Sub
 #End Region
 
 #Region "接続後および終了前の設定"
+    Private Sub f_main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' setButtoms and ev_ftpCon read mp_settingArray, so the settings are read first.
+        cli_setting.getSetting()
+        If My.Settings.windowSetting = "" Then iniToolDisp() Else cli_setting.getWindowSetting()
+        tsm_disp_con.Checked = ts_con.Visible : tsm_disp_autoftp.Checked = ts_autoftp.Visible : tsm_disp_bookmaerk.Checked = ts_bookmark.Visible : tsm_disp_opr.Checked = ts_opre.Visible : tsm_disp_trf.Checked = ts_trf.Visible
+        _tsmToTs(tsm_disp_con) = ts_con : _tsmToTs(tsm_disp_autoftp) = ts_autoftp : _tsmToTs(tsm_disp_bookmaerk) = ts_bookmark : _tsmToTs(tsm_disp_opr) = ts_opre : _tsmToTs(tsm_disp_trf) = ts_trf
+        lv_rem.View = If(My.Settings.rem_dispMode_icon, View.LargeIcon, View.Details)
+        lv_local.View = If(My.Settings.local_dispMode_icon, View.LargeIcon, View.Details)
+        cli_bookmaerk.getBmData()
+        ' setCbServer leaves the combo empty while mp_serverMas is Nothing, so the list is read first.
+        ROOTDATE.m_setServerMas()
+        cli_con.setCbServer(False)
+        doAutoLogin()
+        chgFtpMode() : cli_setting.getWindowSize()
+        Dim sqlClient As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+        iniCalendr(sqlClient)
+        sqlClient.Dispose()
+        cli_status.iniStatusBar()
+        ' updCalnder draws nothing until this is set.
+        _isInitiald = True
+        setButtoms()
+        cli_autoftp.setAccDataText()
+    End Sub
     Private Sub f_main_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If lv_rem.View = View.LargeIcon Then
             My.Settings.rem_dispMode_icon = True

@@ -320,7 +320,7 @@ Partial Public Class f_main
                         ' The column is the number of days from the picked date plus one, because
                         ' column 0 is not a day. For example, a job two days after the picked date
                         ' goes in column 3.
-                        Dim dfday As Integer = DateDiff(DateInterval.Day, CDate(dtp_ditDay.Value).ToString("d"), CDate(_cli_autoftp._log_scheData(4, kk)).ToString("d"), _
+                        Dim dfday As Integer = DateDiff(DateInterval.Day, CDate(CDate(dtp_ditDay.Value).ToString("d")), CDate(CDate(_cli_autoftp._log_scheData(4, kk)).ToString("d")), _
                                                         FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
 
                         col = CInt(dfday)
@@ -389,7 +389,7 @@ Partial Public Class f_main
 
                     Case e_dipMode.週
                         hourRow = CInt(Hour(_cli_autoftp._scheData(4, kk)) + 2)
-                        Dim dfday As Integer = DateDiff(DateInterval.Day, CDate(dtp_ditDay.Value).ToString("d"), CDate(_cli_autoftp._scheData(4, kk)).ToString("d"), _
+                        Dim dfday As Integer = DateDiff(DateInterval.Day, CDate(CDate(dtp_ditDay.Value).ToString("d")), CDate(CDate(_cli_autoftp._scheData(4, kk)).ToString("d")), _
                                                         FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
 
                         col = CInt(dfday)

@@ -219,10 +219,10 @@ Public Class f_scheManager
 
                 tmpRows(i).Cells(e_dg_scheListCol.スケジュールコード).Value = setFindWhere(cl_rootData.e_schMasCol.c_スケジュールコード, i) 'スケジュールコード
                 tmpRows(i).Cells(e_dg_scheListCol.スケジュール名).Value = setFindWhere(cl_rootData.e_schMasCol.c_スケジュール名, i) '処理種類
-                tmpRows(i).Cells(e_dg_scheListCol.完了フラグ).Value = Not CBool(setFindWhere(cl_rootData.e_schMasCol.c_完了フラグ, i))
+                tmpRows(i).Cells(e_dg_scheListCol.完了フラグ).Value = Not CBool(setFindWhere(cl_rootData.e_schMasCol.c_有効フラグ, i))
                 tmpRows(i).Cells(e_dg_scheListCol.完了通知フラグ).Value = CBool(setFindWhere(cl_rootData.e_schMasCol.c_完了通知フラグ, i))
                 tmpRows(i).Cells(e_dg_scheListCol.事前通知フラグ).Value = CBool(setFindWhere(cl_rootData.e_schMasCol.c_事前通知フラグ, i))
-                tmpRows(i).Cells(e_dg_scheListCol.実施日時).Value = setFindWhere(cl_rootData.e_schMasCol.c_実施日時, i) '日時
+                tmpRows(i).Cells(e_dg_scheListCol.実施日時).Value = setFindWhere(cl_rootData.e_schMasCol.c_実行日時, i) '日時
             Next
 
             dg_scheList.Rows.AddRange(tmpRows)
@@ -408,7 +408,7 @@ Public Class f_scheManager
                     tmpRows(i).Height = dg_opeList.RowTemplate.Height
 
                     '収納データの作成
-                    registData = Split(setOpeWhere(cl_rootData.e_proMasCol.c_内容, i), ",")
+                    registData = Split(setOpeWhere(cl_rootData.e_proMasCol.c_処理内容, i), ",")
 
                     Select Case registData(0)
                         Case "df"
@@ -451,8 +451,8 @@ Public Class f_scheManager
                     tmpRows(i).Cells(e_dg_opeListCol.ローカルファイル).Value = ""
                     tmpRows(i).Cells(e_dg_opeListCol.完了).Value = CBool(setFileWhere(cl_rootData.e_fileMasCol.c_完了フラグ, i))
                     tmpRows(i).Cells(e_dg_opeListCol.処理).Value = "アップロード"
-                    tmpRows(i).Cells(e_dg_opeListCol.対象).Value = setFileWhere(cl_rootData.e_fileMasCol.c_対象, i)
-                    tmpRows(i).Cells(e_dg_opeListCol.内容).Value = setFileWhere(cl_rootData.e_fileMasCol.c_内容, i)
+                    tmpRows(i).Cells(e_dg_opeListCol.対象).Value = setFileWhere(cl_rootData.e_fileMasCol.c_アップデートパス, i)
+                    tmpRows(i).Cells(e_dg_opeListCol.内容).Value = setFileWhere(cl_rootData.e_fileMasCol.c_ファイル名, i)
                 Next
 
                 dg_opeList.Rows.AddRange(tmpRows)

@@ -604,6 +604,20 @@ Public Class f_serverManag
 	Private rowIndexFromMouseDown As Integer
 	Private rowIndexOfItemUnderMouseToDrop As Integer
 
+	''' <summary>
+	''' Remembers the row under the pointer and a drag-size box around it; off a row the box is
+	''' empty, so MouseMove starts no drag.
+	''' </summary>
+	Private Sub dg_serverList_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+		rowIndexFromMouseDown = dg_serverList.HitTest(e.X, e.Y).RowIndex
+		If rowIndexFromMouseDown <> -1 Then
+			Dim dragSize As Size = SystemInformation.DragSize
+			dragBoxFromMouseDown = New Rectangle(New Point(e.X - (dragSize.Width \ 2), e.Y - (dragSize.Height \ 2)), dragSize)
+		Else
+			dragBoxFromMouseDown = Rectangle.Empty
+		End If
+	End Sub
+
 	Private Sub dg_serverList_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dg_serverList.DragOver
 		e.Effect = DragDropEffects.Move
 	End Sub

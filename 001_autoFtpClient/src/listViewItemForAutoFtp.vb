@@ -9,6 +9,14 @@ Public Class listViewItemForAutoFtp
         既存フォルダ
         予定ファイル
         予定フォルダ
+        fileOfLocal = 既存ファイル
+        dirOfLocal = 既存フォルダ
+        fileOfRem = 4
+        dirOfRem
+        fileOfFileMas
+        diroprOfFileMas
+        fileOfSchedule
+        direopOfSchedule
     End Enum
     Public _itemType As e_itemType
     Public _fullPath As String
