@@ -14,7 +14,7 @@ if [ -n "$missing" ]; then
 fi
 grep -q '^ja_JP.UTF-8 UTF-8' /etc/locale.gen 2>/dev/null || { echo 'ja_JP.UTF-8 UTF-8' >> /etc/locale.gen; locale-gen >/dev/null; }
 bash servers/start.sh
-export DOTNET_CLI_UI_LANGUAGE=en LANG=ja_JP.UTF-8 MONO_IOMAP=all MONO_REGISTRY_PATH=$PWD/stubs/registry
+export TEMP=${TEMP:-/tmp} DOTNET_CLI_UI_LANGUAGE=en LANG=ja_JP.UTF-8 MONO_IOMAP=all MONO_REGISTRY_PATH=$PWD/stubs/registry
 if [ -z "$DISPLAY" ]; then
   n=99; while [ -e /tmp/.X11-unix/X$n ]; do n=$((n+1)); done
   Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &

@@ -137,6 +137,7 @@ force_local_data_ssl=NO
 require_ssl_reuse=NO
 strict_ssl_read_eof=NO
 ssl_ciphers=DEFAULT:@SECLEVEL=0
+ascii_upload_enable=YES
 EOF
 }
 ftpconf 21 40000 40099 vsftpd > $RUN/vsftpd/vsftpd.conf

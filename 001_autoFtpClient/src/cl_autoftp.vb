@@ -266,7 +266,7 @@ Public Class cl_autoftp
                 If Not IsNothing(tmpFile) Then
                     delArray.Clear()
                     For i = 0 To tmpFile.GetUpperBound(1)
-                        If Not tmpFile(cl_rootData.e_fileMasCol.c_完了フラグ, i) AndAlso tmpFile(cl_rootData.e_fileMasCol.c_削除フラグ, i) Then
+                        If Not CBool(tmpFile(cl_rootData.e_fileMasCol.c_完了フラグ, i)) AndAlso tmpFile(cl_rootData.e_fileMasCol.c_削除フラグ, i) Then
                             delArray.Add(i)
                         End If
                     Next
@@ -289,7 +289,7 @@ Public Class cl_autoftp
 
                     delArray.Clear()
                     For i = 0 To tmpPro.GetUpperBound(1)
-                        If Not tmpPro(cl_rootData.e_proMasCol.c_完了フラグ, i) AndAlso tmpPro(cl_rootData.e_proMasCol.c_削除フラグ, i) Then
+                        If Not CBool(tmpPro(cl_rootData.e_proMasCol.c_完了フラグ, i)) AndAlso tmpPro(cl_rootData.e_proMasCol.c_削除フラグ, i) Then
                             delArray.Add(i)
                         End If
                     Next
@@ -596,7 +596,7 @@ Public Class cl_autoftp
         newSche(cl_rootData.e_schMasCol.c_ユーザーコード, 0) = _ROOTDATA.mp_userData(cl_rootData.e_userMasCol.c_ユーザーコード.ToString)
         newSche(cl_rootData.e_schMasCol.c_完了通知フラグ, 0) = kanryouTuti.ToString
         newSche(cl_rootData.e_schMasCol.c_削除フラグ, 0) = "false"
-        newSche(cl_rootData.e_schMasCol.c_事前通知フラグ, 0) = kanryouTuti.ToString
+        newSche(cl_rootData.e_schMasCol.c_事前通知フラグ, 0) = jizenTuti.ToString
         newSche(cl_rootData.e_schMasCol.c_実行日時, 0) = doDateTime.ToString("g")
         newSche(cl_rootData.e_schMasCol.c_有効フラグ, 0) = "true"
 

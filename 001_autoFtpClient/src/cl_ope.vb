@@ -24,9 +24,9 @@ Public Class cl_ope
             i = 0
             For Each item As listViewItemForAutoFtp In _mainFroem.lv_rem.SelectedItems
                 Select Case item._itemType
-                    Case listViewItemForAutoFtp.e_itemType.fileOfFileMas, listViewItemForAutoFtp.e_itemType.fileOfSchedule
+                    Case listViewItemForAutoFtp.e_itemType.fileOfRem, listViewItemForAutoFtp.e_itemType.fileOfFileMas, listViewItemForAutoFtp.e_itemType.fileOfSchedule
                         delCon(0, i) = "df"
-                    Case listViewItemForAutoFtp.e_itemType.diroprOfFileMas, listViewItemForAutoFtp.e_itemType.direopOfSchedule
+                    Case listViewItemForAutoFtp.e_itemType.dirOfRem, listViewItemForAutoFtp.e_itemType.diroprOfFileMas, listViewItemForAutoFtp.e_itemType.direopOfSchedule
                         delCon(0, i) = "dd"
 
                 End Select
@@ -42,15 +42,18 @@ Public Class cl_ope
             _mainFroem.getRemDirCont()
         Else
 
+            ' The focused list is read before the dialog, which takes the focus (under Mono it is not
+            ' given back).
+            Dim remFocused As Boolean = _mainFroem.lv_rem.Focused, localFocused As Boolean = _mainFroem.lv_local.Focused
             Dim rtn As MsgBoxResult
             rtn = MsgBox("選択中のファイルを削除します。" + vbCrLf + "よろしいですか？", MsgBoxStyle.OkCancel)
             If rtn = MsgBoxResult.Cancel Then Exit Sub
 
             Select Case True
-                Case _mainFroem.lv_rem.Focused
+                Case remFocused
                     delRemItem()
                     _mainFroem.getRemDirCont()
-                Case _mainFroem.lv_local.Focused
+                Case localFocused
                     delLocalItem()
                     _mainFroem.getLocalDirCont()
             End Select
@@ -106,12 +109,14 @@ Public Class cl_ope
 
         If IsNothing(_mainFroem.cli_con._ftpClient) OrElse Not _mainFroem.cli_con._ftpClient.isConnect Then Exit Sub
 
+        ' As in delSelectItem, the focused list is read before the dialog.
+        Dim remFocused As Boolean = _mainFroem.lv_rem.Focused, localFocused As Boolean = _mainFroem.lv_local.Focused
         Dim dirName As String = InputBox("作成するディレクトリ名", "ディレクトリ作成", "新規ディレクトリ")
         ' InputBox returns "" on cancel as well as on empty input, so both stop here.
         If dirName = "" Then Exit Sub
 
         Select Case True
-            Case _mainFroem.lv_rem.Focused
+            Case remFocused
                 If _mainFroem.cli_autoftp._isAutoFtpMode Then
                     Dim command(,) As String
                     Dim db As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
@@ -129,7 +134,7 @@ Public Class cl_ope
                     creRemDir(dirName)
                     _mainFroem.getRemDirCont()
                 End If
-            Case _mainFroem.lv_local.Focused
+            Case localFocused
                 creLocalDir(dirName)
                 _mainFroem.getLocalDirCont()
         End Select

@@ -46,6 +46,9 @@ Public Class cl_setting
             Next
         End If
         _ROOTDATA.mp_settingArray = pt_ret
+        ' setWindowSize and getWindowSize use iniSettingVal, which becomes the same array as the
+        ' one setSetting saves.
+        iniSettingVal = pt_ret
     End Sub
 
     ''' <summary>
@@ -141,8 +144,8 @@ Public Class cl_setting
     End Function
 
     ''' <summary>
-    ''' Stores the size for the current view mode in iniSettingVal only; nothing is saved to
-    ''' My.Settings here.
+    ''' Stores the size for the current view mode in iniSettingVal (= mp_settingArray after
+    ''' getSetting); setSetting saves it.
     ''' </summary>
     Sub setWindowSize()
         If _mainFroem._visMode = f_main.e_visMode.CALENDER Then

@@ -79,6 +79,7 @@ Public Class f_addUseNum
                     perQty = CInt(item.Cells(e_dgPliceList.単価).Value)
                 End If
             Next
+            _indPlice = perQty
 
             buyPliceTmp = Convert.ToInt32(Me.tb_addNum.Value * perQty)
 

@@ -49,7 +49,7 @@ Public Class f_authUp
                 dt = New hs_lib.hs_structure.valAndDispValItem(_cli_autoftp._authTable(0, ind), _cli_autoftp._authTable(1, ind))
                 cb_canCangeAuth.Items.Add(dt)
 
-                canSelectAuthCode(_cli_autoftp._authTable(0, ind)) = ind.ToString
+                canSelectAuthCode(_cli_autoftp._authTable(0, ind)) = (cb_canCangeAuth.Items.Count - 1).ToString
 
             Next ind
 

@@ -28,7 +28,7 @@ Public Class f_autoFtpUserTouroku
         If _isNew = True Then
             ' Row 0 holds column names and row 1 the values, each already wrapped in single quotes
             ' as SQL literals. Each name and its value must share the same index.
-            Dim t_user(1, 22) As String
+            Dim t_user(1, 23) As String
 
             t_user(0, 0) = "c_パスワード"
             t_user(1, 0) = "'" & ROOTDATA.mc_auth_loginPass.encryptCode(hs_lib.hs_sql.getSqlString(tb_pass.Text)) & "'"
@@ -109,8 +109,8 @@ Public Class f_autoFtpUserTouroku
 
             End If
 
-            t_user(0, 21) = "c_権限コード"
-            t_user(1, 21) = "'" & "1" & "'"
+            t_user(0, 23) = "c_権限コード"
+            t_user(1, 23) = "'" & "1" & "'"
 
             t_user(0, 22) = "c_認証メール送信済みフラグ"
             t_user(1, 22) = "'false'"
@@ -201,6 +201,11 @@ Public Class f_autoFtpUserTouroku
             ' The row to update is chosen by the logged-in user's code held in mp_userData.
             Call hs_lib.hs_sql.upDateRow(My.Settings.autoFtpConnetionString, "t_ユーザーマスタ", "c_ユーザーコード", _
                                          CStr(ROOTDATA.mp_userData(cl_rootData.e_userMasCol.c_ユーザーコード.ToString)), t_user)
+            ' The logged-in user's data held in memory takes the new values, so the form shows them next time.
+            For i = 1 To 14
+                ROOTDATA.mp_userData(t_user(0, i)) = t_user(1, i)
+            Next
+            ROOTDATA.mp_userData(cl_rootData.e_userMasCol.c_パスワード.ToString) = tb_pass.Text
 
             MsgBox("更新が完了しました")
 

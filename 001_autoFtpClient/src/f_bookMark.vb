@@ -46,7 +46,14 @@ Public Class f_bookMark
 
     End Sub
 
+    ' Under Mono a click on the tool bar takes the focus, so the list last entered gets it back first.
+    Private _lastLs As ListBox
+    Private Sub ls_Enter(sender As Object, e As EventArgs) Handles ls_local.Enter, ls_rim.Enter
+        _lastLs = sender
+    End Sub
+
     Private Sub bt_del_Click(sender As Object, e As EventArgs) Handles bt_del.Click
+        If Not IsNothing(_lastLs) Then _lastLs.Focus()
         ' Delete acts on whichever list has focus; if neither has it, nothing is deleted.
         If Me.ls_local.Focused = False AndAlso Me.ls_rim.Focused = False Then
             Exit Sub

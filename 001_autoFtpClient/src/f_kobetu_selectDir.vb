@@ -19,9 +19,12 @@ Public Class f_kobetu_selectDir
 
 
     Private Sub f_kobetu_selectDir_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Closing is cancelled and the form is hidden, so the instance is reused and Me.Close
-        ' below only hides it.
-        e.Cancel = True
+        ' The form is hidden, so the instance is reused and Me.Close below only hides it. A modal
+        ' dialog is hidden, not disposed, by its own close, which must go through: Mono enables the
+        ' windows that ShowDialog disabled only when the dialog has closed.
+        e.Cancel = Not Me.Modal
+        ' The mouse is set free again, as Activated holds it inside the dialog in select mode.
+        Cursor.Clip = Rectangle.Empty
 
         Me.Hide()
 

@@ -189,7 +189,9 @@ Partial Public Class f_main
             End If
         End If
         If Not cli_autoftp.isInDir(tb_remDir.Text) Then Exit Sub
-        Dim dirList As String(,) = cli_con._ftpClient.getDirList(dirSl)
+        Dim dirList As String(,)
+        ' A folder that cannot be listed (e.g. a mistyped bookmark) leaves the list empty.
+        Try : dirList = cli_con._ftpClient.getDirList(dirSl) : Catch ex As Exception : Exit Sub : End Try
         For i = 0 To dirList.GetUpperBound(1)
             Dim isDir As Boolean = CBool(dirList(3, i))
             If isDir Then
@@ -257,6 +259,9 @@ Partial Public Class f_main
 
 #Region "接続後および終了前の設定"
     Private Sub f_main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Mono keeps the top tool bar panel one row high, which hides a second row (ts_con). Where Mono
+        ' puts both in one row, ts_con follows ts_autoftp by its TabIndex.
+        tsc_main.TopToolStripPanel.MinimumSize = New Size(0, ts_autoftp.Height + ts_con.Height)
         ' setButtoms and ev_ftpCon read mp_settingArray, so the settings are read first.
         cli_setting.getSetting()
         If My.Settings.windowSetting = "" Then iniToolDisp() Else cli_setting.getWindowSetting()
@@ -292,7 +297,7 @@ Partial Public Class f_main
         End If
         cli_setting.setWindowSettinng() : cli_bookmaerk.setBmData()
         hs_lib.hs_Directory.folder_del(Environ("TEMP") & "\autoftpTmp")
-        cli_setting.setWindowSize()
+        cli_setting.setWindowSize() : cli_setting.setSetting()
         ' Disconnecting goes through the cut button. Its click only fires while the button is
         ' enabled, which means connected.
         If IsNothing(cli_con._conedServerData) = False Then ts_connect_cut.PerformClick()
@@ -302,6 +307,212 @@ Partial Public Class f_main
         If e.KeyCode = Keys.Delete Then cli_ope.delSelectItem()
     End Sub
 
+#End Region
+
+#Region "ツールバーとリストのイベント"
+    Private Sub ts_connect_cnn_Click(sender As System.Object, e As System.EventArgs) Handles ts_connect_cnn.Click
+        cli_con.conServer()
+    End Sub
+    Private Sub ts_connect_cut_Click(sender As System.Object, e As System.EventArgs) Handles ts_connect_cut.Click
+        cli_con.unConServer()
+    End Sub
+    Private Sub ts_connect_manag_Click(sender As System.Object, e As System.EventArgs) Handles ts_connect_manag.Click
+        Dim f As New f_serverManag
+        f._ROOTDATA = ROOTDATE : f._mainFroem = Me : f._cli_autoftp = cli_autoftp : f._t = Me.Top : f._l = Me.Left
+        f.ShowDialog()
+        f.Dispose()
+        cli_con.setCbServer(True)
+    End Sub
+    Private Sub ts_autoftp_login_Click(sender As System.Object, e As System.EventArgs) Handles ts_autoftp_login.Click
+        Dim f As New f_login
+        f.ROOTDATE = ROOTDATE : f.cli_autoFtp = cli_autoftp : f._t = Me.Top : f._l = Me.Left
+        f.ShowDialog()
+        f.Dispose()
+    End Sub
+    Private Sub ts_autoftp_logout_Click(sender As System.Object, e As System.EventArgs) Handles ts_autoftp_logout.Click
+        cli_autoftp.m_logOut()
+    End Sub
+    Private Sub ts_autoftp_info_Click(sender As System.Object, e As System.EventArgs) Handles ts_autoftp_info.Click
+        Dim f As New f_autoFtpUserTouroku
+        f._isNew = False : f.ROOTDATA = ROOTDATE : f.cli_autoFtp = cli_autoftp : f._t = Me.Top : f._l = Me.Left
+        f.ShowDialog()
+        f.Dispose()
+    End Sub
+    Private Sub ts_autoftp_accUp_Click(sender As System.Object, e As System.EventArgs) Handles ts_autoftp_accUp.Click
+        Dim f As New f_authUp
+        f._cli_autoftp = cli_autoftp : f._cli_con = cli_con : f._ROOTDATA = ROOTDATE : f._mainFroem = Me : f._t = Me.Top : f._l = Me.Left
+        f.ShowDialog()
+        f.Dispose()
+        cli_autoftp.setAccDataText()
+    End Sub
+    Private Sub ts_autoftp_addNum_Click(sender As System.Object, e As System.EventArgs) Handles ts_autoftp_addNum.Click
+        Dim f As New f_addUseNum
+        f._cli_autoftp = cli_autoftp : f._cli_con = cli_con : f._ROOTDATA = ROOTDATE : f._mainFroem = Me : f._t = Me.Top : f._l = Me.Left
+        f.ShowDialog()
+        f.Dispose()
+        cli_autoftp.setAccDataText()
+    End Sub
+    Private Sub ts_autoftp_manag_cale_Click(sender As System.Object, e As System.EventArgs) Handles ts_autoftp_manag_cale.Click
+        chgFtpOrCalender()
+    End Sub
+    Private Sub tsm_autoftp_calrederManag_Click(sender As System.Object, e As System.EventArgs) Handles tsm_autoftp_calrederManag.Click
+        ts_autoftp_manag_cale.PerformClick()
+    End Sub
+    Private Sub bt_stratUpGide_Click(sender As System.Object, e As System.EventArgs) Handles bt_stratUpGide.Click
+        showStratUpGide()
+    End Sub
+    Private Sub tsm_kihon_close_Click(sender As System.Object, e As System.EventArgs) Handles tsm_kihon_close.Click
+        Me.Close()
+    End Sub
+    Private Sub tsm_disp_Click(sender As System.Object, e As System.EventArgs) Handles tsm_disp_autoftp.Click, tsm_disp_bookmaerk.Click, tsm_disp_con.Click, tsm_disp_opr.Click, tsm_disp_trf.Click
+        CType(_tsmToTs(sender), ToolStrip).Visible = sender.Checked
+    End Sub
+    Private Sub ts_bookmark_addRem_Click(sender As System.Object, e As System.EventArgs) Handles ts_bookmark_addRem.Click
+        cli_bookmaerk.addNewDataRim(tb_remDir.Text)
+    End Sub
+    Private Sub ts_bookmark_addLocal_Click(sender As System.Object, e As System.EventArgs) Handles ts_bookmark_addLocal.Click
+        cli_bookmaerk.addNewDataLocal(tb_localDir.Text)
+    End Sub
+    Private Sub ts_bookmark_addDubl_Click(sender As System.Object, e As System.EventArgs) Handles ts_bookmark_addDubl.Click
+        cli_bookmaerk.addNewDataRim(tb_remDir.Text) : cli_bookmaerk.addNewDataLocal(tb_localDir.Text)
+    End Sub
+    Private Sub ts_bookmark_manag_Click(sender As System.Object, e As System.EventArgs) Handles ts_bookmark_manag.Click
+        cli_bookmaerk.showBookMerkManager()
+    End Sub
+    ' cl_ope and cm_copyFullPath act on the focused list. Under Mono a click on a tool bar or menu takes
+    ' the focus, so the list last entered gets it back first.
+    Private _lastLv As ListView
+    Private Sub lv_Enter(sender As System.Object, e As System.EventArgs) Handles lv_local.Enter, lv_rem.Enter
+        _lastLv = sender
+    End Sub
+    Private Sub cm_list_rClick_Closed(sender As System.Object, e As System.Windows.Forms.ToolStripDropDownClosedEventArgs) Handles cm_list_rClick.Closed
+        ' Under Mono the menu closes before its item's Click and keeps the focus.
+        If Not IsNothing(cm_list_rClick.SourceControl) Then cm_list_rClick.SourceControl.Focus()
+    End Sub
+    Private Sub ts_opre_creDir_Click(sender As System.Object, e As System.EventArgs) Handles ts_opre_creDir.Click
+        If Not IsNothing(_lastLv) Then _lastLv.Focus()
+        cli_ope.creDir()
+    End Sub
+    Private Sub ts_opre_del_Click(sender As System.Object, e As System.EventArgs) Handles ts_opre_del.Click
+        If Not IsNothing(_lastLv) Then _lastLv.Focus()
+        cli_ope.delSelectItem()
+    End Sub
+    Private Sub ts_trf_auto_Click(sender As System.Object, e As System.EventArgs) Handles ts_trf_auto.Click
+        cli_trf.setTrfAuto()
+    End Sub
+    Private Sub ts_trf_bynary_Click(sender As System.Object, e As System.EventArgs) Handles ts_trf_bynary.Click
+        cli_trf.setTrfBinary()
+    End Sub
+    Private Sub ts_trf_ascii_Click(sender As System.Object, e As System.EventArgs) Handles ts_trf_ascii.Click
+        cli_trf.setTrfAscii()
+    End Sub
+    Private Sub ts_local_dispIcon_Click(sender As System.Object, e As System.EventArgs) Handles ts_local_dispIcon.Click
+        lv_local.View = View.LargeIcon
+    End Sub
+    Private Sub ts_local_dispLisp_Click(sender As System.Object, e As System.EventArgs) Handles ts_local_dispLisp.Click
+        lv_local.View = View.Details
+    End Sub
+    Private Sub ts_rem_dispIcon_Click(sender As System.Object, e As System.EventArgs) Handles ts_rem_dispIcon.Click
+        lv_rem.View = View.LargeIcon
+    End Sub
+    Private Sub ts_rem_dispList_Click(sender As System.Object, e As System.EventArgs) Handles ts_rem_dispList.Click
+        lv_rem.View = View.Details
+    End Sub
+    Private Sub ts_local_modoru_Click(sender As System.Object, e As System.EventArgs) Handles ts_local_modoru.Click
+        ' GetDirectoryName gives Nothing at a drive or file system root, which stays as it is.
+        If Not IsNothing(IO.Path.GetDirectoryName(tb_localDir.Text)) Then tb_localDir.Text = IO.Path.GetDirectoryName(tb_localDir.Text)
+    End Sub
+    Private Sub ts_rem_modoru_Click(sender As System.Object, e As System.EventArgs) Handles ts_rem_modoru.Click
+        ' getDirForFullPath keeps the trailing "/", which the box shows only for the root.
+        Dim upDir As String = hs_lib.hs_file.getDirForFullPath(tb_remDir.Text, "/")
+        If upDir.Length > 1 Then upDir = Strings.Left(upDir, upDir.Length - 1)
+        If upDir <> "" Then tb_remDir.Text = upDir
+    End Sub
+    Private Sub tb_localDir_TextChanged(sender As System.Object, e As System.EventArgs) Handles tb_localDir.TextChanged
+        If _isNonUpdateCont Then Exit Sub
+        getLocalDirCont()
+    End Sub
+    Private Sub tb_remDir_TextChanged(sender As System.Object, e As System.EventArgs) Handles tb_remDir.TextChanged
+        If _isNonUpdateCont OrElse tb_remDirYokusei Then Exit Sub
+        If Not IsNothing(cli_con._ftpClient) Then cli_con._ftpClient.currntDirMove(tb_remDir.Text)
+        getRemDirCont()
+    End Sub
+    Private Sub cb_loclBookMark_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cb_loclBookMark.SelectedIndexChanged
+        If Not IsNothing(cb_loclBookMark.SelectedItem) Then tb_localDir.Text = cb_loclBookMark.SelectedItem
+    End Sub
+    Private Sub cb_remBookMark_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cb_remBookMark.SelectedIndexChanged
+        If Not IsNothing(cb_remBookMark.SelectedItem) Then tb_remDir.Text = cb_remBookMark.SelectedItem
+    End Sub
+    Private Sub cm_copyFullPath_Click(sender As System.Object, e As System.EventArgs) Handles cm_copyFullPath.Click
+        Dim lv As ListView = If(lv_rem.Focused, lv_rem, lv_local)
+        Dim paths As New List(Of String)
+        For Each item As listViewItemForAutoFtp In lv.SelectedItems
+            paths.Add(item._fullPath)
+        Next
+        If paths.Count > 0 Then Clipboard.SetText(String.Join(vbCrLf, paths))
+    End Sub
+    Private Sub lv_DoubleClick(sender As System.Object, e As System.EventArgs) Handles lv_local.DoubleClick, lv_rem.DoubleClick
+        If sender.SelectedItems.Count = 0 Then Exit Sub
+        Dim item As listViewItemForAutoFtp = sender.SelectedItems(0)
+        Select Case item._itemType
+            Case listViewItemForAutoFtp.e_itemType.dirOfLocal
+                tb_localDir.Text = item._fullPath
+            Case listViewItemForAutoFtp.e_itemType.dirOfRem, listViewItemForAutoFtp.e_itemType.diroprOfFileMas, listViewItemForAutoFtp.e_itemType.direopOfSchedule
+                tb_remDir.Text = item._fullPath
+        End Select
+    End Sub
+    Private Sub lv_DragEnter(sender As System.Object, e As System.Windows.Forms.DragEventArgs) Handles lv_local.DragEnter, lv_rem.DragEnter
+        e.Effect = DragDropEffects.Copy
+    End Sub
+    Private Sub lv_local_ItemDrag(sender As System.Object, e As System.Windows.Forms.ItemDragEventArgs) Handles lv_local.ItemDrag
+        Dim items(lv_local.SelectedItems.Count - 1) As ListViewItem
+        lv_local.SelectedItems.CopyTo(items, 0)
+        lv_local.DoDragDrop(items, DragDropEffects.Copy)
+    End Sub
+    Private Sub lv_rem_ItemDrag(sender As System.Object, e As System.Windows.Forms.ItemDragEventArgs) Handles lv_rem.ItemDrag
+        Dim items(lv_rem.SelectedItems.Count - 1) As ListViewItem
+        lv_rem.SelectedItems.CopyTo(items, 0)
+        ' The files are fetched into %TEMP%\autoftpTmp, so Explorer can take them as a file drop.
+        Dim remPaths As New List(Of String) : Dim tmpPaths As New List(Of String)
+        For Each item As listViewItemForAutoFtp In items
+            If item._itemType <> listViewItemForAutoFtp.e_itemType.fileOfRem Then Continue For
+            remPaths.Add(item._fullPath) : tmpPaths.Add(Environ("TEMP") & "\autoftpTmp\" & item.Text)
+        Next
+        cli_autoftp.getTmpFile(remPaths.ToArray)
+        Dim data As New DataObject(DataFormats.FileDrop, tmpPaths.ToArray)
+        data.SetData(items)
+        lv_rem.DoDragDrop(data, DragDropEffects.Copy)
+    End Sub
+    Private Sub lv_local_DragDrop(sender As System.Object, e As System.Windows.Forms.DragEventArgs) Handles lv_local.DragDrop
+        If Not e.Data.GetDataPresent(GetType(ListViewItem())) Then Exit Sub
+        For Each item As listViewItemForAutoFtp In DirectCast(e.Data.GetData(GetType(ListViewItem())), ListViewItem())
+            If item.ListView IsNot lv_rem OrElse item._itemType <> listViewItemForAutoFtp.e_itemType.fileOfRem Then Continue For
+            cli_con._ftpClient.getFile(item._fullPath, tb_localDir.Text & "\" & item.Text)
+        Next
+        getLocalDirCont()
+    End Sub
+    Private Sub lv_rem_DragDrop(sender As System.Object, e As System.Windows.Forms.DragEventArgs) Handles lv_rem.DragDrop
+        Dim items() As ListViewItem = Nothing
+        If e.Data.GetDataPresent(GetType(ListViewItem())) Then
+            items = DirectCast(e.Data.GetData(GetType(ListViewItem())), ListViewItem())
+            If items(0).ListView IsNot lv_local Then Exit Sub
+        ElseIf e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            Dim files As String() = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
+            ' Files taken from the remote list into the temporary folder are not sent back.
+            If hs_lib.hs_regx.isMaches(files(0), "\\autoftpTmp\\", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then Exit Sub
+            ReDim items(files.GetUpperBound(0))
+            For i = 0 To files.GetUpperBound(0)
+                Select Case hs_lib.hs_file.GetFileSystemType(files(i))
+                    Case hs_lib.hs_file.e_FileSystemType.FILE
+                        items(i) = New listViewItemForAutoFtp(IO.Path.GetFileName(files(i)), 0, files(i), listViewItemForAutoFtp.e_itemType.fileOfLocal)
+                    Case hs_lib.hs_file.e_FileSystemType.DIR
+                        items(i) = New listViewItemForAutoFtp(IO.Path.GetFileName(files(i)), 0, files(i), listViewItemForAutoFtp.e_itemType.dirOfLocal)
+                End Select
+            Next
+        End If
+        If IsNothing(items) Then Exit Sub
+        ulObjyects(items)
+    End Sub
 #End Region
 
 End Class

@@ -507,7 +507,8 @@ Partial Public Class f_main
         Call updDgCalBySche()
 
         If retSelectin = True AndAlso y <> -1 AndAlso x <> -1 Then
-            dg_calender.Item(x, y).Selected = True
+            ' The cell is made current again, as the slot window reads its list from the current cell.
+            dg_calender.CurrentCell = dg_calender.Item(x, y)
 
         End If
     End Sub

@@ -938,7 +938,7 @@ Partial Class f_main
         Me.ts_con.Location = New System.Drawing.Point(3, 46)
         Me.ts_con.Name = "ts_con"
         Me.ts_con.Size = New System.Drawing.Size(307, 46)
-        Me.ts_con.TabIndex = 0
+        Me.ts_con.TabIndex = 6
         '
         'ts_connect_cbServer
         '

@@ -35,7 +35,7 @@ Public Class f_scheDit
 
         With Me.dg_opretList
             '■プログラムデータを出力
-            If Me._cli_autoFtp._log_opeData(0, 0) <> "can" Then
+            If Not IsNothing(Me._cli_autoFtp._log_opeData) AndAlso Me._cli_autoFtp._log_opeData(0, 0) <> "can" Then
                 For i = 0 To Me._cli_autoFtp._log_opeData.GetUpperBound(1)
                     '選択されているデータのみ抽出
                     If Not (Me._cli_autoFtp._log_opeData(1, i) = Me._scheCode AndAlso Not CBool(Me._cli_autoFtp._log_opeData(4, i))) Then Continue For
@@ -64,7 +64,7 @@ Public Class f_scheDit
             End If
 
             'ファイルデータを出力
-            If Me._cli_autoFtp._log_fileData(0, 0) <> "can" Then
+            If Not IsNothing(Me._cli_autoFtp._log_fileData) AndAlso Me._cli_autoFtp._log_fileData(0, 0) <> "can" Then
                 For i = 0 To Me._cli_autoFtp._log_fileData.GetUpperBound(1)
                     '選択されているデータのみ抽出
                     If Not (Me._cli_autoFtp._log_fileData(1, i) = Me._scheCode AndAlso Not CBool(Me._cli_autoFtp._log_fileData(8, i))) Then Continue For

@@ -45,6 +45,8 @@ Public Class f_serverManag
 	Public Sub New()
 		InitializeComponent()
 		AddHandler dg_serverList.MouseDown, AddressOf dg_serverList_MouseDown
+		' The grid takes the rows dragged within it (list並び替え処理).
+		dg_serverList.AllowDrop = True
 	End Sub
 
 	''' <summary>
@@ -458,10 +460,10 @@ Public Class f_serverManag
 	End Sub
 
 	''' <summary>
-	''' RowValidating fires while CurrentRow is still the row being left. This lets saveDate write
-	''' the text boxes to that server and not to the next one.
+	''' RowLeave fires while CurrentRow is still the row being left (Mono raises no RowValidating
+	''' on a row change). This lets saveDate write the text boxes to that server and not to the next one.
 	''' </summary>
-	Private Sub dg_serverList_RowValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dg_serverList.RowValidating
+	Private Sub dg_serverList_RowValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dg_serverList.RowLeave
 		setListFile()
 		saveDate()
 	End Sub
@@ -644,12 +646,10 @@ Public Class f_serverManag
 				movingRow.Cells(e_dgcol.名称).Value = LTrim(movingRow.Cells(e_dgcol.名称).Value.ToString)
 				movingRow.Cells(e_dgcol.マーク).Value = ""
 			Else
-				If IsNothing(Me.dg_serverList(e_dgcol.フォルダコード, rowIndexOfItemUnderMouseToDrop).Value) Then Return
-
 				' A server dropped on a row with a folder code joins that folder. It is inserted
 				' just after the target row, or at the target index when the target is the last
-				' row.
-				If Me.dg_serverList(e_dgcol.フォルダコード, rowIndexOfItemUnderMouseToDrop).Value.ToString <> "" Then
+				' row. Rows outside folders hold no folder code (Nothing, read as "").
+				If CStr(Me.dg_serverList(e_dgcol.フォルダコード, rowIndexOfItemUnderMouseToDrop).Value) <> "" Then
 					Dim movingRow As DataGridViewRow = TryCast(e.Data.GetData(GetType(DataGridViewRow)), DataGridViewRow)
 
 					dg_serverList.Rows.RemoveAt(rowIndexFromMouseDown)
@@ -684,6 +684,8 @@ Public Class f_serverManag
 
 #End Region
 	Private Sub bt_kantanAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_kantanAdd.Click, ToolStripButton4.Click
+		' As with bt_addNew, the current row's edits are saved before the list is rebuilt.
+		setListFile() : saveDate()
 		addNewServer(1)
 	End Sub
 
