@@ -78,6 +78,8 @@ Public Class f_scheManager
         _fileData = _cli_autoftp._fileData
         _opeData = _cli_autoftp._opeData
         _serverMas = _ROOTDATA.mp_serverMas
+        ' Mono sizes an empty tool bar text box by its text (0 wide): the year and month boxes get their designed width.
+        tb_year.TextBox.MinimumSize = New Size(60, 0) : tb_month.TextBox.MinimumSize = New Size(60, 0)
 
         ' _h, _w, _t and _l must be set by the caller before the form loads.
         With Me
