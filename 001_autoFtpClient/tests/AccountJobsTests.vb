@@ -14,7 +14,6 @@ Imports Xunit
 Public Class AccountJobsTests
     Implements IDisposable
 
-    Private Shared ReadOnly conStr As String = Global.autoFtpClient.My.MySettings.Default.autoFtpConnetionString
     Private ReadOnly mark As String = "i12-" & Guid.NewGuid.ToString("N").Substring(0, 10)
     Private ReadOnly main As New f_main
     Private ReadOnly answers As New Queue(Of Action(Of Form))
@@ -57,18 +56,6 @@ Public Class AccountJobsTests
     Private Sub answer(Of T As Form)(act As Action(Of T))
         answers.Enqueue(Sub(f) act(CType(f, T)))
     End Sub
-
-    Private Shared Function sql(text As String, ParamArray args() As Object) As Object
-        Using c As New Npgsql.NpgsqlConnection(conStr)
-            c.Open()
-            Using cmd As New Npgsql.NpgsqlCommand(text, c)
-                For i = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("p" & i, args(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     ''' <summary>An account activated as the vendor's side does, with 7 bought uses; returns its mail.</summary>
     Private Function newAccount(Optional auth As Integer = 1, Optional kigen As String = "") As String

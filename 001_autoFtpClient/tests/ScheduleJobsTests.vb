@@ -12,7 +12,6 @@ Imports Xunit
 Public Class ScheduleJobsTests
     Implements IDisposable
 
-    Private Shared ReadOnly conStr As String = Global.autoFtpClient.My.MySettings.Default.autoFtpConnetionString
     Private ReadOnly srvRun As String = If(Environment.GetEnvironmentVariable("SRV_RUN"), "/var/tmp/srv-run")
     Private ReadOnly main As New f_main
     Private ReadOnly answers As New Queue(Of Action(Of Form))
@@ -69,18 +68,6 @@ Public Class ScheduleJobsTests
     Private Sub answer(Of T As Form)(act As Action(Of T))
         answers.Enqueue(Sub(f) act(CType(f, T)))
     End Sub
-
-    Private Shared Function sql(text As String, ParamArray args() As Object) As Object
-        Using c As New Npgsql.NpgsqlConnection(conStr)
-            c.Open()
-            Using cmd As New Npgsql.NpgsqlCommand(text, c)
-                For i = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("p" & i, args(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     ''' <summary>An activated account with the given bought uses, its server and its folders.</summary>
     Private mail As String
