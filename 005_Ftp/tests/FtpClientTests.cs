@@ -91,10 +91,13 @@ namespace Ftp.Tests
         {
             FtpClient client = NewClient(host: "localhost", port: port);
             client.AuthenticationProtocol = protocol;
+            client.IsListTransferEncrypted = true;
             Assert.True(client.Connect());
             Assert.True(client.IsEncrypted);
             Assert.NotNull(client.StartPath);
             Assert.Equal(protocol == AuthenticationProtocols.Explicit_TLS, sent.Contains("AUTH TLS") && sent.Contains("PBSZ 0"));
+            Assert.Contains("a.txt", client.CommandList.List(folder + "/").Select(d => d.Name));
+            Assert.Contains("PROT P", sent);
             client.Close();
         }
 

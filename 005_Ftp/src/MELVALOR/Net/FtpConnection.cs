@@ -79,6 +79,7 @@ namespace MELVALOR.Net
 		private readonly Logger m_Logger;
 		private readonly SessionState m_Session;
 		private FtpCommand m_SendCommand;
+		private RemoteCertificateValidationCallback m_CertificateValidation;
 
 		/// <summary>
 		/// コネクションのタイムアウト時間を秒で指定します。
@@ -123,6 +124,22 @@ namespace MELVALOR.Net
 		public IPEndPoint RemoteEndPoint
 		{
 			get { return (IPEndPoint) m_Socket.Client.RemoteEndPoint; }
+		}
+
+		/// <summary>
+		/// 接続先のホスト名を取得します。
+		/// </summary>
+		public string Host
+		{
+			get { return m_Host; }
+		}
+
+		/// <summary>
+		/// SSL の接続で証明書を検証したコールバックを取得します。データコネクションも同じ検証を使います。
+		/// </summary>
+		public RemoteCertificateValidationCallback CertificateValidation
+		{
+			get { return m_CertificateValidation; }
 		}
 
 		/// <summary>
@@ -220,6 +237,7 @@ namespace MELVALOR.Net
                 // read.
                 SslStream sslStream = new SslStream(m_Socket.GetStream(), false, RemoteCertificateValidationCallback);
                 sslStream.AuthenticateAsClient(m_Host);
+                m_CertificateValidation = RemoteCertificateValidationCallback;
                 m_ServerStream = sslStream;
             }
             else
@@ -262,6 +280,7 @@ namespace MELVALOR.Net
         {
             SslStream sslStream = new SslStream(m_Socket.GetStream(), false, RemoteCertificateValidationCallback);
             sslStream.AuthenticateAsClient(m_Host, new X509CertificateCollection(), protocol, false);
+            m_CertificateValidation = RemoteCertificateValidationCallback;
             // Later commands use the encrypted stream. The worker thread picks up m_ServerStream
             // for each command it dequeues.
             m_ServerStream = sslStream;

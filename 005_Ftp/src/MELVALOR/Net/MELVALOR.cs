@@ -411,7 +411,7 @@ private int endPort;
 protected System.Net.Sockets.TcpClient client = null;
 private bool isFinished;
 protected DataConnectionOptions settings;
-private static System.Net.Security.RemoteCertificateValidationCallback certificateValidation;
+private readonly System.Net.Security.RemoteCertificateValidationCallback certificateValidation;
 public abstract bool TryConnect();
 protected abstract bool AcceptConnection();
 public event ConnectionEventHandler Progress {
@@ -449,6 +449,7 @@ this.settings = settings;
 this.startPort = settings.StartPort;
 this.endPort = settings.EndPort;
 this.isFinished = false;
+this.certificateValidation = settings.CertificateValidation;
 }
 }
 internal class DataConnectionOptions {
@@ -463,6 +464,8 @@ private IPAddress serverAddress;
 private IPEndPoint passiveEndPoint;
 public readonly TransferRateLimiter RateLimiter;
 public readonly SslProtocols SslProtocol;
+public readonly string HostName;
+public readonly RemoteCertificateValidationCallback CertificateValidation;
 /// <summary>
 /// When UseAlternateAddress is set, the address from the passive reply is ignored and only its port
 /// is kept, combined with the server address supplied to the constructor. ParsePortReply must
@@ -476,7 +479,7 @@ return new IPEndPoint(serverAddress,passiveEndPoint.Port);
 return passiveEndPoint;
 }
 }
-public DataConnectionOptions(PortEntry PortRange, IPAddress LocalAddress, IPAddress ServerAddress, int StartPort, int EndPort, int Timeout, bool UseAlternateAddress, IPAddress PublicAddress, SslProtocols SslProtocol, TransferRateLimiter RateLimiter) {
+public DataConnectionOptions(PortEntry PortRange, IPAddress LocalAddress, IPAddress ServerAddress, int StartPort, int EndPort, int Timeout, bool UseAlternateAddress, IPAddress PublicAddress, SslProtocols SslProtocol, TransferRateLimiter RateLimiter, string HostName, RemoteCertificateValidationCallback CertificateValidation) {
 this.PortRange = PortRange;
 this.LocalAddress = LocalAddress;
 serverAddress = ServerAddress;
@@ -487,6 +490,8 @@ this.UseAlternateAddress = UseAlternateAddress;
 this.PublicAddress = PublicAddress;
 this.SslProtocol = SslProtocol;
 this.RateLimiter = RateLimiter;
+this.HostName = HostName;
+this.CertificateValidation = CertificateValidation;
 }
 public bool ParsePortReply(string str) {
 Match m = regEx.Match(str);

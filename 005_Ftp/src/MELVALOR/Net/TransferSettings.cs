@@ -357,7 +357,7 @@ namespace MELVALOR.Net
                 mode = e;
             }
             
-            DataConnectionOptions options = new DataConnectionOptions(portEntry, connection.LocalEndPoint.Address, connection.RemoteEndPoint.Address, sendBufferSize, receiveBufferSize, connection.Timeout, passiveModeIPHold, activeModeLocalAddress, encrypted ? connection.SslProtocol : System.Security.Authentication.SslProtocols.None, limitRate);
+            DataConnectionOptions options = new DataConnectionOptions(portEntry, connection.LocalEndPoint.Address, connection.RemoteEndPoint.Address, sendBufferSize, receiveBufferSize, connection.Timeout, passiveModeIPHold, activeModeLocalAddress, encrypted ? connection.SslProtocol : System.Security.Authentication.SslProtocols.None, limitRate, connection.Host, connection.CertificateValidation);
 
             switch (mode)
             {

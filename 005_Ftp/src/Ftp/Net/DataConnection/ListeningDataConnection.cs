@@ -33,7 +33,7 @@ namespace Ftp.Net.DataConnection
                 if (settings.SslProtocol != SslProtocols.None)
                 {
                     SslStream ssl = new SslStream(source, false, certificateValidation);
-                    ssl.AuthenticateAsClient(((IPEndPoint)client.Client.RemoteEndPoint).Address.ToString(), null, settings.SslProtocol, false);
+                    ssl.AuthenticateAsClient(settings.HostName, null, settings.SslProtocol, false);
                     source = ssl;
                 }
                 // EndPort carries the receive buffer size.
