@@ -148,40 +148,40 @@ Public Class f_autoFtpUserTouroku
             t_user(1, 0) = ROOTDATA.mc_auth_loginPass.encryptCode(hs_lib.hs_sql.getSqlString(tb_pass.Text))
 
             t_user(0, 1) = "c_氏"
-            t_user(1, 1) = hs_lib.hs_sql.getSqlString(tb_si.Text)
+            t_user(1, 1) = tb_si.Text
 
             t_user(0, 2) = "c_名"
-            t_user(1, 2) = hs_lib.hs_sql.getSqlString(tb_mei.Text)
+            t_user(1, 2) = tb_mei.Text
 
             t_user(0, 3) = "c_氏ふりがな"
-            t_user(1, 3) = hs_lib.hs_sql.getSqlString(tb_si_hurigana.Text)
+            t_user(1, 3) = tb_si_hurigana.Text
 
             t_user(0, 4) = "c_名ふりがな"
-            t_user(1, 4) = hs_lib.hs_sql.getSqlString(tb_mei_hurigana.Text)
+            t_user(1, 4) = tb_mei_hurigana.Text
 
             t_user(0, 5) = "c_組織名"
-            t_user(1, 5) = hs_lib.hs_sql.getSqlString(tb_houjinmei.Text)
+            t_user(1, 5) = tb_houjinmei.Text
 
             t_user(0, 6) = "c_郵便番号"
-            t_user(1, 6) = hs_lib.hs_sql.getSqlString(tb_zipCode.Text)
+            t_user(1, 6) = tb_zipCode.Text
 
             t_user(0, 7) = "c_住所"
-            t_user(1, 7) = hs_lib.hs_sql.getSqlString(tb_jyusyo1.Text)
+            t_user(1, 7) = tb_jyusyo1.Text
 
             t_user(0, 14) = "c_住所2"
-            t_user(1, 14) = hs_lib.hs_sql.getSqlString(tb_jyusyo2.Text)
+            t_user(1, 14) = tb_jyusyo2.Text
 
             t_user(0, 8) = "c_電話番号"
-            t_user(1, 8) = hs_lib.hs_sql.getSqlString(tb_tel.Text)
+            t_user(1, 8) = tb_tel.Text
 
             t_user(0, 9) = "c_連絡用電話番号"
-            t_user(1, 9) = hs_lib.hs_sql.getSqlString(tb_renrakusakiTel.Text)
+            t_user(1, 9) = tb_renrakusakiTel.Text
 
             t_user(0, 10) = "c_ファクシミリ"
-            t_user(1, 10) = hs_lib.hs_sql.getSqlString(tb_fax.Text)
+            t_user(1, 10) = tb_fax.Text
 
             t_user(0, 11) = "c_メールアドレス"
-            t_user(1, 11) = hs_lib.hs_sql.getSqlString(tb_mail.Text)
+            t_user(1, 11) = tb_mail.Text
 
             If rb_kojin.Checked = True Then
                 t_user(0, 12) = "c_個人フラグ"

@@ -150,7 +150,7 @@ Public Class AccountJobsTests
         Dim shown As String = Nothing
         answer(Of f_autoFtpUserTouroku)(Sub(f)
                                             shown = f.Text & "," & f.tb_mail.Text & "," & f.tb_pass.Text
-                                            f.tb_mei.Text = "桜" : f.rb_houjin.Checked = True : f.tb_houjinmei.Text = "山田商事" : f.tb_pass.Text = "new12"
+                                            f.tb_mei.Text = "桜" : f.rb_houjin.Checked = True : f.tb_houjinmei.Text = "O'Neil商事" : f.tb_pass.Text = "new12"
                                             f.bt_touroku.PerformClick()
                                         End Sub)
         answer(Of f_autoFtpUserTouroku)(Sub(f)
@@ -162,7 +162,7 @@ Public Class AccountJobsTests
 
         Assert.Equal("契約情報," & mail & ",pw12|桜,new12", shown)
         Assert.Equal({"更新が完了しました"}, messages)
-        Assert.Equal("桜,山田商事,t", sql("select concat_ws(',', c_名, c_組織名, c_法人フラグ) from t_ユーザーマスタ where c_ユーザーコード=@p0", userCode))
+        Assert.Equal("桜,O'Neil商事,t", sql("select concat_ws(',', c_名, c_組織名, c_法人フラグ) from t_ユーザーマスタ where c_ユーザーコード=@p0", userCode))
         Assert.True(main.cli_autoftp.m_login(New hs_lib.hs_sql_ins_var(conStr), mail, "new12"))
     End Sub
 
