@@ -17,10 +17,12 @@ bash servers/start.sh
 export TEMP=${TEMP:-/tmp} DOTNET_CLI_UI_LANGUAGE=en LANG=ja_JP.UTF-8 MONO_IOMAP=all MONO_REGISTRY_PATH=$PWD/stubs/registry
 if [ -z "$DISPLAY" ]; then
   n=99; while [ -e /tmp/.X11-unix/X$n ]; do n=$((n+1)); done
-  Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+  Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/tmp/xvfb-$n.log 2>&1 &
   trap "kill $! 2>/dev/null" EXIT
   export DISPLAY=:$n
-  sleep 1
+  # Waits up to 30 s for the display to answer before any test opens a window.
+  for i in $(seq 60); do xdotool getdisplaygeometry >/dev/null 2>&1 && break; sleep 0.5; done
+  xdotool getdisplaygeometry >/dev/null 2>&1 || { echo "Xvfb :$n does not answer:"; cat /tmp/xvfb-$n.log; exit 1; }
 fi
 dotnet build All.sln
 dotnet test All.sln --no-build -m:1

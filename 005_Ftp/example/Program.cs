@@ -2,7 +2,7 @@ using System;
 using MELVALOR.IO;
 using MELVALOR.Net;
 
-// Logs on to an FTP server (default localhost:21, tuser/tpass123), lists the start folder,
+// Logs on to an FTP server plainly, without TLS (default localhost:21, tuser/tpass123), lists the start folder,
 // renames its first file and back, prints SYST and HELP, and logs off.
 // Usage: mono Example.exe [host [port [user [password]]]]
 class Program
