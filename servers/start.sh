@@ -150,25 +150,26 @@ cmdport 0
 pidfile $RUN/chrony/chronyd.pid
 EOF
 
-alive() { [ -s $RUN/pids/$1.pid ] && kill -0 "$(cat $RUN/pids/$1.pid)" 2>/dev/null; }
+# A pid file left from before a restart may name another process now: the name must match too.
+alive() { [ -s $RUN/pids/$1.pid ] && [ "$(ps -o comm= -p "$(cat $RUN/pids/$1.pid)")" = $2 ]; }
 wait_tcp() { for i in $(seq 100); do (exec 3<>/dev/tcp/127.0.0.1/$1) 2>/dev/null && return 0; sleep 0.05; done; echo "port $1 not up" >&2; return 1; }
-if ! alive dovecot; then
+if ! alive dovecot dovecot; then
   rm -rf $RUN/dovecot/run
   /usr/sbin/dovecot -c $RUN/dovecot/dovecot.conf
   cp $RUN/dovecot/run/master.pid $RUN/pids/dovecot.pid
 fi
-if ! alive postfix; then
+if ! alive postfix master; then
   mkdir -p $RUN/postfix/spool $RUN/postfix/data; chown postfix $RUN/postfix/data
   /usr/sbin/postfix -c $RUN/postfix/etc start >/dev/null 2>&1 ||
     { script -qec "postfix -c $RUN/postfix/etc check" /dev/null >&2; exit 1; }
   tr -d ' ' < $RUN/postfix/spool/pid/master.pid > $RUN/pids/postfix.pid
 fi
 for c in vsftpd vsftpd-990; do
-  alive $c && continue
+  alive $c vsftpd && continue
   /usr/sbin/vsftpd $RUN/vsftpd/$c.conf 0<>$RUN/vsftpd/$c.err >/dev/null 2>&1 &
   echo $! > $RUN/pids/$c.pid
 done
-if ! alive chronyd; then
+if ! alive chronyd chronyd; then
   rm -f $RUN/chrony/chronyd.pid
   /usr/sbin/chronyd -x -d -f $RUN/chrony/chrony.conf >$RUN/chrony/chronyd.log 2>&1 &
   echo $! > $RUN/pids/chronyd.pid
