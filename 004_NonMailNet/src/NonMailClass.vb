@@ -802,7 +802,7 @@ Public Class NonMailClass
                     End If
                     body = POP_QuotedPrintable(body, mcty)
                 Else
-                    body = body.Replace("..", ".")
+                    body = Regex.Replace(body, "^\.\.", ".", RegexOptions.Multiline)
                 End If
             End If
         Else
@@ -832,7 +832,7 @@ Public Class NonMailClass
                             End If
                             body = body + POP_QuotedPrintable(bfbx, mcty)
                         Else
-                            body = body + bfbx.Replace("..", ".")
+                            body = body + Regex.Replace(bfbx, "^\.\.", ".", RegexOptions.Multiline)
                         End If
                     End If
                 Else

@@ -50,6 +50,13 @@ Public Class NonMailClassTests
         Assert.Contains("本文です。", r(4))
     End Sub
 
+    'Only a leading dot is un-stuffed (#24)
+    <Fact>
+    Public Sub PopData_KeepsDotsInsideLines()
+        Dim r As String() = Parse("+OK" & vbCrLf & "Subject: x" & vbCrLf & vbCrLf & "wait... a..b" & vbCrLf & "..NET" & vbCrLf & "." & vbCrLf)
+        Assert.Equal("wait... a..b" & vbCrLf & ".NET", r(4))
+    End Sub
+
     <Fact>
     Public Sub PopData_ParsesAttachmentOfRetrievedMail()
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "添付" & Guid.NewGuid().ToString("N") & ".txt")
