@@ -315,7 +315,7 @@ Public Class NonMailClass
                 End While
             Else
                 mdat = mdat + body
-                mdat = mdat.Replace(vbCrLf + "." + vbCrLf, vbCrLf + ".." + vbCrLf)
+                mdat = mdat.Replace(vbCrLf + ".", vbCrLf + "..")
             End If
             Dim rstm As String = SMTP_WriteAndRead(ssls, mdat, False)
             'ファイル添付

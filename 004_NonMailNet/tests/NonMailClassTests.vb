@@ -18,8 +18,8 @@ Public Class NonMailClassTests
     End Function
 
     'Sends one mail with a unique subject and returns what RETR gives back for it
-    Private Function SendAndRetrieve(port As Integer, auth As String, sslf As Boolean, subj As String, fils As String) As String
-        NewClient().SmtpSend("localhost", port, "tuser", "tpass123", "差出人 <tuser@localhost>", "宛先 <tuser+to@localhost>", "tuser+cc@localhost", "tuser+bcc@localhost", subj, "本文です。" & vbCrLf & "二行目", fils, auth, sslf)
+    Private Function SendAndRetrieve(port As Integer, auth As String, sslf As Boolean, subj As String, fils As String, Optional body As String = "本文です。" & vbCrLf & "二行目") As String
+        NewClient().SmtpSend("localhost", port, "tuser", "tpass123", "差出人 <tuser@localhost>", "宛先 <tuser+to@localhost>", "tuser+cc@localhost", "tuser+bcc@localhost", subj, body, fils, auth, sslf)
         Dim pop As NonMailClass = NewClient()
         For tries As Integer = 1 To 50
             Dim stat As String = pop.PopRecv("localhost", 110, "tuser", "tpass123", "STAT")
@@ -48,6 +48,16 @@ Public Class NonMailClassTests
         Assert.Contains("tuser+cc@localhost", r(2))
         Assert.DoesNotContain("bcc", mail)
         Assert.Contains("本文です。", r(4))
+    End Sub
+
+    'Lines starting with a dot are stuffed (#24): none is cut, no lone dot ends DATA early
+    <Fact>
+    Public Sub SmtpSend_DotLinesArriveIntact()
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "dot" & Guid.NewGuid().ToString("N") & ".bin")
+        File.WriteAllBytes(path, New Byte() {1})
+        Dim body As String = ".NET" & vbCrLf & "." & vbCrLf & "." & vbCrLf & "wait... a..b" & vbCrLf
+        Dim mail As String = SendAndRetrieve(25, "AUTO", False, "ドット " & Guid.NewGuid().ToString("N"), path & "|application/octet-stream", body)
+        Assert.Equal(body, Parse(mail)(4))
     End Sub
 
     'Only a leading dot is un-stuffed (#24)
