@@ -336,9 +336,10 @@ Public Class NonMailClass
                         SMTP_SendFile(ssls, sprt, pepr(0), pepr(1))
                     End If
                 Next
+                mdat = vbCrLf + "--" + sprt + "--"
             End If
             '
-            Dim rstd As String = SMTP_WriteAndRead(ssls, vbCrLf + "." + vbCrLf, True)
+            Dim rstd As String = SMTP_WriteAndRead(ssls, mdat + vbCrLf + "." + vbCrLf, True)
             If (rstd.IndexOf("2") <> 0) Then
                 Throw New Exception("DATAエラー(2):" + rstd)
             End If
