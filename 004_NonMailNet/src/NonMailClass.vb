@@ -246,7 +246,7 @@ Public Class NonMailClass
             mdat = mdat + "X-Mail-Agent: NonMailNet by RalroLin" + vbCrLf
             'From
             Dim dsp1 As String = fmad.DisplayName
-            mdat = mdat + "From: " + SMTP_Base64(dsp1, 1, False) + "<" + fadd + ">" + vbCrLf
+            mdat = mdat + "From: " + SMTP_Base64(dsp1, 2, False) + "<" + fadd + ">" + vbCrLf
             'To
             For cn4 As Integer = 0 To tepr.Length - 1
                 If cn4 = 0 Then
@@ -256,7 +256,7 @@ Public Class NonMailClass
                     tepr(cn4) = tepr(cn4).Trim()
                     Dim tadd As String = New MailAddress(tepr(cn4)).Address
                     Dim dspt As String = New MailAddress(tepr(cn4)).DisplayName
-                    mdat = mdat + SMTP_Base64(dspt, 1, False) + "<" + tadd + ">"
+                    mdat = mdat + SMTP_Base64(dspt, 2, False) + "<" + tadd + ">"
                 End If
                 If cn4 < tepr.Length - 1 Then
                     mdat = mdat + "," + vbCrLf + vbTab
@@ -272,7 +272,7 @@ Public Class NonMailClass
                     cepr(cn5) = cepr(cn5).Trim()
                     Dim cadd As String = New MailAddress(cepr(cn5)).Address
                     Dim dspc As String = New MailAddress(cepr(cn5)).DisplayName
-                    mdat = mdat + SMTP_Base64(dspc, 1, False) + "<" + cadd + ">"
+                    mdat = mdat + SMTP_Base64(dspc, 2, False) + "<" + cadd + ">"
                 End If
                 If cn5 < cepr.Length - 1 Then
                     mdat = mdat + "," + vbCrLf + vbTab
@@ -459,6 +459,9 @@ Public Class NonMailClass
         '
         If str <> "" Then
             If hank = False AndAlso str.Length = System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(str) Then
+                If mode = 2 Then
+                    Return """" + str + """"                          '表示名は引用符で囲む
+                End If
                 Return str
             End If
             Dim enco As System.Text.Encoding = System.Text.Encoding.GetEncoding(CHARSET)
