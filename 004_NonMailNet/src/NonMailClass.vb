@@ -913,7 +913,8 @@ Public Class NonMailClass
             End If
             srt1 = srt1.Substring(idx1 + key1.Length + 1)
             srt2 = srt2.Substring(idx1 + key1.Length + 1)
-            srt1.TrimStart()
+            srt1 = srt1.TrimStart(" "c, ControlChars.Tab)
+            srt2 = srt2.TrimStart(" "c, ControlChars.Tab)
             '
             If Not srt1.StartsWith(":") Then
                 Continue While
@@ -945,7 +946,7 @@ Public Class NonMailClass
                         hp2 = hp2.Replace(vbTab, "")
                         hp2 = hp2.Replace(";", "")
                         hp2 = hp2.Replace(ChrW(&H22), "")
-                        If hpn = hp2 Then
+                        If hpn.TrimEnd(" "c, ControlChars.Tab) = hp2 Then
                             srt1 = srt1.Substring(0, cidx)
                             srt2 = srt2.Substring(0, cidx)
                             Exit While
