@@ -43,7 +43,7 @@ Public Class NonMailClass
         Try
             '
             '接続間隔
-            Dim msec As Long = CONWSEC - ((Now.Ticks - LASTTIC) / 10000) Mod 100000
+            Dim msec As Long = CONWSEC - ((Now.Ticks - LASTTIC) / 10000)
             If msec > 0 Then
                 System.Threading.Thread.Sleep(msec)
             End If
@@ -548,7 +548,7 @@ Public Class NonMailClass
         Try
             '
             '接続間隔
-            Dim msec As Long = CONWSEC - ((Now.Ticks - LASTTIC) / 10000) Mod 100000
+            Dim msec As Long = CONWSEC - ((Now.Ticks - LASTTIC) / 10000)
             If msec > 0 Then
                 System.Threading.Thread.Sleep(msec)
             End If
