@@ -158,10 +158,18 @@ Public Class caldeza
             Else
                 targetCollection = targetNode.Parent.Nodes
             End If
-            targetIndex = targetCollection.IndexOf(targetNode)
-            ' A node belongs to one collection at a time, so it must be detached before Insert.
-            ddndata.Node.Remove()
-            targetCollection.Insert(targetIndex, ddndata.Node)
+            ' A node dropped on itself or on one of its descendants stays where it is.
+            Dim ancestor As TreeNode = targetNode
+            Do Until ancestor Is Nothing OrElse ancestor Is ddndata.Node
+                ancestor = ancestor.Parent
+            Loop
+            If ancestor Is Nothing Then
+                ' A node belongs to one collection at a time, so it must be detached before Insert.
+                ddndata.Node.Remove()
+                ' Taken after the removal, so that a node moved down lands in front of the target.
+                targetIndex = targetCollection.IndexOf(targetNode)
+                targetCollection.Insert(targetIndex, ddndata.Node)
+            End If
             SelectedNode = ddndata.Node
         End If
 

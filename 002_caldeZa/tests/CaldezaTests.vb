@@ -65,6 +65,7 @@ Public Class CaldezaTests
         Dim ui As New Threading.Thread(Sub()
                                            Try
                                                DragTwice()
+                                               DragOntoLaterSiblingAndDescendant()
                                            Catch ex As Exception
                                                failure = ex
                                            End Try
@@ -93,6 +94,23 @@ Public Class CaldezaTests
             Assert.Equal("Child A2,Root A", Texts(tree.Nodes))
             Assert.Equal("Root B,Child A1", Texts(tree.Nodes(1).Nodes))
             Assert.Equal("Root B", tree.SelectedNode.Text)
+        End Using
+    End Sub
+
+    Private Sub DragOntoLaterSiblingAndDescendant()
+        Using form As New Form With {.ClientSize = New Size(300, 200), .StartPosition = FormStartPosition.Manual, .Location = New Point(900, 700)}
+            Dim tree As New caldeZa.caldeza With {.Dock = DockStyle.Fill, .AllowDrop = True}
+            form.Controls.Add(tree)
+            tree.setNode(codes)
+            tree.ExpandAll()
+            form.Show()
+            Application.DoEvents()
+            ' A node dropped on the sibling after it lands in front of that sibling, where it already was.
+            MouseDrag(tree.Nodes(0).Nodes(0), tree.Nodes(0).Nodes(1))
+            Assert.Equal("Child A1,Child A2", Texts(tree.Nodes(0).Nodes))
+            ' A node dropped on its own grandchild stays where it is, with its branch.
+            MouseDrag(tree.Nodes(0), tree.Nodes(0).Nodes(0).Nodes(0))
+            Assert.Equal("Root A,Child A1,Grandchild A1x,Child A2,Root B", Texts(tree.GetAllNodes()))
         End Using
     End Sub
 End Class
