@@ -295,7 +295,6 @@ Public Class caldeza
 
         Sub New()
             MyBase.New()
-            enumerator = Me.Nodes.GetEnumerator
         End Sub
 
         ''' <summary>
@@ -336,6 +335,7 @@ Public Class caldeza
         ''' this node's own entry.
         ''' </summary>
         Public Overridable Function MoveNext() As Boolean Implements System.Collections.IEnumerator.MoveNext
+            If enumerator Is Nothing Then enumerator = Me.Nodes.GetEnumerator
             MoveNext = enumerator.MoveNext()
 
         End Function
@@ -357,7 +357,7 @@ Public Class caldeza
         End Property
 
         Public Overridable Sub Reset() Implements System.Collections.IEnumerator.Reset
-            enumerator.Reset()
+            enumerator = Me.Nodes.GetEnumerator
 
         End Sub
 #Region " イメージ連動処理（イメージのパターンを4つも持っていれば） "
