@@ -1083,7 +1083,7 @@ namespace Galviro.Mail
                     return "999";
                 }
 
-            } while (this.ns.DataAvailable);
+            } while (this.ns.DataAvailable || !Regex.IsMatch(enc.GetString(ms.ToArray()), @"(^|\n)\d{3}[^-\n][^\n]*\n$"));
             string resMsg = enc.GetString(ms.ToArray());
 
             ms.Close();

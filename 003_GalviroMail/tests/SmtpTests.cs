@@ -113,6 +113,37 @@ namespace Galviro.Mail.Tests
             Assert.Contains("Ok: queued", log);
         }
 
+        //EHLOの応答を2回に分けて返すサーバでも、応答の最後の行まで読む
+        [Fact]
+        public void Send_ReplyInPackets_ReadsWholeReply()
+        {
+            TcpListener l = new TcpListener(IPAddress.Loopback, 0);
+            l.Start();
+            System.Threading.Tasks.Task.Run(() =>
+            {
+                using (TcpClient c = l.AcceptTcpClient())
+                {
+                    NetworkStream ns = c.GetStream();
+                    StreamReader r = new StreamReader(ns);
+                    Action<string> w = reply => ns.Write(Encoding.ASCII.GetBytes(reply + "\r\n"), 0, reply.Length + 2);
+                    w("220 ready");
+                    r.ReadLine();
+                    w("250-localhost");
+                    Thread.Sleep(300);
+                    w("250 AUTH PLAIN");
+                    r.ReadLine();
+                    w("235 ok");
+                    r.ReadLine();
+                    w("221 bye");
+                }
+            });
+            Smtp smtp = NewSmtp(Smtp.SendMode.Test, "tpass123");
+            smtp.Port = ((IPEndPoint)l.LocalEndpoint).Port;
+
+            Assert.Equal(0, smtp.Send());
+            l.Stop();
+        }
+
         [Theory]
         [InlineData("tpass123", 0, "R:235")]
         [InlineData("wrongpass", -6, "R:535")]
