@@ -840,6 +840,7 @@ namespace Galviro.Mail
             {
                 int p = from.IndexOf('<');
                 int p2 = from.IndexOf('>');
+                if (p2 < p) { return ""; }
                 temp = from.Substring(p + 1, p2 - p - 1).Trim();
                 if (temp.Length == 0)
                 {
@@ -883,6 +884,7 @@ namespace Galviro.Mail
 
             int p = from.IndexOf('<');
             int p2 = from.IndexOf('>');
+            if (p2 < p) { return ""; }
             temp = from.Substring(p + 1, p2 - p - 1).Trim();
             if (temp.Length == 0)
             {
@@ -977,6 +979,7 @@ namespace Galviro.Mail
                     //display-nameあるよ
                     p = toArray[j].IndexOf('<');
                     p2 = toArray[j].IndexOf('>');
+                    if (p2 < p) { continue; }
                     this.addrlist[retcnt].addr = toArray[j].Substring(p + 1, p2 - p - 1).Trim();
                     if (this.addrlist[retcnt].addr.Length == 0) { continue; }
                     if (p == 0)

@@ -182,6 +182,8 @@ namespace Galviro.Mail.Tests
             smtp.To = "宛先 <>; no-address";
             smtp.Cc = "ユーザ@localhost";
             Assert.Equal(-2, smtp.Send());
+            smtp.To = "閉じ忘れ <" + Addr;
+            Assert.Equal(-2, smtp.Send());
 
             //-4: 誰も待ち受けていないポート
             TcpListener l = new TcpListener(IPAddress.Loopback, 0);
