@@ -709,7 +709,7 @@ namespace Galviro.Mail
             //添付ファイル無しなら
             if (this.attachement.Count == 0)
             {
-                sendData("Content-Type: text/plain; charset=\"iso-2022-jp\"");
+                sendData(string.Format("Content-Type: text/plain; charset=\"{0}\"", this.encoding == 50220 ? "iso-2022-jp" : enc.WebName));
                 sendData("Content-Transfer-Encoding: 7bit");
                 sendData("");
                 sendData(StuffDots(this.body));
@@ -727,7 +727,7 @@ namespace Galviro.Mail
                 sendData(string.Format("Content-Type: multipart/mixed; boundary=\"{0}\"", boundary));
                 //本文を作る
                 sendData("\r\n--" + boundary);
-                sendData("Content-Type: text/plain; charset=\"iso-2022-jp\"");
+                sendData(string.Format("Content-Type: text/plain; charset=\"{0}\"", this.encoding == 50220 ? "iso-2022-jp" : enc.WebName));
                 sendData("Content-Transfer-Encoding: 7bit");
                 sendData("");
                 sendData(StuffDots(this.body));

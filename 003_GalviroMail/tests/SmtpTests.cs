@@ -113,6 +113,21 @@ namespace Galviro.Mail.Tests
             Assert.Contains("Ok: queued", log);
         }
 
+        [Fact]
+        public void Send_OtherEncoding_LabelsBodyCharset()
+        {
+            string marker = Guid.NewGuid().ToString("N");
+            Smtp smtp = NewSmtp(Smtp.SendMode.Normal, "tpass123");
+            smtp.From = Addr;
+            smtp.To = "tuser+p003@localhost";
+            smtp.Subject = "utf-8 " + marker;
+            smtp.Body = "本文です。";
+            smtp.Encoding = 65001;
+
+            Assert.Equal(0, smtp.Send());
+            Assert.Contains("Content-Type: text/plain; charset=\"utf-8\"", WaitMail(marker));
+        }
+
         //EHLOの応答を2回に分けて返すサーバでも、応答の最後の行まで読む
         [Fact]
         public void Send_ReplyInPackets_ReadsWholeReply()
