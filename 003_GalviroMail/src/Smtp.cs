@@ -385,7 +385,7 @@ namespace Galviro.Mail
                     this.WriteLog("ERROR:ひとつ以上の正常な宛先アドレスが必要です。");
                     return -2;
                 }
-                if (this.from == null)
+                if (ExtractMailaddr(this.from) == "")
                 {
                     this.WriteLog("ERROR:Fromの指定は必須です。");
                     return -3;
@@ -415,12 +415,14 @@ namespace Galviro.Mail
             }
             if (rtncode == "999")
             {
+                this.tcp.Close();
                 this.WriteLog("====<通信終了>==================================\n");
                 return -5;
             }
             //"220","250" 以外はエラー
             if (rtncode.Substring(0, 3) != "220" && rtncode.Substring(0, 3) != "250")
             {
+                this.tcp.Close();
                 this.WriteLog("相手サーバが接続を拒否しました\n");
                 this.WriteLog("====<通信終了>==================================\n");
                 return -6;
@@ -500,14 +502,17 @@ namespace Galviro.Mail
 
                 regkey = regroot.OpenSubKey(@"MIME\Database\Content Type\" + mimekey);
                 keyvalue = (string)regkey.GetValue("Extension");
+                regkey.Close();
                 if (string.IsNullOrEmpty(keyvalue)) { continue; }
                 if (keyvalue.ToLower() == fileextl)
                 {
+                    regmime.Close();
                     return mimekey;
                 }
             }
 
             //ファイルが見つからなかった場合
+            regmime.Close();
             return "";
         }
         #endregion
@@ -687,13 +692,13 @@ namespace Galviro.Mail
                 case Smtp.MailPriority.High:
                     sendData("X-Priority: 1");
                     sendData("X-MSMail-Priority: High");
-                    sendData("Priotiry: urgent");
+                    sendData("Priority: urgent");
                     sendData("Importance: High");
                     break;
                 case Smtp.MailPriority.Low:
                     sendData("X-Priority: 5");
                     sendData("X-MSMail-Priority: Low");
-                    sendData("Priotiry: non-urgent");
+                    sendData("Priority: non-urgent");
                     sendData("Importance: Low");
                     break;
             }
