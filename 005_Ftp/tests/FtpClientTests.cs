@@ -46,7 +46,7 @@ namespace Ftp.Tests
 
         public void Dispose()
         {
-            Directory.Delete(folder, true);
+            Process.Start("rm", "-rf " + folder).WaitForExit();
         }
 
         private FtpClient NewClient(string password = "tpass123", string host = "127.0.0.1", int port = 21)
@@ -187,6 +187,18 @@ namespace Ftp.Tests
             Assert.Contains("SITE CHMOD 640 " + folder + "/a.txt", sent);
             Assert.Equal("-rw-r-----", file.Permission.ToString());
             Assert.False(new MELVALOR.IO.FileInfo(client, folder + "/missing.txt").Exists);
+            client.Close();
+        }
+
+        [Fact]
+        public void CharsetReadAndSetBackStillDecodesNames()
+        {
+            // "日本.txt" in Shift_JIS bytes, as a Japanese server stores it.
+            Process.Start("sh", "-c 'touch " + folder + "/$(printf \"\\223\\372\\226\\173\").txt'").WaitForExit();
+            FtpClient client = NewClient();
+            client.FileNameCharset = client.FileNameCharset;
+            Assert.True(client.Connect());
+            Assert.Contains("日本.txt", client.CommandList.List(folder).Select(d => d.Name));
             client.Close();
         }
 

@@ -221,7 +221,7 @@ namespace MELVALOR.Net
         {
             get
             {
-                return fileNameEncoding.BodyName;
+                return fileNameEncoding.WebName;
             }
             set
             {
