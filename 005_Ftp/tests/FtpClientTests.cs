@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
+using System.Globalization;
 using System.Linq;
 using System.Threading;
 using Path = System.IO.Path;
@@ -200,6 +201,16 @@ namespace Ftp.Tests
             Assert.True(client.Connect());
             Assert.Contains("日本.txt", client.CommandList.List(folder).Select(d => d.Name));
             client.Close();
+        }
+
+        [Fact]
+        public void ListingWithoutYearCorrectsServerClockBeforeYearGuess()
+        {
+            // The server's clock is two hours ahead: a file it stamped ten minutes ago shows 1 h 50 min from now.
+            DateTime stamp = DateTime.Now.AddMinutes(110);
+            var loader = new UnixListDataLoader { TimeDifference = TimeSpan.FromHours(-2) };
+            ListData file = loader.GetDatas("-rw-r--r--    1 1000     1000            5 " + stamp.ToString("MMM dd HH:mm", CultureInfo.InvariantCulture) + " a.txt")[0];
+            Assert.Equal(new DateTime(stamp.Year, stamp.Month, stamp.Day, stamp.Hour, stamp.Minute, 0).AddHours(-2), file.Date);
         }
 
         [Fact]

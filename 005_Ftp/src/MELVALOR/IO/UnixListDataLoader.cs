@@ -232,9 +232,10 @@ namespace MELVALOR.IO
 
 			// Listings show a time instead of a year for recent files. For example, a "Dec 31
 			// 23:00" entry read in January would land in the future, so it is moved back one year.
+			// The time compared is the one corrected by TimeDifference below.
 			if(0 == year.Length)
 			{
-				if(DateTime.Now.AddMinutes(UnixListDataLoader.RefTime) < time)
+				if(DateTime.Now.AddMinutes(UnixListDataLoader.RefTime) < (0 != hour.Length ? time + TimeDifference : time))
 				{
 					time = time.AddYears(-1);
 				}
