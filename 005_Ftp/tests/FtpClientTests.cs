@@ -4,6 +4,8 @@ using System.Diagnostics;
 using System.IO;
 using System.Globalization;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Threading;
 using Path = System.IO.Path;
 using MELVALOR.IO;
@@ -211,6 +213,54 @@ namespace Ftp.Tests
             var loader = new UnixListDataLoader { TimeDifference = TimeSpan.FromHours(-2) };
             ListData file = loader.GetDatas("-rw-r--r--    1 1000     1000            5 " + stamp.ToString("MMM dd HH:mm", CultureInfo.InvariantCulture) + " a.txt")[0];
             Assert.Equal(new DateTime(stamp.Year, stamp.Month, stamp.Day, stamp.Hour, stamp.Minute, 0).AddHours(-2), file.Date);
+        }
+
+        // After LIST the server sends 150 and a two-line 226 in one write (as Pure-FTPd does), or 150 and the
+        // first part of 226 in one write and its rest a moment later.
+        [Theory]
+        [InlineData("150 here\r\n226-Options: -l\r\n226 1 match total\r\n", "")]
+        [InlineData("150 here\r\n226 Trans", "fer complete\r\n")]
+        public void ListReadsReplyThatCameWithThePreliminaryReply(string first, string rest)
+        {
+            TcpListener control = new TcpListener(IPAddress.Loopback, 0), data = new TcpListener(IPAddress.Loopback, 0);
+            control.Start();
+            data.Start();
+            int port = ((IPEndPoint)data.LocalEndpoint).Port;
+            new Thread(() =>
+            {
+                using (TcpClient c = control.AcceptTcpClient())
+                {
+                    var reader = new StreamReader(c.GetStream());
+                    var writer = new StreamWriter(c.GetStream()) { AutoFlush = true };
+                    writer.Write("220 ready\r\n");
+                    for (string line; (line = reader.ReadLine()) != null;)
+                    {
+                        if (line.StartsWith("LIST"))
+                        {
+                            using (TcpClient d = data.AcceptTcpClient())
+                            {
+                                new StreamWriter(d.GetStream()) { AutoFlush = true }.Write("-rw-r--r--    1 1000     1000            5 Jan 02  2020 a.txt\r\n");
+                            }
+                            writer.Write(first);
+                            Thread.Sleep(300);
+                            writer.Write(rest);
+                            continue;
+                        }
+                        writer.Write(line.StartsWith("USER") ? "331 password\r\n" : line.StartsWith("PASS") ? "230 ok\r\n" : line == "PWD" ? "257 \"/\"\r\n"
+                            : line == "QUIT" ? "221 bye\r\n" : "227 Entering Passive Mode (127,0,0,1," + port / 256 + "," + port % 256 + ")\r\n");
+                    }
+                }
+            }) { IsBackground = true }.Start();
+            FtpClient client = NewClient(port: ((IPEndPoint)control.LocalEndpoint).Port);
+            client.ConnectionMode = ConnectionModes.Passive;
+            client.TimeOutInterval = 3;
+            Assert.True(client.Connect());
+            Stopwatch watch = Stopwatch.StartNew();
+            Assert.Equal("a.txt", client.CommandList.List("/").Single().Name);
+            Assert.True(watch.Elapsed.TotalSeconds < 2);
+            client.Close();
+            control.Stop();
+            data.Stop();
         }
 
         [Fact]

@@ -230,13 +230,16 @@ Reply = new FtpReply();
 }
 protected abstract bool Execute();
 /// <summary>
-/// Returns true once a reply line without the '-' marker has been parsed. It first tries text left
-/// over from the previous call, so a reply that arrived in the same read is not waited for again.
+/// Returns true once a reply line without the '-' marker has been parsed. It first drains the lines
+/// left over from the previous call, so a reply that arrived in the same read is not waited for again.
 /// </summary>
 private bool Receive() {
+for (int leftPrev = -1; leftPrev!=responseParam.Length;) {
+leftPrev = responseParam.Length;
 responseParam = Reply.ConsumeLine(responseParam,crlf);
 if (0<Reply.PendingLineCount) {
 return true;
+}
 }
 int countPrev = 0;
 byte[] resp = new byte[1024];
@@ -280,11 +283,12 @@ received = received.Substring(0,lastBreak+2);
 responseParam = responseParam+received;
 DoReceive(new MessageArgs(received,MessageTypes.Receive));
 // Drains every complete line from the buffer, one per ConsumeLine call, and stops once a call
-// consumes nothing.
+// consumes nothing. A held tail is kept for the next call when a reply is ready.
 while (countPrev!=responseParam.Length) {
 countPrev = responseParam.Length;
 responseParam = Reply.ConsumeLine(responseParam,crlf);
 if (0<Reply.PendingLineCount) {
+responseParam = responseParam+remainder;
 return true;
 }
 }}
