@@ -167,7 +167,7 @@ namespace MELVALOR.IO
             connectionMode = MELVALOR.Net.ConnectionModes.Client;
 
             string separator, doubleSeparator;
-            char separatorChar = System.IO.Path.DirectorySeparatorChar;
+            char separatorChar = Path.DirectorySeparatorChar;
             separator = separatorChar.ToString();
             doubleSeparator = separator + separator;
             while (path.Contains(doubleSeparator))
@@ -298,9 +298,12 @@ namespace MELVALOR.IO
         public void WriteTo(string path)
         {
             System.IO.FileInfo e = new System.IO.FileInfo(path);
-            System.IO.Stream @as = e.OpenWrite();
-            WriteTo(@as);
-            @as.Close();
+            using (System.IO.Stream @as = e.OpenWrite())
+            {
+                WriteTo(@as);
+                // OpenWrite keeps the old length: a longer old file is cut where the new content ends.
+                @as.SetLength(@as.Position);
+            }
         }
 
         /// <summary>
@@ -325,9 +328,10 @@ namespace MELVALOR.IO
             System.IO.FileInfo e = new System.IO.FileInfo(path);
             if (e.Exists)
             {
-                System.IO.Stream @as = e.OpenRead();
-                ReadFrom(@as);
-                @as.Close();
+                using (System.IO.Stream @as = e.OpenRead())
+                {
+                    ReadFrom(@as);
+                }
             }
         }
     }
