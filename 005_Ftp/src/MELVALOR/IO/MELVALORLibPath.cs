@@ -22,16 +22,18 @@ namespace MELVALOR.IO
 		/// 二つの文字列を結合して、一つの文字列にします。
 		/// </summary>
 		/// <remarks>
-		/// System.IO.Path.Combineを呼び出します。
+		/// System.IO.Path.Combineと同じく結合しますが、区切り文字は DirectorySeparatorChar です。
 		/// </remarks>
 		/// <param name="path1"></param>
 		/// <param name="path2"></param>
 		/// <returns></returns>
 		public static string Combine(string path1, string path2)
 		{
-			// System.IO.Path uses the local separator, which is '\' on Windows, not
-			// DirectorySeparatorChar.
-			return System.IO.Path.Combine(path1, path2);
+			// As System.IO.Path.Combine, but with DirectorySeparatorChar, not the local separator
+			// ('\' on Windows): an empty path1 or a rooted path2 gives path2.
+			if(path1.Length == 0 || path2.StartsWith(DirectorySeparatorChar.ToString(), StringComparison.Ordinal)) return path2;
+			if(path2.Length == 0 || path1.EndsWith(DirectorySeparatorChar.ToString(), StringComparison.Ordinal)) return path1 + path2;
+			return path1 + DirectorySeparatorChar + path2;
 		}
 
 		/// <summary>
