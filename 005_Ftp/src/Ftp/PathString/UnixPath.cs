@@ -85,9 +85,9 @@ namespace Ftp.PathString
 
 		public override bool Equals(object obj)
 		{
-			// This casts directly, so comparing with a non-UnixPath throws instead of returning
-			// false. The comparison is case-sensitive.
-			return this.Value.Equals(((UnixPath)obj).Value);
+			// Anything that is not a UnixPath, null included, is not equal. The comparison is
+			// case-sensitive.
+			return obj is UnixPath && this.Value.Equals(((UnixPath)obj).Value);
 		}
 
 		public override int GetHashCode()

@@ -957,10 +957,11 @@ namespace MELVALOR.Net
         private void SendNoop()
         {
             NoopCommand n = new NoopCommand();
+            FtpConnection c = connection;
 
-            if (connection != null)
+            if (c != null)
             {
-                connection.Send(n);
+                c.Send(n);
             }
         }
 

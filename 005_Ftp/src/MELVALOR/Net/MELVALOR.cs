@@ -1086,7 +1086,7 @@ segments.Add(add);
 return (string[])segments.ToArray(typeof(string));
 }
 public override bool Equals(object obj) {
-return FullPath2.Equals(((DirectoryPath)obj).FullPath2);
+return obj is DirectoryPath && FullPath2.Equals(((DirectoryPath)obj).FullPath2);
 }
 public override int GetHashCode() {
 return FullPath2.GetHashCode();
@@ -1171,7 +1171,7 @@ if (DateTime.Now<nextSendTime) {
 Thread.Sleep(nextSendTime-DateTime.Now);
 return false;
 }
-sentSize-=sendLimit;
+Interlocked.Add(ref sentSize,-sendLimit);
 nextSendTime = DateTime.Now.AddSeconds(1);
 }
 return true;
@@ -1191,7 +1191,7 @@ if (DateTime.Now<nextReceiveTime) {
 Thread.Sleep(nextReceiveTime-DateTime.Now);
 return false;
 }
-receivedSize-=receiveLimit;
+Interlocked.Add(ref receivedSize,-receiveLimit);
 nextReceiveTime = DateTime.Now.AddSeconds(1);
 }
 return true;
