@@ -25,8 +25,7 @@ Public Class cl_con
 
         Dim currentServer As Integer = 0
 
-        If Not IsNothing(_ftpClient) AndAlso _ftpClient.isConnect _
-        AndAlso _conedServerData(cl_rootData.e_servserMasCol.c_サーバーコード.ToString) < 0 Then
+        If Not IsNothing(_ftpClient) AndAlso _ftpClient.isConnect Then
             currentServer = CType(_conedServerData(cl_rootData.e_servserMasCol.c_サーバーコード.ToString), Integer)
         End If
 
@@ -121,7 +120,8 @@ Public Class cl_con
         ' Must run first, because saveLastDir reads _conedServerData, which is cleared below.
         saveLastDir()
 
-        If Not _ftpClient.isConnect Then Exit Sub
+        ' A session that dropped on its own is released the same way, so the buttons unlock.
+        _ftpClient.unConnect()
 
         _ftpClient = Nothing
 

@@ -326,7 +326,7 @@ Partial Class f_serverManag
         '
         Me.bt_setLocalDir.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.bt_setLocalDir.Image = CType(resources.GetObject("bt_setLocalDir.Image"), System.Drawing.Image)
-        Me.bt_setLocalDir.Location = New System.Drawing.Point(511, 179)
+        Me.bt_setLocalDir.Location = New System.Drawing.Point(397, 179)
         Me.bt_setLocalDir.Name = "bt_setLocalDir"
         Me.bt_setLocalDir.Size = New System.Drawing.Size(62, 24)
         Me.bt_setLocalDir.TabIndex = 4
@@ -378,7 +378,7 @@ Partial Class f_serverManag
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.tb_stretDirLocal.Location = New System.Drawing.Point(140, 182)
         Me.tb_stretDirLocal.Name = "tb_stretDirLocal"
-        Me.tb_stretDirLocal.Size = New System.Drawing.Size(319, 19)
+        Me.tb_stretDirLocal.Size = New System.Drawing.Size(251, 19)
         Me.tb_stretDirLocal.TabIndex = 7
         '
         'Label5

@@ -421,7 +421,7 @@ Public Class f_serverManag
 		Dim sakujoIndex As Int32
 
 		For i = 0 To dg_serverList.RowCount - 1
-			If CDbl(dg_serverList(e_dgcol.種類コード, i).Value.ToString) = 0 Then
+			If CDbl(dg_serverList(e_dgcol.種類コード, i).Value.ToString) = 0 AndAlso dg_serverList(e_dgcol.フォルダコード, i).Value.ToString = folderName Then
 				sakujoIndex = i
 			End If
 			' Servers in the removed folder are kept and moved out of any folder.
@@ -648,9 +648,11 @@ Public Class f_serverManag
 			Else
 				' A server dropped on a row with a folder code joins that folder. It is inserted
 				' just after the target row, or at the target index when the target is the last
-				' row. Rows outside folders hold no folder code (Nothing, read as "").
+				' row. Rows outside folders hold no folder code (Nothing, read as ""). The code is
+				' read before the move, which can shift the target row.
 				If CStr(Me.dg_serverList(e_dgcol.フォルダコード, rowIndexOfItemUnderMouseToDrop).Value) <> "" Then
 					Dim movingRow As DataGridViewRow = TryCast(e.Data.GetData(GetType(DataGridViewRow)), DataGridViewRow)
+					Dim folderCode As Object = Me.dg_serverList(e_dgcol.フォルダコード, rowIndexOfItemUnderMouseToDrop).Value
 
 					dg_serverList.Rows.RemoveAt(rowIndexFromMouseDown)
 					If rowIndexOfItemUnderMouseToDrop + 1 > dg_serverList.RowCount - 1 Then
@@ -659,7 +661,7 @@ Public Class f_serverManag
 						dg_serverList.Rows.Insert(rowIndexOfItemUnderMouseToDrop + 1, movingRow)
 					End If
 
-					movingRow.Cells(e_dgcol.フォルダコード).Value = Me.dg_serverList(e_dgcol.フォルダコード, rowIndexOfItemUnderMouseToDrop).Value
+					movingRow.Cells(e_dgcol.フォルダコード).Value = folderCode
 					movingRow.Cells(e_dgcol.名称).Value = movingRow.Cells(e_dgcol.名称).Value.ToString
 					movingRow.Cells(e_dgcol.マーク).Value = "┗"
 

@@ -150,7 +150,35 @@ Public Class FtpJobsTests
         Assert.Equal({"t11", "t11bad", mark}, main.ts_connect_cbServer.Items.Cast(Of Object).Select(Function(x) x.ToString).ToArray)
     End Sub
 
-    ''' <summary>Job 2 and the failure path: connect and disconnect; the last folders come back.</summary>
+    ''' <summary>Job 1: the browse button lies in its panel; a server dropped on the last row joins its folder; the chosen folder is deleted.</summary>
+    <Fact>
+    Public Sub ServerSettings_BrowseButtonShown_DropOnLastFolderJoinsIt_DeletesChosenFolder()
+        Dim shown As Boolean, joined As Object = Nothing, folders As String = Nothing
+        answer(Of f_serverManag)(Sub(f)
+                                     Dim g As DataGridView = f.dg_serverList
+                                     shown = f.bt_setLocalDir.Parent.ClientRectangle.Contains(f.bt_setLocalDir.Bounds)
+                                     f.bt_addDir.PerformClick() : f.bt_addDir.PerformClick()
+                                     ' Drag t11 (row 0) onto the second folder, the last row.
+                                     raise(g, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, g.GetRowDisplayRectangle(0, False).Top + 3, 0))
+                                     Dim p As Drawing.Point = g.PointToScreen(New Drawing.Point(5, g.GetRowDisplayRectangle(3, False).Top + 3))
+                                     raise(g, "OnDragDrop", New DragEventArgs(New DataObject(g.Rows(0)), 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move))
+                                     joined = g(f_serverManag.e_dgcol.フォルダコード, 3).Value
+                                     g.CurrentCell = g(5, 1)
+                                     f.bt_delDir.PerformClick()
+                                     folders = IO.File.ReadAllText(settingDir & "fCodeToFName", sjis)
+                                     f.Close()
+                                 End Sub)
+        main.ts_connect_manag.PerformClick()
+
+        Assert.True(shown)
+        Assert.Equal("2", CStr(joined))
+        Assert.Equal("2,新規フォルダ", folders)
+    End Sub
+
+    ''' <summary>
+    ''' Job 2 and the failure path: connect and disconnect, which ends the session; the last folders
+    ''' come back; a session that dropped on its own can still be disconnected.
+    ''' </summary>
     <Fact>
     Public Sub ConnectDisconnect_RestoresLastFolders_WrongPasswordGivesTheCodesMessage()
         main.ROOTDATE.mp_settingArray(7) = "true"
@@ -160,11 +188,17 @@ Public Class FtpJobsTests
         Assert.True(main.ts_connect_cut.Enabled)
         Assert.Equal({"rsub"}, names(main.lv_rem))
         main.tb_localDir.Text = IO.Path.Combine(localDir, "sub") : main.tb_remDir.Text = remDir & "/rsub"
+        Dim session As hs_lib.hs_ftp_ins_var = main.cli_con._ftpClient
         main.ts_connect_cut.PerformClick()
         Assert.True(IsNothing(main.cli_con._ftpClient) AndAlso main.lv_rem.Items.Count = 0 AndAlso main.tb_remDir.Text = "")
+        Assert.False(session.isConnect)
         connect()
         Assert.Equal({IO.Path.Combine(localDir, "sub"), remDir & "/rsub"}, {main.tb_localDir.Text, main.tb_remDir.Text})
         Assert.Equal({"s.txt"}, names(main.lv_local))
+        ' The session drops on its own, then the user disconnects.
+        main.cli_con._ftpClient.unConnect()
+        main.ts_connect_cut.PerformClick()
+        Assert.True(main.ts_connect_cnn.Enabled AndAlso IsNothing(main.cli_con._ftpClient))
     End Sub
 
     ''' <summary>Job 3: both lists, opening a folder, up, a typed path and the view switches.</summary>
