@@ -13,6 +13,8 @@ Public Class f_login
         If Me.cb_isKeepLogin.Checked Then
             My.Settings.loginID = Me.tb_mailAdrr.Text
             My.Settings.pass = Me.tb_pass.Text
+        Else
+            My.Settings.pass = ""
         End If
         My.Settings.Save()
     End Sub
@@ -35,11 +37,13 @@ Public Class f_login
             Exit Sub
         End If
 
-        If Not (Me.cli_autoFtp.m_login(New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString), Me.tb_mailAdrr.Text, Me.tb_pass.Text)) Then
+        Dim sv As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+        If Not (Me.cli_autoFtp.m_login(sv, Me.tb_mailAdrr.Text, Me.tb_pass.Text)) Then
             MsgBox("ログインID(メールアドレス)または、パスワードが違います")
         Else
             Me.Close()
         End If
+        sv.Dispose()
 
     End Sub
 

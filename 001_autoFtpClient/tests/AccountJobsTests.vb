@@ -137,6 +137,14 @@ Public Class AccountJobsTests
             Assert.False(main.cli_autoftp._isLogin)
             Assert.Equal(0, main.ROOTDATE.mp_userData.Count)
             Assert.Equal("", main.ts_autoftp_la_indNum.Text)
+
+            ' Keep-login unchecked at the next login: the stored password goes with it.
+            answer(Of f_login)(Sub(f)
+                                   f.cb_isKeepLogin.Checked = False
+                                   f.Close()
+                               End Sub)
+            main.ts_autoftp_login.PerformClick()
+            Assert.Equal("", st.pass)
         Finally
             st.isKeepLogin = False : st.isSaveLoginID = False : st.loginID = "" : st.pass = "" : st.Save()
             sql("delete from t_スケジュール禁止期間 where c_理由=@p0", mark)
