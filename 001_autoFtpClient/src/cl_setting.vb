@@ -32,16 +32,16 @@ Public Class cl_setting
 
     Sub getSetting()
         Dim pt_ret() As String = Split(My.Settings.AppSetting, ",")
-        ' An empty setting splits into one empty element. After defaults are saved, the length
-        ' check below fills every slot from iniSettingVal.
-        If pt_ret(0) = "" Then Call iniSetting()
+        ' An empty setting splits into one empty element. After defaults are saved, they are read
+        ' back, so the length check below finds every slot filled.
+        If pt_ret(0) = "" Then Call iniSetting() : pt_ret = Split(My.Settings.AppSetting, ",")
 
         If (pt_ret.GetUpperBound(0) + 1) <> CInt([Enum].GetNames(GetType(cl_rootData.e_settingArrayCol)).Length.ToString) Then
             Dim pt_uperBound As Integer = pt_ret.GetUpperBound(0)
             ' A stored string with a different field count is resized to the member count, and the
             ' added slots take defaults.
             ReDim Preserve pt_ret(CInt([Enum].GetNames(GetType(cl_rootData.e_settingArrayCol)).Length.ToString) - 1)
-            For i As Integer = pt_uperBound To pt_ret.GetUpperBound(0)
+            For i As Integer = pt_uperBound + 1 To pt_ret.GetUpperBound(0)
                 pt_ret(i) = iniSettingVal(i)
             Next
         End If

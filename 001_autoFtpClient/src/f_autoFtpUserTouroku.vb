@@ -11,9 +11,8 @@ Public Class f_autoFtpUserTouroku
 
 
     Private Sub bt_kiyaku_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_kiyaku.Click
-        ' The terms file is read from the process working directory, not the executable's folder,
-        ' and decoded as Shift_JIS.
-        Dim wind As New hs_window_report(hs_string.textIn(IO.Directory.GetCurrentDirectory + "\AUTOFTPTerms.txt", "shift_jis"), 50, 50, 600, 700)
+        ' The terms file is read from the program's folder and decoded as Shift_JIS.
+        Dim wind As New hs_window_report(hs_string.textIn(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) + "\AUTOFTPTerms.txt", "shift_jis"), 50, 50, 600, 700)
         wind.showDialog()
 
     End Sub
