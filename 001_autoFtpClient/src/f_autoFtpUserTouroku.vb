@@ -12,7 +12,7 @@ Public Class f_autoFtpUserTouroku
 
     Private Sub bt_kiyaku_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_kiyaku.Click
         ' The terms file is read from the program's folder and decoded as Shift_JIS.
-        Dim wind As New hs_window_report(hs_string.textIn(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) + "\AUTOFTPTerms.txt", "shift_jis"), 50, 50, 600, 700)
+        Dim wind As New hs_window_report(hs_string.textIn(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AUTOFTPTerms.txt"), "shift_jis"), 50, 50, 600, 700)
         wind.showDialog()
 
     End Sub
