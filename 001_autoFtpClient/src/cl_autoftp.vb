@@ -115,6 +115,7 @@ Public Class cl_autoftp
                 _mainFroem.lv_rem.BackColor = Color.White
             End If
         Else
+            _isAutoFtpMode = False
             _mainFroem.ts_autoftp_autoftpMode.BackColor = System.Drawing.SystemColors.Control
             _mainFroem.tsm_autoftp_autoftpMode.Checked = False
             _mainFroem.lv_rem.BackColor = Color.White
@@ -167,7 +168,7 @@ Public Class cl_autoftp
             getCond(1, 0) = hs_cond_Comp.equal
             getCond(2, 0) = schCode
             getCond(0, 1) = cl_rootData.e_fileMasCol.c_削除フラグ
-            getCond(1, 1) = hs_cond_Comp.not_equal
+            getCond(1, 1) = hs_cond_Comp.equal_ignoreCase
             getCond(2, 1) = "false"
             Dim delFileData As String(,) = hs_var.getArrayRowsFull(_fileData, getCond)
 
@@ -182,7 +183,7 @@ Public Class cl_autoftp
             getCond(1, 0) = hs_cond_Comp.equal
             getCond(2, 0) = schCode
             getCond(0, 1) = cl_rootData.e_proMasCol.c_削除フラグ
-            getCond(1, 1) = hs_cond_Comp.not_equal
+            getCond(1, 1) = hs_cond_Comp.equal_ignoreCase
             getCond(2, 1) = "false"
             Dim delProData As String(,) = hs_var.getArrayRowsFull(_opeData, getCond)
 

@@ -70,23 +70,23 @@ Public Class cl_ope
     ''' </summary>
     Public Sub delRemItem()
 
-        Dim db As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
-        For Each item As listViewItemForAutoFtp In _mainFroem.lv_rem.SelectedItems
-            Select Case item._itemType
-                Case listViewItemForAutoFtp.e_itemType.fileOfRem
-                    _mainFroem.cli_con._ftpClient.delFile_FullPath(item._fullPath)
-                Case listViewItemForAutoFtp.e_itemType.dirOfRem
-                    _mainFroem.cli_con._ftpClient.delDir_FullPath(item._fullPath)
+        Using db As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+            For Each item As listViewItemForAutoFtp In _mainFroem.lv_rem.SelectedItems
+                Select Case item._itemType
+                    Case listViewItemForAutoFtp.e_itemType.fileOfRem
+                        _mainFroem.cli_con._ftpClient.delFile_FullPath(item._fullPath)
+                    Case listViewItemForAutoFtp.e_itemType.dirOfRem
+                        _mainFroem.cli_con._ftpClient.delDir_FullPath(item._fullPath)
 
-                Case listViewItemForAutoFtp.e_itemType.fileOfFileMas
-                    _mainFroem.cli_autoftp.delFileData(item._code, db)
+                    Case listViewItemForAutoFtp.e_itemType.fileOfFileMas
+                        _mainFroem.cli_autoftp.delFileData(item._code, db)
 
-                Case listViewItemForAutoFtp.e_itemType.diroprOfFileMas
-                    _mainFroem.cli_autoftp.delProData(item._code, db)
+                    Case listViewItemForAutoFtp.e_itemType.diroprOfFileMas
+                        _mainFroem.cli_autoftp.delProData(item._code, db)
 
-            End Select
-        Next
-        db.Dispose()
+                End Select
+            Next
+        End Using
 
     End Sub
 

@@ -91,9 +91,9 @@ Partial Public Class f_main
             ' Auto login needs keep-login plus a stored ID and password. Any failure is swallowed
             ' so startup continues.
             If My.Settings.isKeepLogin = True AndAlso My.Settings.loginID <> "" AndAlso My.Settings.pass <> "" Then
-                Dim sv As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
-                cli_autoftp.m_login(sv, My.Settings.loginID, My.Settings.pass)
-                sv.Dispose()
+                Using sv As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+                    cli_autoftp.m_login(sv, My.Settings.loginID, My.Settings.pass)
+                End Using
             End If
         Catch ex As Exception
 

@@ -242,7 +242,7 @@ Partial Public Class f_main
 
         Catch ex As Exception
             ' Any failure while checking or updating ends here with one message.
-            MessageBox.Show("更新確認中です。")
+            MessageBox.Show("更新確認に失敗しました。" & vbNewLine & ex.Message)
 
         End Try
 
@@ -254,8 +254,8 @@ Partial Public Class f_main
 
     '＝＝＝＝＝－－－カレンダー－－－
     Public Sub updDgCalBySche()
-        ' The calendar is filled only in calendar view.
-        If _visMode <> e_visMode.CALENDER Then Exit Sub
+        ' The calendar is filled only in calendar view, with the schedules of the connected server.
+        If _visMode <> e_visMode.CALENDER OrElse IsNothing(cli_con._conedServerData) Then Exit Sub
 
         Dim hourRow As Integer = 0
         Dim targItm() As DateTime = Nothing

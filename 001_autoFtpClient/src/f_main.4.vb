@@ -33,11 +33,12 @@ Partial Public Class f_main
             If IsNothing(wCell._cellDate) Then
                 Exit Sub
             End If
-            _dgCalender_ditFrom._scheCodeArray = getDispDataArray()
-            _dgCalender_ditFrom.updWindow(True)
+            ' A closed window (e.g. by Alt+F4) is disposed, so a new one is made before it is filled.
             If _dgCalender_ditFrom.IsDisposed Then
                 _dgCalender_ditFrom = New f_scheFrotWindow(_mainFrom, _cli_rootData, _cli_autoFtp)
             End If
+            _dgCalender_ditFrom._scheCodeArray = getDispDataArray()
+            _dgCalender_ditFrom.updWindow(True)
             _dgCalender_ditFrom._selectedDateTime = wCell._cellDate
             _dgCalender_ditFrom._dispMode = _mainFrom._selectDispMode
             hs_contorol.setMousePointForFrom(_dgCalender_ditFrom)
@@ -56,6 +57,9 @@ Partial Public Class f_main
             Dim p As New Point(drgevent.X, drgevent.Y)
             Dim cp As Point = PointToClient(p)
             Dim hi As HitTestInfo = HitTest(cp.X, cp.Y)
+            ' A drop on a header or outside the cells hit-tests to index -1 and adds nothing; the
+            ' calendar is redrawn, as on the refusals below, to clear the drag highlight.
+            If hi.ColumnIndex = -1 OrElse hi.RowIndex = -1 Then _mainFrom.updCalnder(False) : Exit Sub
             Dim str_filename As String = drgevent.Data.GetData(GetType(String))
 
             Dim wCell As Date

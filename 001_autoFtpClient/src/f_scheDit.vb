@@ -23,6 +23,7 @@ Public Class f_scheDit
         If upI = -1 Then
             MsgBox("スケジュールデータが見つかりませんでした。")
             Me.Close()
+            Exit Sub
         End If
         Dim i As Integer
         Me.tb_scheName.Text = Me._cli_autoFtp._log_scheData(3, upI)
@@ -89,6 +90,7 @@ Public Class f_scheDit
         If upI = -1 Then
             MsgBox("スケジュールデータが見つかりませんでした。")
             Me.Close()
+            Exit Sub
         End If
         Dim scheTime As Date = CDate(Me._cli_autoFtp._log_scheData(4, upI))
         ' Steps and saving are enabled only when column 5 of the schedule row is true and the run
@@ -134,13 +136,13 @@ Public Class f_scheDit
         Dim selCode As String = Me.dg_opretList.CurrentRow.Cells(e_dgOpretListCol.コード).Value
         ' The hidden file flag decides whether the code is a file id or an operation id.
         If CBool(Me.dg_opretList.CurrentRow.Cells(e_dgOpretListCol.ファイルフラグ).Value) Then
-            Dim sqlObj As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
-            Call Me._cli_autoFtp.delFileData(selCode, sqlObj)
-            sqlObj.Dispose()
+            Using sqlObj As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+                Call Me._cli_autoFtp.delFileData(selCode, sqlObj)
+            End Using
         Else
-            Dim sqlObj As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
-            Call Me._cli_autoFtp.delProData(selCode, sqlObj)
-            sqlObj.Dispose()
+            Using sqlObj As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+                Call Me._cli_autoFtp.delProData(selCode, sqlObj)
+            End Using
         End If
         Call Me.setDate()
     End Sub
@@ -198,12 +200,12 @@ Public Class f_scheDit
         upDic.Add(cl_rootData.e_schMasCol.c_スケジュール名.ToString(), Me.tb_scheName.Text)
         upDic.Add(cl_rootData.e_schMasCol.c_実行日時.ToString(), setdate.ToString())
 
-        Dim sqlObj As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+        Using sqlObj As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
 
-        Call sqlObj.upDateRow("t_スケジュール", "c_スケジュールコード", Me._scheCode, _
-                                    hs_lib.hs_var.cnvDicToD2(upDic, False))
+            Call sqlObj.upDateRow("t_スケジュール", "c_スケジュールコード", Me._scheCode, _
+                                        hs_lib.hs_var.cnvDicToD2(upDic, False))
 
-        sqlObj.Dispose()
+        End Using
 
         '※配列には文字列で数値変換するときは、"0"とかにしないとエラー。
         Dim arrayInt As New Dictionary(Of Integer, String)

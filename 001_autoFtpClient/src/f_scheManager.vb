@@ -146,7 +146,8 @@ Public Class f_scheManager
 
             '年月チェック
             If IsNumeric(tb_year.Text) = False OrElse _
-                IsNumeric(tb_month.Text) = False Then
+                IsNumeric(tb_month.Text) = False OrElse _
+                IsDate(tb_year.Text & "年" & tb_month.Text & "月") = False Then
                 Exit Sub
             End If
 
@@ -155,6 +156,10 @@ Public Class f_scheManager
             ' The two dates returned bound the period check below.
             tmpDate = hs_lib.hs_day.getFdateLdate(CDate(tb_year.Text & "年" & tb_month.Text & "月"))
 
+            ' As in normal mode, a first cell of "can" marks a user without schedules.
+            If _log_scheData_thisFunc(0, 0) = "can" Then
+                Exit Sub
+            End If
 
             For i = 0 To _log_scheData_thisFunc.GetUpperBound(1)
 
@@ -488,6 +493,7 @@ Public Class f_scheManager
         ' 3 and 7 give "c_スケジュールコード in ( 3,7)". A result of "can" means no schedules were found.
         cmRecord = hs_lib.hs_var.getStringFromArray(hs_lib.hs_var.arry2_arry1(_log_scheData_thisFunc, 0), ",")
         If cmRecord = "can" Then
+            sqlData.Dispose()
             Exit Sub
         End If
 
@@ -672,8 +678,8 @@ Public Class f_scheManager
     End Sub
 
     Private Sub tb_year_TextChanged(sender As System.Object, e As System.EventArgs) Handles tb_year.TextChanged
-        ' Reload runs on every keystroke. Until both fields are numeric, setSche exits after
-        ' clearing the schedule list.
+        ' Reload runs on every keystroke. Until both fields are numeric and give a month, setSche
+        ' exits after clearing the schedule list.
         setSche()
     End Sub
 

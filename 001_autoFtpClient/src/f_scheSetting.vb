@@ -139,7 +139,8 @@ Public Class f_scheSetting
     End Sub
 
     Private Sub bt_newSche_Click(sender As Object, e As EventArgs) Handles bt_newSche.Click
-        Dim sd As Date = CDate(dp_day.Value & " " & nu_hour.Value & "時" & nu_minits.Value & "分")
+        ' Only the date part of the picker is joined with the spinners, as in f_scheDit: Load sets a time too.
+        Dim sd As Date = CDate(hs_lib.hs_day.delTime(dp_day.Value) & " " & nu_hour.Value & "時" & nu_minits.Value & "分")
         Dim tiiki() As String
         ' The lead time is measured against NTP time, not the local clock used for the default in
         ' Load.

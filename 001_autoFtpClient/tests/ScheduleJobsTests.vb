@@ -200,6 +200,8 @@ Public Class ScheduleJobsTests
         m.tb_year.Text = day.Year.ToString
         m.tb_month.Text = day.Month.ToString
         Assert.Equal({"pre"}, m.dg_scheList.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value))
+        m.tb_month.Text = "13"
+        Assert.Equal(0, m.dg_scheList.Rows.Count)
         Assert.Empty(messages)
     End Sub
 
@@ -352,5 +354,75 @@ Public Class ScheduleJobsTests
         Finally
             sql("delete from t_スケジュール禁止期間 where c_理由=@p0", mail)
         End Try
+    End Sub
+    Private Function openManager() As f_scheManager
+        main.ts_autoftp_manag.PerformClick()
+        Dim m As f_scheManager = main.f_scheManagerWindow
+        m.cb_server.SelectedItem = m.cb_server.Items.Cast(Of hs_lib.hs_structure.valAndDispValItem).First(Function(x) x.Id = serverCode.ToString)
+        Return m
+    End Function
+
+    ''' <summary>The manager's log mode for a user without schedules lists nothing for a month.</summary>
+    <Fact>
+    Public Sub ScheduleManager_LogModeWithoutSchedules()
+        newAccount(0)
+        connect()
+        Dim m As f_scheManager = openManager()
+        m.bt_logModeOn.PerformClick()
+        m.tb_year.Text = Today.Year.ToString
+        m.tb_month.Text = Today.Month.ToString
+        Assert.Equal(0, m.dg_scheList.Rows.Count)
+        Assert.Empty(messages)
+    End Sub
+
+    ''' <summary>Deleting a schedule in the manager deletes the step queued for it in this session.</summary>
+    <Fact>
+    Public Sub ScheduleManager_DeletingScheduleDeletesItsSteps()
+        newAccount(0)
+        connect()
+        answer(Of Form)(Sub(f)
+                            f.Controls.OfType(Of TextBox).First.Text = "newdir"
+                            f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                        End Sub)
+        answer(Of f_scheSetting)(Sub(f) f.bt_newSche.PerformClick())
+        main.Activate() : main.lv_rem.Focus()
+        main.ts_opre_creDir.PerformClick()
+        Assert.Equal("cd," & remDir & "/newdir", steps)
+        openManager().bt_delSche.PerformClick()
+        Assert.Equal("", steps)
+        Assert.Empty(messages)
+    End Sub
+
+    ''' <summary>
+    ''' The calendar: a click after the slot window was closed opens a new one listing the slot; a drop
+    ''' below the day view's cells (a tall window) adds nothing; the slot window's edit of a schedule
+    ''' deleted elsewhere, so not loaded at the next login, says so and closes.
+    ''' </summary>
+    <Fact>
+    Public Sub Calendar_ClosedSlotWindowDropOutsideCellsAndScheduleNotLoaded()
+        newAccount(0)
+        Dim day As Date = Today.AddDays(2)
+        Dim sche As Integer = sql("insert into t_スケジュール (c_ユーザーコード,c_サーバーコード,c_スケジュール名,c_実行日時,c_有効フラグ,c_削除フラグ) values (@p0,@p1,'pre',@p2,true,false) returning c_スケジュールコード", userCode, serverCode, day.AddHours(10))
+        connect()
+        main.ts_autoftp_manag_cale.PerformClick()
+        main.bt_disp_oneDayry.PerformClick()
+        main.dtp_ditDay.Value = day
+        main.dg_calender.CurrentCell = main.dg_calender.Item(1, 12)
+        raise(main.dg_calender, "OnClick", EventArgs.Empty)
+        main.dg_calender._dgCalender_ditFrom.Close()
+        raise(main.dg_calender, "OnClick", EventArgs.Empty)
+        Dim w As f_scheFrotWindow = main.dg_calender._dgCalender_ditFrom
+        Assert.Equal(1, w.dg_scheList.Rows.Count)
+
+        main.Height = 1000
+        dropLocal(main.dg_calender, New Drawing.Point(5, main.dg_calender.ClientSize.Height - 5), "a.txt")
+        Assert.Equal("", steps)
+
+        sql("update t_スケジュール set c_削除フラグ=true where c_スケジュールコード=@p0", sche)
+        main.cli_autoftp.m_logOut()
+        connect()
+        answer(Of f_scheDit)(Sub(f) Application.DoEvents())
+        link(w.bt_editSche)
+        Assert.Equal({"スケジュールデータが見つかりませんでした。", "スケジュールデータが見つかりませんでした。"}, messages)
     End Sub
 End Class
