@@ -104,6 +104,9 @@ Partial Public Class f_main
         ' it holds the new one.
         cli_setting.setWindowSize()
         If _visMode = e_visMode.CALENDER Then
+            ' The slot window is hidden with the calendar (a logout or disconnect leaves it here too), as
+            ' it acts for the connected server and the logged-in user.
+            If dg_calender._dgCalender_ditFrom.Visible = True Then dg_calender._dgCalender_ditFrom.Hide()
             SplitContainer4.Panel1Collapsed = True : SplitContainer4.Panel2Collapsed = False
             reMoveRemDirControls()
             getRemDirCont()

@@ -395,14 +395,14 @@ Public Class ScheduleJobsTests
 
     ''' <summary>
     ''' The calendar: a click after the slot window was closed opens a new one listing the slot; a drop
-    ''' below the day view's cells (a tall window) adds nothing; the slot window's edit of a schedule
-    ''' deleted elsewhere, so not loaded at the next login, says so and closes.
+    ''' below the day view's cells (a tall window) adds nothing; a logout, which leaves the calendar,
+    ''' hides the slot window (its edit then failed without a connected server).
     ''' </summary>
     <Fact>
-    Public Sub Calendar_ClosedSlotWindowDropOutsideCellsAndScheduleNotLoaded()
+    Public Sub Calendar_ClosedSlotWindowDropOutsideCellsAndLogout()
         newAccount(0)
         Dim day As Date = Today.AddDays(2)
-        Dim sche As Integer = sql("insert into t_スケジュール (c_ユーザーコード,c_サーバーコード,c_スケジュール名,c_実行日時,c_有効フラグ,c_削除フラグ) values (@p0,@p1,'pre',@p2,true,false) returning c_スケジュールコード", userCode, serverCode, day.AddHours(10))
+        sql("insert into t_スケジュール (c_ユーザーコード,c_サーバーコード,c_スケジュール名,c_実行日時,c_有効フラグ,c_削除フラグ) values (@p0,@p1,'pre',@p2,true,false)", userCode, serverCode, day.AddHours(10))
         connect()
         main.ts_autoftp_manag_cale.PerformClick()
         main.bt_disp_oneDayry.PerformClick()
@@ -418,11 +418,8 @@ Public Class ScheduleJobsTests
         dropLocal(main.dg_calender, New Drawing.Point(5, main.dg_calender.ClientSize.Height - 5), "a.txt")
         Assert.Equal("", steps)
 
-        sql("update t_スケジュール set c_削除フラグ=true where c_スケジュールコード=@p0", sche)
-        main.cli_autoftp.m_logOut()
-        connect()
-        answer(Of f_scheDit)(Sub(f) Application.DoEvents())
-        link(w.bt_editSche)
-        Assert.Equal({"スケジュールデータが見つかりませんでした。", "スケジュールデータが見つかりませんでした。"}, messages)
+        main.ts_autoftp_logout.PerformClick()
+        Assert.False(w.Visible)
+        Assert.Empty(messages)
     End Sub
 End Class
