@@ -37,13 +37,13 @@ Public Class f_login
             Exit Sub
         End If
 
-        Dim sv As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
-        If Not (Me.cli_autoFtp.m_login(sv, Me.tb_mailAdrr.Text, Me.tb_pass.Text)) Then
-            MsgBox("ログインID(メールアドレス)または、パスワードが違います")
-        Else
-            Me.Close()
-        End If
-        sv.Dispose()
+        Using sv As New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+            If Not (Me.cli_autoFtp.m_login(sv, Me.tb_mailAdrr.Text, Me.tb_pass.Text)) Then
+                MsgBox("ログインID(メールアドレス)または、パスワードが違います")
+            Else
+                Me.Close()
+            End If
+        End Using
 
     End Sub
 

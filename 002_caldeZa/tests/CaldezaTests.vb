@@ -75,15 +75,21 @@ Public Class CaldezaTests
         If failure IsNot Nothing Then Throw failure
     End Sub
 
+    ''' <summary>The expanded tree, shown in a form away from the top left corner, where windows of other test runs on the same display appear.</summary>
+    Private Function ShowTree() As caldeZa.caldeza
+        Dim tree As New caldeZa.caldeza With {.Dock = DockStyle.Fill, .AllowDrop = True}
+        Dim form As New Form With {.ClientSize = New Size(300, 200), .StartPosition = FormStartPosition.Manual, .Location = New Point(900, 700)}
+        form.Controls.Add(tree)
+        tree.setNode(codes)
+        tree.ExpandAll()
+        form.Show()
+        Application.DoEvents()
+        Return tree
+    End Function
+
     Private Sub DragTwice()
-        ' Away from the top left corner, where windows of other test runs on the same display appear.
-        Using form As New Form With {.ClientSize = New Size(300, 200), .StartPosition = FormStartPosition.Manual, .Location = New Point(900, 700)}
-            Dim tree As New caldeZa.caldeza With {.Dock = DockStyle.Fill, .AllowDrop = True}
-            form.Controls.Add(tree)
-            tree.setNode(codes)
-            tree.ExpandAll()
-            form.Show()
-            Application.DoEvents()
+        Dim tree As caldeZa.caldeza = ShowTree()
+        Using form As Form = tree.FindForm()
             ' A child dropped on a top-level node.
             MouseDrag(tree.Nodes(0).Nodes(1), tree.Nodes(0))
             Assert.Equal("Child A2,Root A,Root B", Texts(tree.Nodes))
@@ -98,13 +104,8 @@ Public Class CaldezaTests
     End Sub
 
     Private Sub DragOntoLaterSiblingAndDescendant()
-        Using form As New Form With {.ClientSize = New Size(300, 200), .StartPosition = FormStartPosition.Manual, .Location = New Point(900, 700)}
-            Dim tree As New caldeZa.caldeza With {.Dock = DockStyle.Fill, .AllowDrop = True}
-            form.Controls.Add(tree)
-            tree.setNode(codes)
-            tree.ExpandAll()
-            form.Show()
-            Application.DoEvents()
+        Dim tree As caldeZa.caldeza = ShowTree()
+        Using form As Form = tree.FindForm()
             ' A node dropped on the sibling after it lands in front of that sibling, where it already was.
             MouseDrag(tree.Nodes(0).Nodes(0), tree.Nodes(0).Nodes(1))
             Assert.Equal("Child A1,Child A2", Texts(tree.Nodes(0).Nodes))

@@ -711,10 +711,13 @@ namespace Galviro.Mail
                 sendData("X-Mailer: " + StripLineBreaks(this.xmailer));
             }
 
+            //本文の文字セット名
+            string charset = this.encoding == 50220 ? "iso-2022-jp" : enc.WebName;
+
             //添付ファイル無しなら
             if (this.attachement.Count == 0)
             {
-                sendData(string.Format("Content-Type: text/plain; charset=\"{0}\"", this.encoding == 50220 ? "iso-2022-jp" : enc.WebName));
+                sendData(string.Format("Content-Type: text/plain; charset=\"{0}\"", charset));
                 sendData("Content-Transfer-Encoding: 7bit");
                 sendData("");
                 sendData(StuffDots(this.body));
@@ -732,7 +735,7 @@ namespace Galviro.Mail
                 sendData(string.Format("Content-Type: multipart/mixed; boundary=\"{0}\"", boundary));
                 //本文を作る
                 sendData("\r\n--" + boundary);
-                sendData(string.Format("Content-Type: text/plain; charset=\"{0}\"", this.encoding == 50220 ? "iso-2022-jp" : enc.WebName));
+                sendData(string.Format("Content-Type: text/plain; charset=\"{0}\"", charset));
                 sendData("Content-Transfer-Encoding: 7bit");
                 sendData("");
                 sendData(StuffDots(this.body));
