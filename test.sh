@@ -16,13 +16,14 @@ grep -q '^ja_JP.UTF-8 UTF-8' /etc/locale.gen 2>/dev/null || { echo 'ja_JP.UTF-8 
 bash servers/start.sh
 export TEMP=${TEMP:-/tmp} DOTNET_CLI_UI_LANGUAGE=en LANG=ja_JP.UTF-8 MONO_IOMAP=all MONO_REGISTRY_PATH=$PWD/stubs/registry
 if [ -z "$DISPLAY" ]; then
-  n=99; while [ -e /tmp/.X11-unix/X$n ]; do n=$((n+1)); done
-  Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/tmp/xvfb-$n.log 2>&1 &
+  # Xvfb takes the first display number that no other X server holds and writes it to fd 3.
+  log=/tmp/xvfb-$$.log
+  Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>$log.display >$log 2>&1 &
   trap "kill $! 2>/dev/null" EXIT
-  export DISPLAY=:$n
   # Waits up to 30 s for the display to answer before any test opens a window.
-  for i in $(seq 60); do xdotool getdisplaygeometry >/dev/null 2>&1 && break; sleep 0.5; done
-  xdotool getdisplaygeometry >/dev/null 2>&1 || { echo "Xvfb :$n does not answer:"; cat /tmp/xvfb-$n.log; exit 1; }
+  for i in $(seq 60); do [ -s $log.display ] && DISPLAY=:$(cat $log.display) xdotool getdisplaygeometry >/dev/null 2>&1 && break; sleep 0.5; done
+  export DISPLAY=:$(cat $log.display)
+  xdotool getdisplaygeometry >/dev/null 2>&1 || { echo "Xvfb $DISPLAY does not answer:"; cat $log; exit 1; }
 fi
 dotnet build All.sln
 dotnet test All.sln --no-build -m:1
