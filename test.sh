@@ -20,8 +20,8 @@ if [ -z "$DISPLAY" ]; then
   log=/tmp/xvfb-$$.log
   Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>$log.display >$log 2>&1 &
   trap "kill $! 2>/dev/null" EXIT
-  # Waits up to 30 s for the display to answer before any test opens a window.
-  for i in $(seq 60); do [ -s $log.display ] && DISPLAY=:$(cat $log.display) xdotool getdisplaygeometry >/dev/null 2>&1 && break; sleep 0.5; done
+  # Waits up to 30 s for Xvfb to listen (it writes the number then) before any test opens a window.
+  for i in $(seq 60); do [ -s $log.display ] && break; sleep 0.5; done
   export DISPLAY=:$(cat $log.display)
   xdotool getdisplaygeometry >/dev/null 2>&1 || { echo "Xvfb $DISPLAY does not answer:"; cat $log; exit 1; }
 fi
