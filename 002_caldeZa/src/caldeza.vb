@@ -192,7 +192,7 @@ Public Class caldeza
         Dim wkCnt As Integer = 0
         ' The second dimension holds the records. For example, an array declared (3, 9) gives
         ' records 0 to 9.
-        For wkCnt = 0 To CInt(masDate.GetUpperBound(1))
+        For wkCnt = 0 To masDate.GetUpperBound(1)
             If masDate(CInt(e_masDateCol.親ノードのコード), wkCnt) <> "-1" Then Continue For ' 親ノードコードが-1以外は読み飛ばす
             ' This local name hides the tree's Nodes property, so the tree collection is reached
             ' through Me.Nodes below.
@@ -228,7 +228,7 @@ Public Class caldeza
     ''' </summary>
     Protected Sub creNode(ByVal patentNode As TreeNodeEx, ByVal nodeCode As String, Optional ByVal imgIndex As Integer() = Nothing)
         Dim wkCnt As Integer = 0
-        For wkCnt = 0 To CInt(masDateTmp.GetUpperBound(1))
+        For wkCnt = 0 To masDateTmp.GetUpperBound(1)
             If masDateTmp(CInt(e_masDateCol.親ノードのコード), wkCnt) <> nodeCode Then Continue For
             Dim Nodes As New TreeNodeEx
             Nodes.Text = masDateTmp(CInt(e_masDateCol.表示値), wkCnt)
