@@ -194,11 +194,9 @@ Public Class caldeza
         ' records 0 to 9.
         For wkCnt = 0 To masDate.GetUpperBound(1)
             If masDate(CInt(e_masDateCol.親ノードのコード), wkCnt) <> "-1" Then Continue For ' 親ノードコードが-1以外は読み飛ばす
-            ' This local name hides the tree's Nodes property, so the tree collection is reached
-            ' through Me.Nodes below.
-            Dim Nodes As New TreeNodeEx
-            Nodes.Text = masDate(CInt(e_masDateCol.表示値), wkCnt)
-            Nodes.NodeKey = masDate(CInt(e_masDateCol.データ値), wkCnt)
+            Dim node As New TreeNodeEx
+            node.Text = masDate(CInt(e_masDateCol.表示値), wkCnt)
+            node.NodeKey = masDate(CInt(e_masDateCol.データ値), wkCnt)
             ' imgIndex = Nothing：この場合画像を利用しない
             '画像パターンを選択することができる
             '値の4つ:インデックス[0]：ノーマル状態の画像
@@ -208,14 +206,14 @@ Public Class caldeza
             If Not IsNothing(imgIndex) Then
                 ' imgIndex must hold at least four entries in the order listed above. A shorter
                 ' array throws IndexOutOfRangeException.
-                Nodes.ImageIndex = imgIndex(0)
-                Nodes.SelectedImageIndex = imgIndex(1)
-                Nodes.ExpandedImageIndex = imgIndex(2)
-                Nodes.ExpandedSelectedImageIndex = imgIndex(3)
+                node.ImageIndex = imgIndex(0)
+                node.SelectedImageIndex = imgIndex(1)
+                node.ExpandedImageIndex = imgIndex(2)
+                node.ExpandedSelectedImageIndex = imgIndex(3)
             End If
             ' The whole subtree is built before the root is added to the tree.
-            Call creNode(Nodes, masDate(CInt(e_masDateCol.ノードコード), wkCnt), imgIndex)
-            Me.Nodes.Add(Nodes)
+            Call creNode(node, masDate(CInt(e_masDateCol.ノードコード), wkCnt), imgIndex)
+            Me.Nodes.Add(node)
 
 
         Next
@@ -230,9 +228,9 @@ Public Class caldeza
         Dim wkCnt As Integer = 0
         For wkCnt = 0 To masDateTmp.GetUpperBound(1)
             If masDateTmp(CInt(e_masDateCol.親ノードのコード), wkCnt) <> nodeCode Then Continue For
-            Dim Nodes As New TreeNodeEx
-            Nodes.Text = masDateTmp(CInt(e_masDateCol.表示値), wkCnt)
-            Nodes.NodeKey = masDateTmp(CInt(e_masDateCol.データ値), wkCnt)
+            Dim node As New TreeNodeEx
+            node.Text = masDateTmp(CInt(e_masDateCol.表示値), wkCnt)
+            node.NodeKey = masDateTmp(CInt(e_masDateCol.データ値), wkCnt)
             ' imgIndex = Nothing：この場合画像を利用しない
             '画像パターンを選択することができる
             '値の4つ:インデックス[0]：ノーマル状態の画像
@@ -240,14 +238,14 @@ Public Class caldeza
             '( [2])：展開時の通常画像
             '( [3])：展開時の選択時の画像
             If Not IsNothing(imgIndex) Then
-                Nodes.ImageIndex = imgIndex(0)
-                Nodes.SelectedImageIndex = imgIndex(1)
-                Nodes.ExpandedImageIndex = imgIndex(2)
-                Nodes.ExpandedSelectedImageIndex = imgIndex(3)
+                node.ImageIndex = imgIndex(0)
+                node.SelectedImageIndex = imgIndex(1)
+                node.ExpandedImageIndex = imgIndex(2)
+                node.ExpandedSelectedImageIndex = imgIndex(3)
             End If
-            Call creNode(Nodes, masDateTmp(CInt(e_masDateCol.ノードコード), wkCnt), imgIndex)
+            Call creNode(node, masDateTmp(CInt(e_masDateCol.ノードコード), wkCnt), imgIndex)
 
-            patentNode.Nodes.Add(Nodes)
+            patentNode.Nodes.Add(node)
         Next
 
     End Sub
