@@ -44,11 +44,11 @@ Public Class CaldezaTests
     ''' <summary>Presses the left button on source, moves onto target and releases, pumping messages meanwhile.</summary>
     Private Shared Sub MouseDrag(ByVal source As TreeNode, ByVal target As TreeNode)
         Dim tree = source.TreeView
-        Dim p1 = tree.PointToScreen(New Point(source.Bounds.X + 5, source.Bounds.Y + 5))
-        Dim p2 = tree.PointToScreen(New Point(target.Bounds.X + 5, target.Bounds.Y + 5))
+        Dim sourcePoint = tree.PointToScreen(New Point(source.Bounds.X + 5, source.Bounds.Y + 5))
+        Dim targetPoint = tree.PointToScreen(New Point(target.Bounds.X + 5, target.Bounds.Y + 5))
         Dim args = String.Format("mousemove {0} {1} sleep 0.2 mousedown 1 sleep 0.2 mousemove {0} {2} sleep 0.2 " &
                                  "mousemove {3} {4} sleep 0.2 mousemove {5} {6} sleep 0.5 mouseup 1 sleep 1",
-                                 p1.X, p1.Y, p1.Y + 12, (p1.X + p2.X) \ 2, (p1.Y + p2.Y) \ 2, p2.X, p2.Y)
+                                 sourcePoint.X, sourcePoint.Y, sourcePoint.Y + 12, (sourcePoint.X + targetPoint.X) \ 2, (sourcePoint.Y + targetPoint.Y) \ 2, targetPoint.X, targetPoint.Y)
         Using xdo = Diagnostics.Process.Start("xdotool", args)
             Do Until xdo.HasExited
                 Application.DoEvents()
