@@ -73,11 +73,11 @@ namespace Galviro.Mail
         {
             set
             {
-                this.logfile = value;
+                this.logfolder = value;
             }
             get
             {
-                return this.logfile;
+                return this.logfolder;
             }
         }
 
@@ -265,7 +265,7 @@ namespace Galviro.Mail
         private string message = "";
         private string xmailer = "";		//ＸＭａｉｌｅｒ（無い方が良い）
         private string replyto = "";		//返信先
-        private string logfile = "";		//ロギングファイル
+        private string logfolder = "";		//ロギングファイル
         private string bcc = "";			//ｂｃｃアドレス
         private string cc = "";			//ｃｃアドレス
         private string login = "";			//ログイン名
@@ -1043,12 +1043,12 @@ namespace Galviro.Mail
                 try
                 {
                     //ログロケーション作る
-                    if (!this.logfile.EndsWith("\\"))
+                    if (!this.logfolder.EndsWith("\\"))
                     {
-                        this.logfile = this.logfile + "\\";
+                        this.logfolder = this.logfolder + "\\";
                     }
                     //ここでロギングする送信分のファイル名を決める
-                    string logname = string.Format("{0}{1}.txt", this.logfile, this.gStarttime);
+                    string logname = string.Format("{0}{1}.txt", this.logfolder, this.gStarttime);
                     //ストリーム開く（シフトＪＩＳやで）
                     StreamWriter sr = new StreamWriter(logname, true, System.Text.Encoding.GetEncoding(932));
                     //レタイム作る
