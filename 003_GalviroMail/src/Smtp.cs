@@ -834,12 +834,12 @@ namespace Galviro.Mail
         {
             if (from == null) { return ""; }
             from = StripLineBreaks(from);
-            string temp;
+            string addr;
             //display-nameを落とす
             if (from.IndexOf('<') == -1)
             {
-                temp = from.Trim();
-                if (temp.Length == 0)
+                addr = from.Trim();
+                if (addr.Length == 0)
                 {
                     return "";
                 }
@@ -849,13 +849,13 @@ namespace Galviro.Mail
                 int p = from.IndexOf('<');
                 int p2 = from.IndexOf('>');
                 if (p2 < p) { return ""; }
-                temp = from.Substring(p + 1, p2 - p - 1).Trim();
-                if (temp.Length == 0)
+                addr = from.Substring(p + 1, p2 - p - 1).Trim();
+                if (addr.Length == 0)
                 {
                     return "";
                 }
             }
-            return temp;
+            return addr;
         }
         #endregion
 
@@ -876,44 +876,44 @@ namespace Galviro.Mail
         {
             if (from == null) { return ""; }
             from = StripLineBreaks(from);
-            string temp;
+            string addr;
             //display-nameを抜き出す
             if (from.IndexOf('<') == -1)
             {
-                temp = from.Trim();
-                if (temp.Length == 0)
+                addr = from.Trim();
+                if (addr.Length == 0)
                 {
                     return "";
                 }
-                return "<" + temp + ">";
+                return "<" + addr + ">";
             }
 
-            string temp2;
+            string dispname;
 
             int p = from.IndexOf('<');
             int p2 = from.IndexOf('>');
             if (p2 < p) { return ""; }
-            temp = from.Substring(p + 1, p2 - p - 1).Trim();
-            if (temp.Length == 0)
+            addr = from.Substring(p + 1, p2 - p - 1).Trim();
+            if (addr.Length == 0)
             {
                 return "";
             }
 
             if (p == 0)
             {
-                return "<" + temp + ">";
+                return "<" + addr + ">";
             }
 
-            temp2 = from.Substring(0, p).Trim();
-            if (temp2.Length == 0)
+            dispname = from.Substring(0, p).Trim();
+            if (dispname.Length == 0)
             {
-                return "<" + temp + ">";
+                return "<" + addr + ">";
             }
-            if (IsAscii(temp2))
+            if (IsAscii(dispname))
             {
-                return string.Format("\"{0}\" <{1}>", temp2, temp);
+                return string.Format("\"{0}\" <{1}>", dispname, addr);
             }
-            return string.Format("\"=?iso-2022-jp?B?{0}?=\" <{1}>", StrToBase64(temp2), temp);
+            return string.Format("\"=?iso-2022-jp?B?{0}?=\" <{1}>", StrToBase64(dispname), addr);
         }
 
         #endregion
