@@ -573,8 +573,7 @@ namespace Galviro.Mail
             this.ns = this.tcp.GetStream();
 
             //受信したデータを返す
-            string rstring = Recieve();
-            return rstring;
+            return Recieve();
         }
         #endregion
 
@@ -597,8 +596,7 @@ namespace Galviro.Mail
                 //PLAINの認証
                 //サーバへ送信
                 sendData("AUTH PLAIN " + StrToBase64(this.login + "\0" + this.login + "\0" + this.password));
-                string rtn = this.Recieve();
-                stat = rtn.Substring(0, 3);
+                stat = this.Recieve().Substring(0, 3);
                 if (stat != "235")
                 {
                     return "998";
