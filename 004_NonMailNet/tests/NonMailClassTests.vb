@@ -50,7 +50,7 @@ Public Class NonMailClassTests
         Assert.Contains("本文です。", r(4))
     End Sub
 
-    'Lines starting with a dot are stuffed (#24): none is cut, no lone dot ends DATA early
+    'Lines starting with a dot are stuffed: none is cut, no lone dot ends DATA early
     <Fact>
     Public Sub SmtpSend_DotLinesArriveIntact()
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "dot" & Guid.NewGuid().ToString("N") & ".bin")
@@ -60,7 +60,7 @@ Public Class NonMailClassTests
         Assert.Equal(body, Parse(mail)(4))
     End Sub
 
-    'Only a leading dot is un-stuffed (#24)
+    'Only a leading dot is un-stuffed
     <Fact>
     Public Sub PopData_KeepsDotsInsideLines()
         Dim r As String() = Parse("+OK" & vbCrLf & "Subject: x" & vbCrLf & vbCrLf & "wait... a..b" & vbCrLf & "..NET" & vbCrLf & "." & vbCrLf)
