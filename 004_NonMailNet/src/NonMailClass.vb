@@ -586,7 +586,7 @@ Public Class NonMailClass
             '
             'APOP
             If apop Then
-                Dim sand As String = POP_CreateCRAM_MD5(apoc, pass)
+                Dim sand As String = POP_CreateAPOP_MD5(apoc, pass)
                 Dim rst1 As String = POP_WriteAndRead(ssls, "APOP " + user + " " + sand + vbCrLf)
                 If (rst1.IndexOf("+OK") <> 0) Then
                     Throw New Exception("APOPエラー:" + rst1)
@@ -637,7 +637,7 @@ Public Class NonMailClass
         '
     End Function
     '
-    Private Function POP_CreateCRAM_MD5(dat As String, pas As String) As String
+    Private Function POP_CreateAPOP_MD5(dat As String, pas As String) As String
         Dim pasb As Byte() = System.Text.Encoding.ASCII.GetBytes(dat + pas)
         Dim md5x As MD5CryptoServiceProvider = New MD5CryptoServiceProvider()
         Dim bs As Byte() = md5x.ComputeHash(pasb)
