@@ -365,8 +365,7 @@ Public Class NonMailClass
     ''
     '
     Private Function SMTP_EHLO_Check(rst As String, key As String) As String
-        Dim srst As String = rst
-        Dim eprt() As String = srst.Split(vbCrLf)
+        Dim eprt() As String = rst.Split(vbCrLf)
         For cn1 As Integer = 0 To eprt.Length - 1
             Dim c1 = eprt(cn1).ToUpper.IndexOf("AUTH")
             Dim c2 = eprt(cn1).ToUpper.IndexOf(key)
@@ -1063,10 +1062,9 @@ Public Class NonMailClass
     '
     Private Function POP_QuotedPrintable(str As String, enm As String) As String
         '
-        Dim qstr As String = str
         Dim rsts As String
         '
-        rsts = qstr
+        rsts = str
         rsts = rsts.Replace("=" + vbCrLf, "")
         rsts = rsts.Replace("=" + vbCr, "")
         rsts = rsts.Replace("=" + vbLf, "")
