@@ -17,7 +17,7 @@ Public Class cl_setting
     ''' into this array, so it carries the current sizes as well.
     ''' </summary>
     Private Sub readIniSetting()
-        ReDim iniSettingVal(CInt([Enum].GetNames(GetType(cl_rootData.e_settingArrayCol)).Length.ToString) - 1)
+        ReDim iniSettingVal([Enum].GetNames(GetType(cl_rootData.e_settingArrayCol)).Length - 1)
 
         iniSettingVal(cl_rootData.e_settingArrayCol.広告表示) = "true"
         iniSettingVal(cl_rootData.e_settingArrayCol.FTP時の縦幅) = "750"
@@ -36,11 +36,11 @@ Public Class cl_setting
         ' back, so the length check below finds every slot filled.
         If pt_ret(0) = "" Then Call iniSetting() : pt_ret = Split(My.Settings.AppSetting, ",")
 
-        If (pt_ret.GetUpperBound(0) + 1) <> CInt([Enum].GetNames(GetType(cl_rootData.e_settingArrayCol)).Length.ToString) Then
+        If (pt_ret.GetUpperBound(0) + 1) <> [Enum].GetNames(GetType(cl_rootData.e_settingArrayCol)).Length Then
             Dim pt_uperBound As Integer = pt_ret.GetUpperBound(0)
             ' A stored string with a different field count is resized to the member count, and the
             ' added slots take defaults.
-            ReDim Preserve pt_ret(CInt([Enum].GetNames(GetType(cl_rootData.e_settingArrayCol)).Length.ToString) - 1)
+            ReDim Preserve pt_ret([Enum].GetNames(GetType(cl_rootData.e_settingArrayCol)).Length - 1)
             For i As Integer = pt_uperBound + 1 To pt_ret.GetUpperBound(0)
                 pt_ret(i) = iniSettingVal(i)
             Next
