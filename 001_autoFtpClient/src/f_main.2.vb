@@ -31,9 +31,9 @@ Partial Public Class f_main
         Else
             tb_localDir.Text = cli_con._conedServerData(cl_rootData.e_servserMasCol.c_ローカル初期位置.ToString)
         End If
-        ' Setting 7 restores the last directories. It runs after the defaults above so it can
-        ' override them.
-        If CBool(ROOTDATE.mp_settingArray(7)) = True Then cli_con.readLastDir()
+        ' The last directories are restored when that setting is on. It runs after the defaults above
+        ' so it can override them.
+        If CBool(ROOTDATE.mp_settingArray(cl_rootData.e_settingArrayCol.最終ディレクトリの記録)) = True Then cli_con.readLastDir()
         _isNonUpdateCont = False
         ' The remote client moves to the directory in the box before the remote listing is read.
         getLocalDirCont() : cli_con._ftpClient.currntDirMove(tb_remDir.Text) : getRemDirCont()
@@ -69,9 +69,9 @@ Partial Public Class f_main
         End If
         '広告表示不表示
         Try
-            ' Setting 0 shows or hides the ad browser. If the value cannot be read or converted,
+            ' The ad setting shows or hides the ad browser. If the value cannot be read or converted,
             ' the ad stays visible.
-            If CBool(ROOTDATE.mp_settingArray(0)) = True Then
+            If CBool(ROOTDATE.mp_settingArray(cl_rootData.e_settingArrayCol.広告表示)) = True Then
                 wb_ad.Visible = True
             Else
                 wb_ad.Visible = False

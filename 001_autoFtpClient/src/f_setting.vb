@@ -13,24 +13,24 @@ Public Class f_setting
         getSettingVal()
     End Sub
     ''' <summary>
-    ''' A failed read of index 0 or 7 leaves that box checked.
+    ''' A failed read of either setting leaves its box checked.
     ''' </summary>
     Public Sub getSettingVal()
         cb_dispAdr.Enabled = False
         Try
-            cb_dispAdr.Checked = _ROOTDATA.mp_settingArray(0)
+            cb_dispAdr.Checked = _ROOTDATA.mp_settingArray(cl_rootData.e_settingArrayCol.広告表示)
         Catch ex As Exception
             cb_dispAdr.Checked = True
         End Try
         Try
-            cb_keepWarkDir.Checked = _ROOTDATA.mp_settingArray(7)
+            cb_keepWarkDir.Checked = _ROOTDATA.mp_settingArray(cl_rootData.e_settingArrayCol.最終ディレクトリの記録)
         Catch ex As Exception
             cb_keepWarkDir.Checked = True
         End Try
     End Sub
     Public Sub setSettingVal()
-        _ROOTDATA.mp_settingArray(0) = cb_dispAdr.Checked
-        _ROOTDATA.mp_settingArray(7) = cb_keepWarkDir.Checked
+        _ROOTDATA.mp_settingArray(cl_rootData.e_settingArrayCol.広告表示) = cb_dispAdr.Checked
+        _ROOTDATA.mp_settingArray(cl_rootData.e_settingArrayCol.最終ディレクトリの記録) = cb_keepWarkDir.Checked
     End Sub
 
     Private Sub bt_ok_Click(sender As Object, e As EventArgs) Handles bt_ok.Click

@@ -181,7 +181,7 @@ Public Class FtpJobsTests
     ''' </summary>
     <Fact>
     Public Sub ConnectDisconnect_RestoresLastFolders_WrongPasswordGivesTheCodesMessage()
-        main.ROOTDATE.mp_settingArray(7) = "true"
+        main.ROOTDATE.mp_settingArray(cl_rootData.e_settingArrayCol.最終ディレクトリの記録) = "true"
         connect("t11bad")
         Assert.Equal({"サーバーとの接続に失敗しました。" & vbCrLf & "接続しようとしたサーバーの設定を確認してください。"}, messages)
         connect()
@@ -318,7 +318,7 @@ Public Class FtpJobsTests
         main.Dispose()
         main = New f_main
         main.Show()
-        Assert.False(CBool(main.ROOTDATE.mp_settingArray(7)))
+        Assert.False(CBool(main.ROOTDATE.mp_settingArray(cl_rootData.e_settingArrayCol.最終ディレクトリの記録)))
         Assert.False(main.ts_trf.Visible Or main.tsm_disp_trf.Checked)
         Assert.Equal(1111, main.Width)
     End Sub
