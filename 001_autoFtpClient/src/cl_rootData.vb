@@ -159,8 +159,7 @@ Public Class cl_rootData
         c_認証文字列
     End Enum
     ''' <summary>
-    ''' Field positions within one line of My.Settings.windowSetting. getWindowSetting reads index 3
-    ''' directly as the top-panel flag.
+    ''' Field positions within one line of My.Settings.windowSetting.
     ''' </summary>
     Public Enum e_windowSet_col
         表示フラグ
@@ -169,8 +168,7 @@ Public Class cl_rootData
         上部コンテナフラグ
     End Enum
     ''' <summary>
-    ''' Line order of windowSetting. Only メイン is compared by name; the toolbar lines are picked by
-    ''' number in getWindowSetting.
+    ''' Line order of windowSetting, by which getWindowSetting picks the main window and each toolbar.
     ''' </summary>
     Public Enum e_windowSet_row
         メイン

@@ -99,16 +99,16 @@ Public Class cl_setting
         Dim ts_tmp As System.Windows.Forms.ToolStrip = Nothing
         For i = 0 To pt_splitData.GetUpperBound(0)
             Select Case i
-                Case 0
-                Case 1
+                Case cl_rootData.e_windowSet_row.メイン
+                Case cl_rootData.e_windowSet_row.接続
                     ts_tmp = _mainFroem.ts_con
-                Case 2
+                Case cl_rootData.e_windowSet_row.AUTOFTP
                     ts_tmp = _mainFroem.ts_autoftp
-                Case 3
+                Case cl_rootData.e_windowSet_row.ブックマーク
                     ts_tmp = _mainFroem.ts_bookmark
-                Case 4
+                Case cl_rootData.e_windowSet_row.操作
                     ts_tmp = _mainFroem.ts_opre
-                Case 5
+                Case cl_rootData.e_windowSet_row.転送モード
                     ts_tmp = _mainFroem.ts_trf
             End Select
             Dim pt_splitData1 As String() = Split(pt_splitData(i), ",")
@@ -116,7 +116,7 @@ Public Class cl_setting
                 _mainFroem.Top = CInt(pt_splitData1(cl_rootData.e_windowSet_col.top))
                 _mainFroem.Left = CInt(pt_splitData1(cl_rootData.e_windowSet_col.left))
             Else
-                If CBool(pt_splitData1(3)) = True Then
+                If CBool(pt_splitData1(cl_rootData.e_windowSet_col.上部コンテナフラグ)) = True Then
                     ' The strip moves to the chosen panel before Top and Left are set, because
                     ' those coordinates are relative to its new parent.
                     _mainFroem.tsc_main.TopToolStripPanel.Controls.Add(ts_tmp)
