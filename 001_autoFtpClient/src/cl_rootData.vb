@@ -110,7 +110,7 @@ Public Class cl_rootData
     End Enum
     ''' <summary>
     ''' GetNames of this enum is passed as the column list for t_サーバーマスタ, so each name must be a
-    ''' column there. getServerDate reads fields by fixed indices 0 to 11 in this order.
+    ''' column there.
     ''' </summary>
     Public Enum e_servserMasCol
         c_サーバーコード
@@ -229,10 +229,10 @@ Public Class cl_rootData
             ' "can" in cell (0, 0) marks an empty result, which leaves mp_serverMas Nothing.
             If pt_ret(0, 0) <> "can" Then
                 For i = 0 To pt_ret.GetUpperBound(1)
-                    ' Fields 3 and 4 are c_ログインid and c_パスワード. They are decrypted in place, so the
-                    ' table holds the plain values from here on.
-                    pt_ret(3, i) = mc_auth_ftpLoginId.dncryptCode(pt_ret(3, i))
-                    pt_ret(4, i) = mc_auth_ftpPass.dncryptCode(pt_ret(4, i))
+                    ' The login id and password are decrypted in place, so the table holds the plain
+                    ' values from here on.
+                    pt_ret(e_servserMasCol.c_ログインid, i) = mc_auth_ftpLoginId.dncryptCode(pt_ret(e_servserMasCol.c_ログインid, i))
+                    pt_ret(e_servserMasCol.c_パスワード, i) = mc_auth_ftpPass.dncryptCode(pt_ret(e_servserMasCol.c_パスワード, i))
                 Next
                 mp_serverMas = pt_ret
             End If
@@ -273,18 +273,18 @@ Public Class cl_rootData
         If pt_isFind = False Then Return Nothing
 
         Dim pt_retHt As New Collections.Hashtable
-        pt_retHt(e_servserMasCol.c_anonymousフラグ.ToString) = mp_serverMas(7, rowNum)
-        pt_retHt(e_servserMasCol.c_pasvフラグ.ToString) = mp_serverMas(8, rowNum)
-        pt_retHt(e_servserMasCol.c_サーバー.ToString) = mp_serverMas(5, rowNum)
-        pt_retHt(e_servserMasCol.c_サーバーコード.ToString) = mp_serverMas(0, rowNum)
-        pt_retHt(e_servserMasCol.c_サーバー名.ToString) = mp_serverMas(1, rowNum)
-        pt_retHt(e_servserMasCol.c_パスワード.ToString) = mp_serverMas(4, rowNum)
-        pt_retHt(e_servserMasCol.c_ポート.ToString) = mp_serverMas(6, rowNum)
-        pt_retHt(e_servserMasCol.c_ユーザーコード.ToString) = mp_serverMas(2, rowNum)
-        pt_retHt(e_servserMasCol.c_リモート初期位置.ToString) = mp_serverMas(10, rowNum)
-        pt_retHt(e_servserMasCol.c_ローカル初期位置.ToString) = mp_serverMas(11, rowNum)
-        pt_retHt(e_servserMasCol.c_ログインid.ToString) = mp_serverMas(3, rowNum)
-        pt_retHt(e_servserMasCol.c_削除フラグ.ToString) = mp_serverMas(9, rowNum)
+        pt_retHt(e_servserMasCol.c_anonymousフラグ.ToString) = mp_serverMas(e_servserMasCol.c_anonymousフラグ, rowNum)
+        pt_retHt(e_servserMasCol.c_pasvフラグ.ToString) = mp_serverMas(e_servserMasCol.c_pasvフラグ, rowNum)
+        pt_retHt(e_servserMasCol.c_サーバー.ToString) = mp_serverMas(e_servserMasCol.c_サーバー, rowNum)
+        pt_retHt(e_servserMasCol.c_サーバーコード.ToString) = mp_serverMas(e_servserMasCol.c_サーバーコード, rowNum)
+        pt_retHt(e_servserMasCol.c_サーバー名.ToString) = mp_serverMas(e_servserMasCol.c_サーバー名, rowNum)
+        pt_retHt(e_servserMasCol.c_パスワード.ToString) = mp_serverMas(e_servserMasCol.c_パスワード, rowNum)
+        pt_retHt(e_servserMasCol.c_ポート.ToString) = mp_serverMas(e_servserMasCol.c_ポート, rowNum)
+        pt_retHt(e_servserMasCol.c_ユーザーコード.ToString) = mp_serverMas(e_servserMasCol.c_ユーザーコード, rowNum)
+        pt_retHt(e_servserMasCol.c_リモート初期位置.ToString) = mp_serverMas(e_servserMasCol.c_リモート初期位置, rowNum)
+        pt_retHt(e_servserMasCol.c_ローカル初期位置.ToString) = mp_serverMas(e_servserMasCol.c_ローカル初期位置, rowNum)
+        pt_retHt(e_servserMasCol.c_ログインid.ToString) = mp_serverMas(e_servserMasCol.c_ログインid, rowNum)
+        pt_retHt(e_servserMasCol.c_削除フラグ.ToString) = mp_serverMas(e_servserMasCol.c_削除フラグ, rowNum)
 
         Return pt_retHt
     End Function

@@ -63,43 +63,40 @@ Public Class f_serverManag
 			Dim sc2(1, 8) As String
 
 			Dim addArry As New List(Of String())
-			' The numeric row indexes used below (0 code, 1 name, 3 id, 4 password, 5 address, 6
-			' port, 7 anonymous, 8 pasv, 10 remote, 11 local) must stay in step with the
-			' e_servserMasCol order used elsewhere in this form.
 			For i = 0 To _ROOTDATA.mp_serverMas.GetUpperBound(1)
 				' A positive code is a database row, so a deletion only sets its delete flag. A
 				' code of 0 matches no branch and is skipped.
-				If Me._delIndex.Contains(i) AndAlso _ROOTDATA.mp_serverMas(0, i) > 0 Then
+				If Me._delIndex.Contains(i) AndAlso _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i) > 0 Then
 					sc2 = New String(1, 0) {}
 					sc2(0, 0) = cl_rootData.e_servserMasCol.c_削除フラグ.ToString
 					sc2(1, 0) = "true"
-					acd.upDateRow("t_サーバーマスタ", "c_サーバーコード", _ROOTDATA.mp_serverMas(0, i), sc2)
-				ElseIf Not Me._delIndex.Contains(i) AndAlso _ROOTDATA.mp_serverMas(0, i) > 0 Then
+					acd.upDateRow("t_サーバーマスタ", "c_サーバーコード", _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i), sc2)
+				ElseIf Not Me._delIndex.Contains(i) AndAlso _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i) > 0 Then
 					sc2 = New String(1, 8) {}
 					sc2(0, 0) = cl_rootData.e_servserMasCol.c_サーバー名.ToString
-					sc2(1, 0) = _ROOTDATA.mp_serverMas(1, i)
+					sc2(1, 0) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバー名, i)
 					sc2(0, 1) = cl_rootData.e_servserMasCol.c_サーバー.ToString
-					sc2(1, 1) = _ROOTDATA.mp_serverMas(5, i)
+					sc2(1, 1) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバー, i)
 
 					sc2(0, 2) = cl_rootData.e_servserMasCol.c_ログインid.ToString
 					' Login id and password go to the database only in encrypted form.
-					sc2(1, 2) = _ROOTDATA.mc_auth_ftpLoginId.encryptCode(_ROOTDATA.mp_serverMas(3, i))
+					sc2(1, 2) = _ROOTDATA.mc_auth_ftpLoginId.encryptCode(_ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_ログインid, i))
 					sc2(0, 3) = cl_rootData.e_servserMasCol.c_パスワード.ToString
-					sc2(1, 3) = _ROOTDATA.mc_auth_ftpPass.encryptCode(_ROOTDATA.mp_serverMas(4, i))
+					sc2(1, 3) = _ROOTDATA.mc_auth_ftpPass.encryptCode(_ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_パスワード, i))
 
 					sc2(0, 4) = cl_rootData.e_servserMasCol.c_ポート.ToString
-					sc2(1, 4) = _ROOTDATA.mp_serverMas(6, i)
+					sc2(1, 4) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_ポート, i)
 					sc2(0, 5) = cl_rootData.e_servserMasCol.c_ローカル初期位置.ToString
-					sc2(1, 5) = _ROOTDATA.mp_serverMas(11, i)
+					sc2(1, 5) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_ローカル初期位置, i)
 					sc2(0, 6) = cl_rootData.e_servserMasCol.c_リモート初期位置.ToString
-					sc2(1, 6) = _ROOTDATA.mp_serverMas(10, i)
+					sc2(1, 6) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_リモート初期位置, i)
 					sc2(0, 7) = cl_rootData.e_servserMasCol.c_pasvフラグ.ToString
-					sc2(1, 7) = _ROOTDATA.mp_serverMas(8, i)
+					sc2(1, 7) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_pasvフラグ, i)
 					sc2(0, 8) = cl_rootData.e_servserMasCol.c_anonymousフラグ.ToString
-					sc2(1, 8) = _ROOTDATA.mp_serverMas(7, i)
-					acd.upDateRow("t_サーバーマスタ", "c_サーバーコード", _ROOTDATA.mp_serverMas(0, i), sc2)
+					sc2(1, 8) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_anonymousフラグ, i)
+					acd.upDateRow("t_サーバーマスタ", "c_サーバーコード", _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i), sc2)
 
-				ElseIf Not Me._delIndex.Contains(i) AndAlso _ROOTDATA.mp_serverMas(0, i) < 0 Then
+				ElseIf Not Me._delIndex.Contains(i) AndAlso _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i) < 0 Then
 					addArry.Add(hs_var.arry2_arry1_row(_ROOTDATA.mp_serverMas, i))
 				Else
 					'なにもしない
