@@ -282,30 +282,29 @@ Partial Public Class f_main
         End Select
 
 
-        ' Log and plan arrays are indexed (field, record): field 0 is the job key, 2 the server
-        ' code, 3 the display text, 4 the date and time, and 8 a flag that hides the record. A
-        ' value of "can" in (0,0) marks an empty set, so the loop is skipped.
+        ' Log and plan arrays are indexed (field, record) by e_schMasCol; a deleted record is
+        ' hidden. A value of "can" in (0,0) marks an empty set, so the loop is skipped.
         If _cli_autoftp._log_scheData(0, 0) <> "can" Then
 
             For kk = 0 To _cli_autoftp._log_scheData.GetUpperBound(1)
                 ' The key is recorded before any filter runs. A job with any log entry is
                 ' therefore left out of the planned pass below, even when that log entry is itself
                 ' hidden or outside the range.
-                targSche.Add(_cli_autoftp._log_scheData(0, kk))
+                targSche.Add(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_スケジュールコード, kk))
 
-                If CBool(_cli_autoftp._log_scheData(8, kk)) = True Then Continue For
+                If CBool(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_削除フラグ, kk)) = True Then Continue For
 
-                If CBool(CDate(_cli_autoftp._log_scheData(4, kk)) < targItm(0) OrElse
-                         CDate(_cli_autoftp._log_scheData(4, kk)) > targItm(1) OrElse
-                         Not _cli_autoftp._log_scheData(2, kk) = cli_con._conedServerData(cl_rootData.e_servserMasCol.c_サーバーコード.ToString)) = True Then Continue For
+                If CBool(CDate(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, kk)) < targItm(0) OrElse
+                         CDate(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, kk)) > targItm(1) OrElse
+                         Not _cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_サーバーコード, kk) = cli_con._conedServerData(cl_rootData.e_servserMasCol.c_サーバーコード.ToString)) = True Then Continue For
 
                 Select Case _selectDispMode
                     Case e_dipMode.日
                         ' Grid rows 0 and 1 sit above the hours, and row 1 is hidden by
                         ' dg_culender, so hour h goes to row h + 2. For example, 14:30 lands in
                         ' row 16.
-                        hourRow = CInt(Hour(_cli_autoftp._log_scheData(4, kk)) + 2)
-                        dispCol = CDate(_cli_autoftp._log_scheData(4, kk)).ToString("HH:mm") & " ： " & _cli_autoftp._log_scheData(3, kk)
+                        hourRow = Hour(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, kk)) + 2
+                        dispCol = CDate(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, kk)).ToString("HH:mm") & " ： " & _cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_スケジュール名, kk)
 
                         '　セルに書き込む
                         Dim m As DataGridViewCell = dg_calender.Item(1, hourRow)
@@ -316,15 +315,15 @@ Partial Public Class f_main
                         m.Value = logValue
 
                     Case e_dipMode.週
-                        hourRow = CInt(Hour(_cli_autoftp._log_scheData(4, kk)) + 2)
+                        hourRow = Hour(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, kk)) + 2
                         ' The column is the number of days from the picked date plus one, because
                         ' column 0 is not a day. For example, a job two days after the picked date
                         ' goes in column 3.
-                        Dim dfday As Integer = DateDiff(DateInterval.Day, CDate(CDate(dtp_ditDay.Value).ToString("d")), CDate(CDate(_cli_autoftp._log_scheData(4, kk)).ToString("d")), _
+                        Dim dfday As Integer = DateDiff(DateInterval.Day, CDate(dtp_ditDay.Value.ToString("d")), CDate(CDate(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, kk)).ToString("d")), _
                                                         FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
 
-                        col = CInt(dfday)
-                        dispCol = CDate(_cli_autoftp._log_scheData(4, kk)).ToString("HH:mm") & " ： " & _cli_autoftp._log_scheData(3, kk)
+                        col = dfday
+                        dispCol = CDate(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, kk)).ToString("HH:mm") & " ： " & _cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_スケジュール名, kk)
 
                         dispCol = hs_string.getEcliString(dispCol, 15)
 
@@ -343,8 +342,8 @@ Partial Public Class f_main
 
                             For i = 0 To dg_calender.Columns.Count - 1 'col
                                 calCell = dg_calender.Item(i, ii)
-                                If calCell._cellDate = CDate(_cli_autoftp._log_scheData(4, kk)).ToString("d") Then
-                                    dispCol = Format(CDate(_cli_autoftp._log_scheData(4, kk)), "HH:mm") & " ： " & _cli_autoftp._log_scheData(3, kk)
+                                If calCell._cellDate = CDate(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, kk)).ToString("d") Then
+                                    dispCol = Format(CDate(_cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, kk)), "HH:mm") & " ： " & _cli_autoftp._log_scheData(cl_rootData.e_schMasCol.c_スケジュール名, kk)
 
                                     dispCol = hs_string.getEcliString(dispCol, 15)
 
@@ -371,30 +370,30 @@ Partial Public Class f_main
 
             For kk = 0 To _cli_autoftp._scheData.GetUpperBound(1)
                 ' Jobs already shown from the log are skipped, so a job never appears twice.
-                If targSche.Contains(_cli_autoftp._scheData(0, kk)) = True Then Continue For
-                If CBool(_cli_autoftp._scheData(8, kk)) = True Then Continue For
+                If targSche.Contains(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_スケジュールコード, kk)) = True Then Continue For
+                If CBool(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_削除フラグ, kk)) = True Then Continue For
 
-                If CBool(CDate(_cli_autoftp._scheData(4, kk)) < targItm(0) OrElse
-                         CDate(_cli_autoftp._scheData(4, kk)) > targItm(1) OrElse
-                         Not _cli_autoftp._scheData(2, kk) = cli_con._conedServerData(cl_rootData.e_servserMasCol.c_サーバーコード.ToString)) = True Then Continue For
+                If CBool(CDate(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_実行日時, kk)) < targItm(0) OrElse
+                         CDate(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_実行日時, kk)) > targItm(1) OrElse
+                         Not _cli_autoftp._scheData(cl_rootData.e_schMasCol.c_サーバーコード, kk) = cli_con._conedServerData(cl_rootData.e_servserMasCol.c_サーバーコード.ToString)) = True Then Continue For
 
                 Select Case _selectDispMode
                     Case e_dipMode.日
-                        hourRow = CInt(Hour(_cli_autoftp._scheData(4, kk)) + 2)
-                        dispCol = CDate(_cli_autoftp._scheData(4, kk)).ToString("HH:mm") & ":" & _cli_autoftp._scheData(3, kk)
+                        hourRow = Hour(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_実行日時, kk)) + 2
+                        dispCol = CDate(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_実行日時, kk)).ToString("HH:mm") & ":" & _cli_autoftp._scheData(cl_rootData.e_schMasCol.c_スケジュール名, kk)
                         Dim m As DataGridViewCell = dg_calender.Item(1, hourRow)
                         Dim logValue As String = m.Value
                         hs_var.cnvDelimString(logValue, dispCol, vbNewLine)
                         m.Value = logValue
 
                     Case e_dipMode.週
-                        hourRow = CInt(Hour(_cli_autoftp._scheData(4, kk)) + 2)
-                        Dim dfday As Integer = DateDiff(DateInterval.Day, CDate(CDate(dtp_ditDay.Value).ToString("d")), CDate(CDate(_cli_autoftp._scheData(4, kk)).ToString("d")), _
+                        hourRow = Hour(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_実行日時, kk)) + 2
+                        Dim dfday As Integer = DateDiff(DateInterval.Day, CDate(dtp_ditDay.Value.ToString("d")), CDate(CDate(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_実行日時, kk)).ToString("d")), _
                                                         FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1
 
-                        col = CInt(dfday)
+                        col = dfday
 
-                        dispCol = CDate(_cli_autoftp._scheData(4, kk)).ToString("HH:mm") & " ： " & _cli_autoftp._scheData(3, kk)
+                        dispCol = CDate(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_実行日時, kk)).ToString("HH:mm") & " ： " & _cli_autoftp._scheData(cl_rootData.e_schMasCol.c_スケジュール名, kk)
                         dispCol = hs_string.getEcliString(dispCol, 15)
 
                         '　セルに書き込む
@@ -409,9 +408,9 @@ Partial Public Class f_main
 
                             For i = 0 To dg_calender.Columns.Count - 1 'col
                                 calCell = dg_calender.Item(i, ii)
-                                If calCell._cellDate = CDate(_cli_autoftp._scheData(4, kk)).ToString("d") Then
+                                If calCell._cellDate = CDate(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_実行日時, kk)).ToString("d") Then
 
-                                    dispCol = CDate(_cli_autoftp._scheData(4, kk)).ToString("T") & " ： " & _cli_autoftp._scheData(3, kk)
+                                    dispCol = CDate(_cli_autoftp._scheData(cl_rootData.e_schMasCol.c_実行日時, kk)).ToString("T") & " ： " & _cli_autoftp._scheData(cl_rootData.e_schMasCol.c_スケジュール名, kk)
                                     dispCol = hs_string.getEcliString(dispCol, 15)
 
                                     Dim logValue As String = calCell.Value
