@@ -59,42 +59,42 @@ Public Class f_serverManag
 		saveDate()
 
 		If Not IsNothing(_ROOTDATA.mp_serverMas) Then
-			Dim acd As hs_lib.hs_sql_ins_var = New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
-			Dim sc2(1, 8) As String
+			Dim sqlClient As hs_lib.hs_sql_ins_var = New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+			Dim updateData(1, 8) As String
 
 			Dim addArry As New List(Of String())
 			For i = 0 To _ROOTDATA.mp_serverMas.GetUpperBound(1)
 				' A positive code is a database row, so a deletion only sets its delete flag. A
 				' code of 0 matches no branch and is skipped.
 				If Me._delIndex.Contains(i) AndAlso _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i) > 0 Then
-					sc2 = New String(1, 0) {}
-					sc2(0, 0) = cl_rootData.e_servserMasCol.c_削除フラグ.ToString
-					sc2(1, 0) = "true"
-					acd.upDateRow("t_サーバーマスタ", "c_サーバーコード", _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i), sc2)
+					updateData = New String(1, 0) {}
+					updateData(0, 0) = cl_rootData.e_servserMasCol.c_削除フラグ.ToString
+					updateData(1, 0) = "true"
+					sqlClient.upDateRow("t_サーバーマスタ", "c_サーバーコード", _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i), updateData)
 				ElseIf Not Me._delIndex.Contains(i) AndAlso _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i) > 0 Then
-					sc2 = New String(1, 8) {}
-					sc2(0, 0) = cl_rootData.e_servserMasCol.c_サーバー名.ToString
-					sc2(1, 0) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバー名, i)
-					sc2(0, 1) = cl_rootData.e_servserMasCol.c_サーバー.ToString
-					sc2(1, 1) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバー, i)
+					updateData = New String(1, 8) {}
+					updateData(0, 0) = cl_rootData.e_servserMasCol.c_サーバー名.ToString
+					updateData(1, 0) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバー名, i)
+					updateData(0, 1) = cl_rootData.e_servserMasCol.c_サーバー.ToString
+					updateData(1, 1) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバー, i)
 
-					sc2(0, 2) = cl_rootData.e_servserMasCol.c_ログインid.ToString
+					updateData(0, 2) = cl_rootData.e_servserMasCol.c_ログインid.ToString
 					' Login id and password go to the database only in encrypted form.
-					sc2(1, 2) = _ROOTDATA.mc_auth_ftpLoginId.encryptCode(_ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_ログインid, i))
-					sc2(0, 3) = cl_rootData.e_servserMasCol.c_パスワード.ToString
-					sc2(1, 3) = _ROOTDATA.mc_auth_ftpPass.encryptCode(_ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_パスワード, i))
+					updateData(1, 2) = _ROOTDATA.mc_auth_ftpLoginId.encryptCode(_ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_ログインid, i))
+					updateData(0, 3) = cl_rootData.e_servserMasCol.c_パスワード.ToString
+					updateData(1, 3) = _ROOTDATA.mc_auth_ftpPass.encryptCode(_ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_パスワード, i))
 
-					sc2(0, 4) = cl_rootData.e_servserMasCol.c_ポート.ToString
-					sc2(1, 4) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_ポート, i)
-					sc2(0, 5) = cl_rootData.e_servserMasCol.c_ローカル初期位置.ToString
-					sc2(1, 5) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_ローカル初期位置, i)
-					sc2(0, 6) = cl_rootData.e_servserMasCol.c_リモート初期位置.ToString
-					sc2(1, 6) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_リモート初期位置, i)
-					sc2(0, 7) = cl_rootData.e_servserMasCol.c_pasvフラグ.ToString
-					sc2(1, 7) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_pasvフラグ, i)
-					sc2(0, 8) = cl_rootData.e_servserMasCol.c_anonymousフラグ.ToString
-					sc2(1, 8) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_anonymousフラグ, i)
-					acd.upDateRow("t_サーバーマスタ", "c_サーバーコード", _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i), sc2)
+					updateData(0, 4) = cl_rootData.e_servserMasCol.c_ポート.ToString
+					updateData(1, 4) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_ポート, i)
+					updateData(0, 5) = cl_rootData.e_servserMasCol.c_ローカル初期位置.ToString
+					updateData(1, 5) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_ローカル初期位置, i)
+					updateData(0, 6) = cl_rootData.e_servserMasCol.c_リモート初期位置.ToString
+					updateData(1, 6) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_リモート初期位置, i)
+					updateData(0, 7) = cl_rootData.e_servserMasCol.c_pasvフラグ.ToString
+					updateData(1, 7) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_pasvフラグ, i)
+					updateData(0, 8) = cl_rootData.e_servserMasCol.c_anonymousフラグ.ToString
+					updateData(1, 8) = _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_anonymousフラグ, i)
+					sqlClient.upDateRow("t_サーバーマスタ", "c_サーバーコード", _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i), updateData)
 
 				ElseIf Not Me._delIndex.Contains(i) AndAlso _ROOTDATA.mp_serverMas(cl_rootData.e_servserMasCol.c_サーバーコード, i) < 0 Then
 					addArry.Add(hs_var.arry2_arry1_row(_ROOTDATA.mp_serverMas, i))
@@ -113,7 +113,7 @@ Public Class f_serverManag
 			' This must come after the loop: removing columns shifts the indexes that _delIndex
 			' refers to.
 			_ROOTDATA.mp_serverMas = hs_var.delD2ArrayFromIndex(_ROOTDATA.mp_serverMas, _delIndex)
-			acd.Dispose()
+			sqlClient.Dispose()
 		End If
 	End Sub
 
@@ -149,61 +149,61 @@ Public Class f_serverManag
 		Dim hsn() As String = hs_string.textInArray("c:\autoFTPClientSettings\fCodeToFName")
 		Dim name As Hashtable = New Hashtable
 
-		Dim sc1 As String() = Nothing
+		Dim codeAndName As String() = Nothing
 		For Each WK_HS As String In hsn
-			sc1 = Split(WK_HS, ",", 2)
-			name.Item(sc1(0)) = sc1(1)
+			codeAndName = Split(WK_HS, ",", 2)
+			name.Item(codeAndName(0)) = codeAndName(1)
 		Next
 
-		Dim acd As Hashtable = New Hashtable
+		Dim serverData As Hashtable = New Hashtable
 		For i = 0 To hs.GetUpperBound(0)
-			Dim sc2 As String() = Split(hs(i), ",", 2)
+			Dim codeAndFolder As String() = Split(hs(i), ",", 2)
 			' A struct line "code," is a server outside any folder, ",folder" is a folder, and
 			' "code,folder" is a server inside a folder. Every line must contain a comma, or
-			' sc2(1) is out of range.
-			If sc2(0) <> "" AndAlso sc2(1) = "" Then
+			' codeAndFolder(1) is out of range.
+			If codeAndFolder(0) <> "" AndAlso codeAndFolder(1) = "" Then
 
-				If Me._delIndex.Contains(_ROOTDATA.getServerMasIndex(sc2(0))) Then Continue For
+				If Me._delIndex.Contains(_ROOTDATA.getServerMasIndex(codeAndFolder(0))) Then Continue For
 
-				acd = _ROOTDATA.getServerDate(sc2(0))
-				If IsNothing(acd) Then Continue For
+				serverData = _ROOTDATA.getServerDate(codeAndFolder(0))
+				If IsNothing(serverData) Then Continue For
 
 				Me.dg_serverList.Rows.Add()
-				Me.dg_serverList(e_dgcol.サーバーコード, Me.dg_serverList.Rows.Count - 1).Value = sc2(0)
+				Me.dg_serverList(e_dgcol.サーバーコード, Me.dg_serverList.Rows.Count - 1).Value = codeAndFolder(0)
 				Me.dg_serverList(e_dgcol.種類コード, Me.dg_serverList.Rows.Count - 1).Value = "1"
-				Me.dg_serverList(e_dgcol.マスタインデックス, Me.dg_serverList.Rows.Count - 1).Value = _ROOTDATA.getServerMasIndex(sc2(0))
-				Me.dg_serverList(e_dgcol.名称, Me.dg_serverList.Rows.Count - 1).Value = acd.Item(cl_rootData.e_servserMasCol.c_サーバー名.ToString)
+				Me.dg_serverList(e_dgcol.マスタインデックス, Me.dg_serverList.Rows.Count - 1).Value = _ROOTDATA.getServerMasIndex(codeAndFolder(0))
+				Me.dg_serverList(e_dgcol.名称, Me.dg_serverList.Rows.Count - 1).Value = serverData.Item(cl_rootData.e_servserMasCol.c_サーバー名.ToString)
 				Me.dg_serverList.Rows(Me.dg_serverList.Rows.Count - 1).ReadOnly = True
 
 				' A negative code marks a local-only server and decides the row colour.
-				If CDbl(sc2(0)) < 0 Then
+				If CDbl(codeAndFolder(0)) < 0 Then
 					Me.dg_serverList.Rows(Me.dg_serverList.Rows.Count - 1).DefaultCellStyle.BackColor = Me.localServerColor
 				Else
 					Me.dg_serverList.Rows(Me.dg_serverList.Rows.Count - 1).DefaultCellStyle.BackColor = Me.remServerColor
 				End If
 
-			ElseIf sc2(0) = "" AndAlso sc2(1) <> "" Then
+			ElseIf codeAndFolder(0) = "" AndAlso codeAndFolder(1) <> "" Then
 				Me.dg_serverList.Rows.Add()
-				Me.dg_serverList(e_dgcol.フォルダコード, Me.dg_serverList.Rows.Count - 1).Value = sc2(1)
+				Me.dg_serverList(e_dgcol.フォルダコード, Me.dg_serverList.Rows.Count - 1).Value = codeAndFolder(1)
 				Me.dg_serverList(e_dgcol.種類コード, Me.dg_serverList.Rows.Count - 1).Value = "0"
-				Me.dg_serverList(e_dgcol.名称, Me.dg_serverList.Rows.Count - 1).Value = name.Item(sc2(1))
+				Me.dg_serverList(e_dgcol.名称, Me.dg_serverList.Rows.Count - 1).Value = name.Item(codeAndFolder(1))
 				Me.dg_serverList.Rows(Me.dg_serverList.RowCount - 1).DefaultCellStyle.BackColor = Color.LightGray
 
-			ElseIf sc2(0) <> "" AndAlso sc2(1) <> "" Then
-				If Me._delIndex.Contains(_ROOTDATA.getServerMasIndex(sc2(0))) Then Continue For
+			ElseIf codeAndFolder(0) <> "" AndAlso codeAndFolder(1) <> "" Then
+				If Me._delIndex.Contains(_ROOTDATA.getServerMasIndex(codeAndFolder(0))) Then Continue For
 
-				acd = _ROOTDATA.getServerDate(sc2(0))
-				If IsNothing(acd) Then Continue For
+				serverData = _ROOTDATA.getServerDate(codeAndFolder(0))
+				If IsNothing(serverData) Then Continue For
 
 				Me.dg_serverList.Rows.Add()
-				Me.dg_serverList(e_dgcol.サーバーコード, Me.dg_serverList.Rows.Count - 1).Value = sc2(0)
-				Me.dg_serverList(e_dgcol.フォルダコード, Me.dg_serverList.Rows.Count - 1).Value = sc2(1)
+				Me.dg_serverList(e_dgcol.サーバーコード, Me.dg_serverList.Rows.Count - 1).Value = codeAndFolder(0)
+				Me.dg_serverList(e_dgcol.フォルダコード, Me.dg_serverList.Rows.Count - 1).Value = codeAndFolder(1)
 				Me.dg_serverList(e_dgcol.種類コード, Me.dg_serverList.Rows.Count - 1).Value = "1"
-				Me.dg_serverList(e_dgcol.マスタインデックス, Me.dg_serverList.Rows.Count - 1).Value = _ROOTDATA.getServerMasIndex(sc2(0))
-				Me.dg_serverList(e_dgcol.名称, Me.dg_serverList.Rows.Count - 1).Value = acd.Item(cl_rootData.e_servserMasCol.c_サーバー名.ToString)
+				Me.dg_serverList(e_dgcol.マスタインデックス, Me.dg_serverList.Rows.Count - 1).Value = _ROOTDATA.getServerMasIndex(codeAndFolder(0))
+				Me.dg_serverList(e_dgcol.名称, Me.dg_serverList.Rows.Count - 1).Value = serverData.Item(cl_rootData.e_servserMasCol.c_サーバー名.ToString)
 				Me.dg_serverList(e_dgcol.マーク, Me.dg_serverList.Rows.Count - 1).Value = "┗"
 				Me.dg_serverList.Rows(Me.dg_serverList.Rows.Count - 1).ReadOnly = True
-				If CDbl(sc2(0)) < 0 Then
+				If CDbl(codeAndFolder(0)) < 0 Then
 					Me.dg_serverList.Rows(Me.dg_serverList.Rows.Count - 1).DefaultCellStyle.BackColor = Me.localServerColor
 				Else
 					Me.dg_serverList.Rows(Me.dg_serverList.Rows.Count - 1).DefaultCellStyle.BackColor = Me.remServerColor
@@ -375,11 +375,11 @@ Public Class f_serverManag
 				hs_var.cnvDelimString(codeToFName, dg_serverList(e_dgcol.フォルダコード, index).Value & "," & dg_serverList(e_dgcol.名称, index).Value, vbCrLf)
 				Dim folderCode As String = Me.dg_serverList(e_dgcol.フォルダコード, index).Value.ToString
 				For Each wk_hs As String In hs
-					Dim sc3 As String() = Split(wk_hs, ",", 2)
+					Dim codeAndFolder As String() = Split(wk_hs, ",", 2)
 					' Split with a limit of 2 keeps any further commas in the second field.
-					If folderCode = sc3(1) AndAlso sc3(0) <> "" AndAlso CInt(sc3(0)) >= 0 AndAlso Not list.Contains(sc3(0)) Then
-						hs_var.cnvDelimString(code, sc3(0) & "," & folderCode, vbCrLf)
-						list.Add(sc3(0))
+					If folderCode = codeAndFolder(1) AndAlso codeAndFolder(0) <> "" AndAlso CInt(codeAndFolder(0)) >= 0 AndAlso Not list.Contains(codeAndFolder(0)) Then
+						hs_var.cnvDelimString(code, codeAndFolder(0) & "," & folderCode, vbCrLf)
+						list.Add(codeAndFolder(0))
 					End If
 				Next
 			End If
@@ -391,12 +391,12 @@ Public Class f_serverManag
 			End If
 		Next
 
-		Dim sc4 As String() = Nothing
+		Dim oldCodeAndFolder As String() = Nothing
 		For Each wk_hs As String In hs
-			sc4 = Split(wk_hs, ",", 2)
-			If sc4(1) = "" AndAlso sc4(0) <> "" AndAlso CInt(sc4(0)) >= 0 AndAlso Not list.Contains(sc4(0)) Then
-				hs_var.cnvDelimString(code, sc4(0) & ",", vbCrLf)
-				list.Add(sc4(0))
+			oldCodeAndFolder = Split(wk_hs, ",", 2)
+			If oldCodeAndFolder(1) = "" AndAlso oldCodeAndFolder(0) <> "" AndAlso CInt(oldCodeAndFolder(0)) >= 0 AndAlso Not list.Contains(oldCodeAndFolder(0)) Then
+				hs_var.cnvDelimString(code, oldCodeAndFolder(0) & ",", vbCrLf)
+				list.Add(oldCodeAndFolder(0))
 			End If
 		Next
 
@@ -473,25 +473,25 @@ Public Class f_serverManag
 
 	Private Sub setData(ByVal serverCode As String)
 		If Me._isLode Then Return
-		Dim acd As Hashtable = _ROOTDATA.getServerDate(serverCode)
-		If IsNothing(acd) Then
+		Dim serverData As Hashtable = _ROOTDATA.getServerDate(serverCode)
+		If IsNothing(serverData) Then
 			Return
 		End If
 
-		Me.tb_serverName.Text = acd.Item(cl_rootData.e_servserMasCol.c_サーバー名.ToString)
-		Me.tb_serverAddr.Text = acd.Item(cl_rootData.e_servserMasCol.c_サーバー.ToString)
-		Me.tb_id.Text = acd.Item(cl_rootData.e_servserMasCol.c_ログインid.ToString)
-		Me.tb_pass.Text = acd.Item(cl_rootData.e_servserMasCol.c_パスワード.ToString)
-		Me.tb_port.Text = acd.Item(cl_rootData.e_servserMasCol.c_ポート.ToString)
-		Me.tb_stretDirLocal.Text = acd.Item(cl_rootData.e_servserMasCol.c_ローカル初期位置.ToString)
-		Me.tb_stretDirRim.Text = acd.Item(cl_rootData.e_servserMasCol.c_リモート初期位置.ToString)
+		Me.tb_serverName.Text = serverData.Item(cl_rootData.e_servserMasCol.c_サーバー名.ToString)
+		Me.tb_serverAddr.Text = serverData.Item(cl_rootData.e_servserMasCol.c_サーバー.ToString)
+		Me.tb_id.Text = serverData.Item(cl_rootData.e_servserMasCol.c_ログインid.ToString)
+		Me.tb_pass.Text = serverData.Item(cl_rootData.e_servserMasCol.c_パスワード.ToString)
+		Me.tb_port.Text = serverData.Item(cl_rootData.e_servserMasCol.c_ポート.ToString)
+		Me.tb_stretDirLocal.Text = serverData.Item(cl_rootData.e_servserMasCol.c_ローカル初期位置.ToString)
+		Me.tb_stretDirRim.Text = serverData.Item(cl_rootData.e_servserMasCol.c_リモート初期位置.ToString)
 
-		Me.cb_anon.Checked = acd.Item(cl_rootData.e_servserMasCol.c_anonymousフラグ.ToString)
-		Me.cb_pasv.Checked = acd.Item(cl_rootData.e_servserMasCol.c_pasvフラグ.ToString)
+		Me.cb_anon.Checked = serverData.Item(cl_rootData.e_servserMasCol.c_anonymousフラグ.ToString)
+		Me.cb_pasv.Checked = serverData.Item(cl_rootData.e_servserMasCol.c_pasvフラグ.ToString)
 
 		' The AUTOFTP button is enabled only for local servers (negative code), which are not yet
 		' registered online.
-		If acd.Item(cl_rootData.e_servserMasCol.c_サーバーコード.ToString) < 0 Then
+		If serverData.Item(cl_rootData.e_servserMasCol.c_サーバーコード.ToString) < 0 Then
 			bt_autoFtpUse.Enabled = True
 		Else
 			bt_autoFtpUse.Enabled = False
@@ -787,11 +787,11 @@ Public Class f_serverManag
 		Try
 			' A port that is not numeric throws in CInt and is reported as a failed connection by
 			' the Catch below.
-			Using acf As hs_lib.hs_ftp_ins_var = New hs_lib.hs_ftp_ins_var(ftpServerName, ftpDirRim, ftpId, ftpPass, CInt(ftpPort), ftpPasv, ftpAnon, CInt("0"), True)
-				If acf.connect Then
+			Using testClient As hs_lib.hs_ftp_ins_var = New hs_lib.hs_ftp_ins_var(ftpServerName, ftpDirRim, ftpId, ftpPass, CInt(ftpPort), ftpPasv, ftpAnon, 0, True)
+				If testClient.connect Then
 					contFlg = True
 				End If
-				acf.unConnect()
+				testClient.unConnect()
 			End Using
 		Catch ex As Exception
 
@@ -835,55 +835,55 @@ Public Class f_serverManag
 		Dim ftpPass As String
 
 		Dim existCnt As Int32
-		Dim sc(,) As String
+		Dim newServer(,) As String
 		Dim newCode As Int32
 		Dim serverMasIndex As Int32
 
-		Using acd As hs_lib.hs_sql_ins_var = New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
+		Using sqlClient As hs_lib.hs_sql_ins_var = New hs_lib.hs_sql_ins_var(My.Settings.autoFtpConnetionString)
 			ftpLoginId = Me._ROOTDATA.mc_auth_ftpLoginId.encryptCode(Me.tb_id.Text)
 			ftpPass = Me._ROOTDATA.mc_auth_ftpPass.encryptCode(Me.tb_pass.Text)
 
 			' A non-deleted database row with the same address, encrypted id and encrypted
 			' password blocks the registration. This match works only if encryptCode gives the
 			' same text for the same input.
-			existCnt = acd.sql_count_int("t_サーバーマスタ", "c_削除フラグ='false' and c_サーバー='" & Replace(Me.tb_serverAddr.Text, "'", "''") & "' and c_ログインid='" & ftpLoginId _
+			existCnt = sqlClient.sql_count_int("t_サーバーマスタ", "c_削除フラグ='false' and c_サーバー='" & Replace(Me.tb_serverAddr.Text, "'", "''") & "' and c_ログインid='" & ftpLoginId _
 														& "' and c_パスワード='" & ftpPass & "'")
 			If existCnt <> 0 Then
 				MsgBox("サーバーをAUTOFTP用に登録できませんでした。接続用ユーザー名、もしくはパスワードが間違っている可能性があります。")
 				Return
 			End If
 
-			ReDim sc(1, 10)
+			ReDim newServer(1, 10)
 
-			sc(0, 0) = cl_rootData.e_servserMasCol.c_サーバー名.ToString
-			sc(1, 0) = "'" & Replace(Me.tb_serverName.Text, "'", "''") & "'"
-			sc(0, 1) = cl_rootData.e_servserMasCol.c_サーバー.ToString
-			sc(1, 1) = "'" & Replace(Me.tb_serverAddr.Text, "'", "''") & "'"
+			newServer(0, 0) = cl_rootData.e_servserMasCol.c_サーバー名.ToString
+			newServer(1, 0) = "'" & Replace(Me.tb_serverName.Text, "'", "''") & "'"
+			newServer(0, 1) = cl_rootData.e_servserMasCol.c_サーバー.ToString
+			newServer(1, 1) = "'" & Replace(Me.tb_serverAddr.Text, "'", "''") & "'"
 
-			sc(0, 2) = cl_rootData.e_servserMasCol.c_ログインid.ToString
-			sc(1, 2) = "'" & Me._ROOTDATA.mc_auth_ftpLoginId.encryptCode(Me.tb_id.Text) & "'"
-			sc(0, 3) = cl_rootData.e_servserMasCol.c_パスワード.ToString
-			sc(1, 3) = "'" & Me._ROOTDATA.mc_auth_ftpPass.encryptCode(Me.tb_pass.Text) & "'"
+			newServer(0, 2) = cl_rootData.e_servserMasCol.c_ログインid.ToString
+			newServer(1, 2) = "'" & Me._ROOTDATA.mc_auth_ftpLoginId.encryptCode(Me.tb_id.Text) & "'"
+			newServer(0, 3) = cl_rootData.e_servserMasCol.c_パスワード.ToString
+			newServer(1, 3) = "'" & Me._ROOTDATA.mc_auth_ftpPass.encryptCode(Me.tb_pass.Text) & "'"
 
-			sc(0, 4) = cl_rootData.e_servserMasCol.c_ポート.ToString
-			sc(1, 4) = "'" & Replace(Me.tb_port.Text, "'", "''") & "'"
-			sc(0, 5) = cl_rootData.e_servserMasCol.c_ローカル初期位置.ToString
-			sc(1, 5) = "'" & Replace(Me.tb_stretDirLocal.Text, "'", "''") & "'"
-			sc(0, 6) = cl_rootData.e_servserMasCol.c_リモート初期位置.ToString
-			sc(1, 6) = "'" & Replace(Me.tb_stretDirRim.Text, "'", "''") & "'"
-			sc(0, 7) = cl_rootData.e_servserMasCol.c_pasvフラグ.ToString
-			sc(1, 7) = "'" & Me.cb_pasv.Checked.ToString & "'"
-			sc(0, 8) = cl_rootData.e_servserMasCol.c_anonymousフラグ.ToString
-			sc(1, 8) = "'" & Me.cb_anon.Checked.ToString & "'"
+			newServer(0, 4) = cl_rootData.e_servserMasCol.c_ポート.ToString
+			newServer(1, 4) = "'" & Replace(Me.tb_port.Text, "'", "''") & "'"
+			newServer(0, 5) = cl_rootData.e_servserMasCol.c_ローカル初期位置.ToString
+			newServer(1, 5) = "'" & Replace(Me.tb_stretDirLocal.Text, "'", "''") & "'"
+			newServer(0, 6) = cl_rootData.e_servserMasCol.c_リモート初期位置.ToString
+			newServer(1, 6) = "'" & Replace(Me.tb_stretDirRim.Text, "'", "''") & "'"
+			newServer(0, 7) = cl_rootData.e_servserMasCol.c_pasvフラグ.ToString
+			newServer(1, 7) = "'" & Me.cb_pasv.Checked.ToString & "'"
+			newServer(0, 8) = cl_rootData.e_servserMasCol.c_anonymousフラグ.ToString
+			newServer(1, 8) = "'" & Me.cb_anon.Checked.ToString & "'"
 
-			sc(0, 9) = cl_rootData.e_servserMasCol.c_ユーザーコード.ToString
-			sc(1, 9) = "'" & Me._ROOTDATA.mp_userData(cl_rootData.e_servserMasCol.c_ユーザーコード.ToString) & "'"
+			newServer(0, 9) = cl_rootData.e_servserMasCol.c_ユーザーコード.ToString
+			newServer(1, 9) = "'" & Me._ROOTDATA.mp_userData(cl_rootData.e_servserMasCol.c_ユーザーコード.ToString) & "'"
 
-			sc(0, 10) = cl_rootData.e_servserMasCol.c_削除フラグ.ToString
-			sc(1, 10) = "'false'"
+			newServer(0, 10) = cl_rootData.e_servserMasCol.c_削除フラグ.ToString
+			newServer(1, 10) = "'false'"
 
 			' The database assigns the new positive server code.
-			newCode = acd.addNewRow("t_サーバーマスタ", "c_サーバーコード", sc, 1)(0)
+			newCode = sqlClient.addNewRow("t_サーバーマスタ", "c_サーバーコード", newServer, 1)(0)
 
 			' The order matters. The form is saved and the master column is found while the grid
 			' still holds the old negative code. The bookmarks are moved from the old code to the
