@@ -26,10 +26,10 @@ Public Class f_scheDit
             Exit Sub
         End If
         Dim i As Integer
-        Me.tb_scheName.Text = Me._cli_autoFtp._log_scheData(3, upI)
-        Me.dp_day.Value = Me._cli_autoFtp._log_scheData(4, upI)
-        Me.nu_hour.Value = CDate(Me._cli_autoFtp._log_scheData(4, upI)).Hour
-        Me.nu_minits.Value = CDate(Me._cli_autoFtp._log_scheData(4, upI)).Minute
+        Me.tb_scheName.Text = Me._cli_autoFtp._log_scheData(cl_rootData.e_schMasCol.c_スケジュール名, upI)
+        Me.dp_day.Value = Me._cli_autoFtp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, upI)
+        Me.nu_hour.Value = CDate(Me._cli_autoFtp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, upI)).Hour
+        Me.nu_minits.Value = CDate(Me._cli_autoFtp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, upI)).Minute
 
         Dim AddRowList As New List(Of DataGridViewRow)
         i = 0
@@ -39,16 +39,16 @@ Public Class f_scheDit
             If Not IsNothing(Me._cli_autoFtp._log_opeData) AndAlso Me._cli_autoFtp._log_opeData(0, 0) <> "can" Then
                 For i = 0 To Me._cli_autoFtp._log_opeData.GetUpperBound(1)
                     '選択されているデータのみ抽出
-                    If Not (Me._cli_autoFtp._log_opeData(1, i) = Me._scheCode AndAlso Not CBool(Me._cli_autoFtp._log_opeData(4, i))) Then Continue For
+                    If Not (Me._cli_autoFtp._log_opeData(cl_rootData.e_proMasCol.c_スケジュールコード, i) = Me._scheCode AndAlso Not CBool(Me._cli_autoFtp._log_opeData(cl_rootData.e_proMasCol.c_削除フラグ, i))) Then Continue For
 
                     Dim row As New DataGridViewRow
                     row.CreateCells(Me.dg_opretList)
                     row.Height = Me.dg_opretList.RowTemplate.Height
-                    row.Cells(e_dgOpretListCol.コード).Value = Me._cli_autoFtp._log_opeData(0, i)  'ProId
+                    row.Cells(e_dgOpretListCol.コード).Value = Me._cli_autoFtp._log_opeData(cl_rootData.e_proMasCol.c_処理コード, i)  'ProId
                     row.Cells(e_dgOpretListCol.ファイルフラグ).Value = False            'ファイルフラグ0
                     row.Cells(e_dgOpretListCol.操作フラグ).Value = True                 '操作フラグ
                     '内容
-                    Dim proType As String() = Split(Me._cli_autoFtp._log_opeData(2, i), ",", 2)
+                    Dim proType As String() = Split(Me._cli_autoFtp._log_opeData(cl_rootData.e_proMasCol.c_処理内容, i), ",", 2)
                     Select Case proType(0)
                         Case "df"
                             proType(0) = "ファイル削除"
@@ -68,15 +68,15 @@ Public Class f_scheDit
             If Not IsNothing(Me._cli_autoFtp._log_fileData) AndAlso Me._cli_autoFtp._log_fileData(0, 0) <> "can" Then
                 For i = 0 To Me._cli_autoFtp._log_fileData.GetUpperBound(1)
                     '選択されているデータのみ抽出
-                    If Not (Me._cli_autoFtp._log_fileData(1, i) = Me._scheCode AndAlso Not CBool(Me._cli_autoFtp._log_fileData(8, i))) Then Continue For
+                    If Not (Me._cli_autoFtp._log_fileData(cl_rootData.e_fileMasCol.c_スケジュールコード, i) = Me._scheCode AndAlso Not CBool(Me._cli_autoFtp._log_fileData(cl_rootData.e_fileMasCol.c_削除フラグ, i))) Then Continue For
 
                     Dim row As New DataGridViewRow
                     row.CreateCells(Me.dg_opretList)
                     row.Height = Me.dg_opretList.RowTemplate.Height
-                    row.Cells(e_dgOpretListCol.コード).Value = Me._cli_autoFtp._log_fileData(0, i)      'ProId
+                    row.Cells(e_dgOpretListCol.コード).Value = Me._cli_autoFtp._log_fileData(cl_rootData.e_fileMasCol.c_ファイルコード, i)      'ProId
                     row.Cells(e_dgOpretListCol.ファイルフラグ).Value = True                 'ファイルフラグ
                     row.Cells(e_dgOpretListCol.操作フラグ).Value = False                    '操作フラグ
-                    row.Cells(e_dgOpretListCol.内容).Value = "アップロード : " & Me._cli_autoFtp._log_fileData(4, i) & Me._cli_autoFtp._log_fileData(2, i)  '内容
+                    row.Cells(e_dgOpretListCol.内容).Value = "アップロード : " & Me._cli_autoFtp._log_fileData(cl_rootData.e_fileMasCol.c_アップデートパス, i) & Me._cli_autoFtp._log_fileData(cl_rootData.e_fileMasCol.c_ファイル名, i)  '内容
                     AddRowList.Add(row)
                 Next
             End If
@@ -92,10 +92,10 @@ Public Class f_scheDit
             Me.Close()
             Exit Sub
         End If
-        Dim scheTime As Date = CDate(Me._cli_autoFtp._log_scheData(4, upI))
-        ' Steps and saving are enabled only when column 5 of the schedule row is true and the run
+        Dim scheTime As Date = CDate(Me._cli_autoFtp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, upI))
+        ' Steps and saving are enabled only when the schedule row's enabled flag is true and the run
         ' time is more than 65 minutes from now. Otherwise all three buttons stay disabled.
-        If CBool(Me._cli_autoFtp._log_scheData(5, upI)) AndAlso scheTime > DateAdd(DateInterval.Minute, 65, Now()) Then
+        If CBool(Me._cli_autoFtp._log_scheData(cl_rootData.e_schMasCol.c_有効フラグ, upI)) AndAlso scheTime > DateAdd(DateInterval.Minute, 65, Now()) Then
             Me.bt_addOpre.Enabled = True
             Me.bt_delOpre.Enabled = True
             Me.bt_update.Enabled = True
@@ -171,7 +171,7 @@ Public Class f_scheDit
 
         ' If neither the name nor the time has changed, the form closes without writing to the
         ' database.
-        If setdate = Me._cli_autoFtp._log_scheData(4, upI) AndAlso Me.tb_scheName.Text = Me._cli_autoFtp._log_scheData(3, upI) Then
+        If setdate = Me._cli_autoFtp._log_scheData(cl_rootData.e_schMasCol.c_実行日時, upI) AndAlso Me.tb_scheName.Text = Me._cli_autoFtp._log_scheData(cl_rootData.e_schMasCol.c_スケジュール名, upI) Then
             Me.Close()
             Exit Sub
         End If

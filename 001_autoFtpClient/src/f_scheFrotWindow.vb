@@ -36,23 +36,22 @@ Public Class f_scheFrotWindow
         Dim row As DataGridViewRow
         With dg_scheList
             Dim addSchelist As New List(Of String)
-            ' The second dimension holds the records; in the first, 0 is the code, 3 the name, 4
-            ' the run date and time, and 5 the enabled flag.
+            ' The second dimension holds the records; the first is indexed by e_schMasCol.
             For i = 0 To _scheCodeArray.GetUpperBound(1)
                 ' Rows with the same schedule code appear only once, and the first occurrence
                 ' wins, so a code listed several times in the array still gives one row.
-                If addSchelist.Contains(_scheCodeArray(0, i)) Then Continue For
+                If addSchelist.Contains(_scheCodeArray(cl_rootData.e_schMasCol.c_スケジュールコード, i)) Then Continue For
                 row = New DataGridViewRow
                 row.CreateCells(dg_scheList)
                 row.Height = dg_scheList.RowTemplate.Height
 
-                row.Cells(e_dgScheListCol.スケジュールコード).Value = _scheCodeArray(0, i)
-                row.Cells(e_dgScheListCol.実行日時).Value = _scheCodeArray(4, i)
-                row.Cells(e_dgScheListCol.有効フラグ).Value = _scheCodeArray(5, i)
-                ' Field 4 must parse as a date or CDate throws.
-                row.Cells(e_dgScheListCol.スケジュール名).Value = CDate(_scheCodeArray(4, i)).ToString("g") & "　：　" & _scheCodeArray(3, i)
+                row.Cells(e_dgScheListCol.スケジュールコード).Value = _scheCodeArray(cl_rootData.e_schMasCol.c_スケジュールコード, i)
+                row.Cells(e_dgScheListCol.実行日時).Value = _scheCodeArray(cl_rootData.e_schMasCol.c_実行日時, i)
+                row.Cells(e_dgScheListCol.有効フラグ).Value = _scheCodeArray(cl_rootData.e_schMasCol.c_有効フラグ, i)
+                ' The run date and time must parse as a date or CDate throws.
+                row.Cells(e_dgScheListCol.スケジュール名).Value = CDate(_scheCodeArray(cl_rootData.e_schMasCol.c_実行日時, i)).ToString("g") & "　：　" & _scheCodeArray(cl_rootData.e_schMasCol.c_スケジュール名, i)
                 allRow.Add(row)
-                addSchelist.Add(_scheCodeArray(0, i))
+                addSchelist.Add(_scheCodeArray(cl_rootData.e_schMasCol.c_スケジュールコード, i))
             Next
             dg_scheList.Rows.AddRange(allRow.ToArray)
         End With

@@ -163,12 +163,12 @@ Public Class f_scheManager
 
             For i = 0 To _log_scheData_thisFunc.GetUpperBound(1)
 
-                ' A row is kept only when its date (column 4) falls in the period and its server
-                ' code (column 2) matches the selection.
+                ' A row is kept only when its date falls in the period and its server code matches
+                ' the selection.
                 If hs_lib.hs_comparison.period_day(tmpDate(0), _
                                                    tmpDate(1), _
-                                                   CDate(_log_scheData_thisFunc(4, i))) = True _
-                                           AndAlso _log_scheData_thisFunc(2, i) = accServerCode Then
+                                                   CDate(_log_scheData_thisFunc(cl_rootData.e_schMasCol.c_実行日時, i))) = True _
+                                           AndAlso _log_scheData_thisFunc(cl_rootData.e_schMasCol.c_サーバーコード, i) = accServerCode Then
 
                 Else
                     Continue For
@@ -178,14 +178,14 @@ Public Class f_scheManager
                 tmpRow.CreateCells(dg_scheList)
                 tmpRow.Height = dg_scheList.RowTemplate.Height
 
-                tmpRow.Cells(e_dg_scheListCol.スケジュールコード).Value = _log_scheData_thisFunc(0, i) 'スケジュールコード
-                tmpRow.Cells(e_dg_scheListCol.スケジュール名).Value = _log_scheData_thisFunc(3, i) '処理種類
-                ' The grid shows the negation of the stored completion flag. Normal mode applies
+                tmpRow.Cells(e_dg_scheListCol.スケジュールコード).Value = _log_scheData_thisFunc(cl_rootData.e_schMasCol.c_スケジュールコード, i) 'スケジュールコード
+                tmpRow.Cells(e_dg_scheListCol.スケジュール名).Value = _log_scheData_thisFunc(cl_rootData.e_schMasCol.c_スケジュール名, i) '処理種類
+                ' The grid shows the negation of the stored enabled flag. Normal mode applies
                 ' the same inversion, so both modes display alike.
-                tmpRow.Cells(e_dg_scheListCol.完了フラグ).Value = Not CBool(_log_scheData_thisFunc(5, i))
-                tmpRow.Cells(e_dg_scheListCol.完了通知フラグ).Value = CBool(_log_scheData_thisFunc(7, i))
-                tmpRow.Cells(e_dg_scheListCol.事前通知フラグ).Value = CBool(_log_scheData_thisFunc(6, i))
-                tmpRow.Cells(e_dg_scheListCol.実施日時).Value = _log_scheData_thisFunc(4, i) '日時
+                tmpRow.Cells(e_dg_scheListCol.完了フラグ).Value = Not CBool(_log_scheData_thisFunc(cl_rootData.e_schMasCol.c_有効フラグ, i))
+                tmpRow.Cells(e_dg_scheListCol.完了通知フラグ).Value = CBool(_log_scheData_thisFunc(cl_rootData.e_schMasCol.c_完了通知フラグ, i))
+                tmpRow.Cells(e_dg_scheListCol.事前通知フラグ).Value = CBool(_log_scheData_thisFunc(cl_rootData.e_schMasCol.c_事前通知フラグ, i))
+                tmpRow.Cells(e_dg_scheListCol.実施日時).Value = _log_scheData_thisFunc(cl_rootData.e_schMasCol.c_実行日時, i) '日時
                 tmpRowL.Add(tmpRow)
             Next
 
@@ -280,9 +280,9 @@ Public Class f_scheManager
             If _log_opeData_thisFunc(0, 0) <> "can" Then
 
                 For i = 0 To _log_opeData_thisFunc.GetUpperBound(1)
-                    ' Rows of other schedules are skipped, as are rows whose column 4 is True.
-                    If Not _log_opeData_thisFunc(1, i) = keyCode OrElse _
-                       CBool(_log_opeData_thisFunc(4, i)) = True Then
+                    ' Rows of other schedules are skipped, as are deleted rows.
+                    If Not _log_opeData_thisFunc(cl_rootData.e_proMasCol.c_スケジュールコード, i) = keyCode OrElse _
+                       CBool(_log_opeData_thisFunc(cl_rootData.e_proMasCol.c_削除フラグ, i)) = True Then
 
                         Continue For
                     End If
@@ -292,7 +292,7 @@ Public Class f_scheManager
                     tmpRow.Height = dg_opeList.RowTemplate.Height
 
                     '収納データの作成
-                    tmpOpStr = Split(_log_opeData_thisFunc(2, i), ",")
+                    tmpOpStr = Split(_log_opeData_thisFunc(cl_rootData.e_proMasCol.c_処理内容, i), ",")
 
                     Select Case tmpOpStr(0)
                         Case "df"
@@ -308,15 +308,15 @@ Public Class f_scheManager
 
                     End Select
 
-                    tmpRow.Cells(e_dg_opeListCol.コード).Value = _log_opeData_thisFunc(0, i)
+                    tmpRow.Cells(e_dg_opeListCol.コード).Value = _log_opeData_thisFunc(cl_rootData.e_proMasCol.c_処理コード, i)
                     ' The hidden テーブル value decides which delete call bt_delOpe_Click makes, so it
                     ' must stay "t_処理" or "t_ファイル".
                     tmpRow.Cells(e_dg_opeListCol.テーブル).Value = "t_処理"
                     tmpRow.Cells(e_dg_opeListCol.ローカルファイル).Value = ""
-                    tmpRow.Cells(e_dg_opeListCol.完了).Value = _log_opeData_thisFunc(3, i)
+                    tmpRow.Cells(e_dg_opeListCol.完了).Value = _log_opeData_thisFunc(cl_rootData.e_proMasCol.c_完了フラグ, i)
                     tmpRow.Cells(e_dg_opeListCol.処理).Value = tmpCmRecord
-                    tmpRow.Cells(e_dg_opeListCol.対象).Value = hs_lib.hs_file.getDirForFullPath(CStr(tmpOpStr(1)), "/")
-                    tmpRow.Cells(e_dg_opeListCol.内容).Value = hs_lib.hs_file.getFileNameForFullPath(CStr(tmpOpStr(1)), "/")
+                    tmpRow.Cells(e_dg_opeListCol.対象).Value = hs_lib.hs_file.getDirForFullPath(tmpOpStr(1), "/")
+                    tmpRow.Cells(e_dg_opeListCol.内容).Value = hs_lib.hs_file.getFileNameForFullPath(tmpOpStr(1), "/")
 
                     tmpRowL.Add(tmpRow)
 
@@ -333,10 +333,10 @@ Public Class f_scheManager
 
                 For i = 0 To _log_fileData_thisFunc.GetUpperBound(1)
 
-                    ' File rows use column 8 as the flag that excludes a row, the same column
-                    ' normal mode filters on as "false".
-                    If Not _log_fileData_thisFunc(1, i) = keyCode OrElse _
-                       CBool(_log_fileData_thisFunc(8, i)) = True Then
+                    ' File rows are excluded by their delete flag, the same column normal mode
+                    ' filters on as "false".
+                    If Not _log_fileData_thisFunc(cl_rootData.e_fileMasCol.c_スケジュールコード, i) = keyCode OrElse _
+                       CBool(_log_fileData_thisFunc(cl_rootData.e_fileMasCol.c_削除フラグ, i)) = True Then
 
                         Continue For
                     End If
@@ -345,13 +345,13 @@ Public Class f_scheManager
                     tmpRow.CreateCells(dg_opeList)
                     tmpRow.Height = dg_opeList.RowTemplate.Height
 
-                    tmpRow.Cells(e_dg_opeListCol.コード).Value = _log_fileData_thisFunc(0, i)
+                    tmpRow.Cells(e_dg_opeListCol.コード).Value = _log_fileData_thisFunc(cl_rootData.e_fileMasCol.c_ファイルコード, i)
                     tmpRow.Cells(e_dg_opeListCol.テーブル).Value = "t_ファイル"
                     tmpRow.Cells(e_dg_opeListCol.ローカルファイル).Value = ""
-                    tmpRow.Cells(e_dg_opeListCol.完了).Value = _log_fileData_thisFunc(7, i)
+                    tmpRow.Cells(e_dg_opeListCol.完了).Value = _log_fileData_thisFunc(cl_rootData.e_fileMasCol.c_完了フラグ, i)
                     tmpRow.Cells(e_dg_opeListCol.処理).Value = "アップロード"
-                    tmpRow.Cells(e_dg_opeListCol.対象).Value = _log_fileData_thisFunc(4, i)
-                    tmpRow.Cells(e_dg_opeListCol.内容).Value = _log_fileData_thisFunc(2, i)
+                    tmpRow.Cells(e_dg_opeListCol.対象).Value = _log_fileData_thisFunc(cl_rootData.e_fileMasCol.c_アップデートパス, i)
+                    tmpRow.Cells(e_dg_opeListCol.内容).Value = _log_fileData_thisFunc(cl_rootData.e_fileMasCol.c_ファイル名, i)
 
                     tmpRowL.Add(tmpRow)
                 Next
@@ -437,8 +437,8 @@ Public Class f_scheManager
                     tmpRows(i).Cells(e_dg_opeListCol.ローカルファイル).Value = ""
                     tmpRows(i).Cells(e_dg_opeListCol.完了).Value = setOpeWhere(cl_rootData.e_proMasCol.c_完了フラグ, i)
                     tmpRows(i).Cells(e_dg_opeListCol.処理).Value = tmpCmRecord
-                    tmpRows(i).Cells(e_dg_opeListCol.対象).Value = hs_lib.hs_file.getDirForFullPath(CStr(registData(1)), "/")
-                    tmpRows(i).Cells(e_dg_opeListCol.内容).Value = hs_lib.hs_file.getFileNameForFullPathNew(CStr(registData(1)), "/")
+                    tmpRows(i).Cells(e_dg_opeListCol.対象).Value = hs_lib.hs_file.getDirForFullPath(registData(1), "/")
+                    tmpRows(i).Cells(e_dg_opeListCol.内容).Value = hs_lib.hs_file.getFileNameForFullPathNew(registData(1), "/")
                 Next
 
                 dg_opeList.Rows.AddRange(tmpRows)
