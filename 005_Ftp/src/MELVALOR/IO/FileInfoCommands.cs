@@ -73,7 +73,7 @@ namespace MELVALOR.IO
         /// </summary>
         private void LoadCache()
         {
-            ListCommand2 command = FtpClient.Transfer.CreateListCommand(filePath.Parent);
+            CachedListingCommand command = FtpClient.Transfer.CreateListCommand(filePath.Parent);
             Run(command);
             foreach (ListData data in FtpClient.ListDataLoader.GetDatas(command.Listing))
             {

@@ -36,7 +36,7 @@ namespace MELVALOR.Net
         /// </summary>
         public ListData[] List(string path)
         {
-            string listing = Listing(new PassiveTransferCommand(client.Transfer.CreateListDataCommand(), new DirectoryPath(path), client.Transfer.ListCache, client.DebugLogger));
+            string listing = Listing(new CachedListCommand(client.Transfer.CreateListDataCommand(), new DirectoryPath(path), client.Transfer.ListCache, client.DebugLogger));
             return listing == null ? null : client.ListDataLoader.GetDatas(listing);
         }
 
@@ -45,10 +45,10 @@ namespace MELVALOR.Net
         /// </summary>
         public string Nlst(string path)
         {
-            return Listing(new NamedTransferCommand(client.Transfer.CreateListDataCommand(), client.NLSTCommandOption, false, new DirectoryPath(path), client.Transfer.ListCache, client.DebugLogger));
+            return Listing(new CachedNlstCommand(client.Transfer.CreateListDataCommand(), client.NLSTCommandOption, false, new DirectoryPath(path), client.Transfer.ListCache, client.DebugLogger));
         }
 
-        private string Listing(ListCommand2 command)
+        private string Listing(CachedListingCommand command)
         {
             if (!Run(client.Transfer.CreateListProtectionCommand()) || !Run(command))
             {

@@ -687,18 +687,18 @@ private void ForwardReceived(object sender, MessageArgs args) {
 DoReceive(args);
 }
 }
-internal abstract class ListCommand2 : CommandGroup {
+internal abstract class CachedListingCommand : CommandGroup {
 private IPathString destination;
 private ListCache cacher;
-private string directory;
+private string listing;
 private Logger logger;
-protected abstract string GetPath();
+protected abstract string GetListingText();
 public string Listing {
 get {
-return directory;
+return listing;
 }
 }
-public ListCommand2(IPathString destination, ListCache cacher, Logger logger) : base() {
+public CachedListingCommand(IPathString destination, ListCache cacher, Logger logger) : base() {
 this.destination = destination;
 this.cacher = cacher;
 this.logger = logger;
@@ -710,26 +710,26 @@ this.logger = logger;
 /// </summary>
 protected override bool Execute() {
 if (destination is Ftp.PathString.DirectoryPath) {
-directory = cacher.GetListing(destination);
-if (directory != null) {
+listing = cacher.GetListing(destination);
+if (listing != null) {
 return true;
 }
 }else {
-directory = cacher.GetListing(destination.Parent);
-if (directory != null) {
+listing = cacher.GetListing(destination.Parent);
+if (listing != null) {
 return true;
 }
-directory = cacher.GetListing(destination);
-if (directory != null) {
+listing = cacher.GetListing(destination);
+if (listing != null) {
 return true;
 }
 }if (!base.Execute()) {
 return false;
 }
-logger.LogList(GetPath());
-cacher.StoreListing(GetPath(),destination);
-directory = cacher.GetListing(destination);
-return directory!=null;
+logger.LogList(GetListingText());
+cacher.StoreListing(GetListingText(),destination);
+listing = cacher.GetListing(destination);
+return listing!=null;
 }
 }
 internal partial class ListCache {

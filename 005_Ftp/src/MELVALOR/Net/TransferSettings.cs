@@ -378,28 +378,28 @@ namespace MELVALOR.Net
             return command;
         }
 
-        internal ListCommand2 CreateListCommand(DirectoryPath e)
+        internal CachedListingCommand CreateListCommand(DirectoryPath e)
         {
             switch(listType)
             {
                 case( ListType.NLSTExtend):
-                    return new NamedTransferCommand(CreateListDataCommand(), nlstOption, true, e, listCache, logger);
+                    return new CachedNlstCommand(CreateListDataCommand(), nlstOption, true, e, listCache, logger);
                 case( ListType.NLST):
-                    return new NamedTransferCommand(CreateListDataCommand(), nlstOption, false, e, listCache, logger);
+                    return new CachedNlstCommand(CreateListDataCommand(), nlstOption, false, e, listCache, logger);
                 case( ListType.LIST):default:
-                    return new PassiveTransferCommand(CreateListDataCommand(), e, listCache, logger);
+                    return new CachedListCommand(CreateListDataCommand(), e, listCache, logger);
             }
         }
 
-        internal ListCommand2 CreateListCommand(UnixPath e)
+        internal CachedListingCommand CreateListCommand(UnixPath e)
         {
             switch (listType)
             {
                 case( ListType.NLST):
                 case(  ListType.NLSTExtend):
-                    return new NamedTransferCommand(CreateListDataCommand(), nlstOption, false, e, listCache, logger);
+                    return new CachedNlstCommand(CreateListDataCommand(), nlstOption, false, e, listCache, logger);
                 case( ListType.LIST):default:
-                    return new PassiveTransferCommand(CreateListDataCommand(), e, listCache, logger);
+                    return new CachedListCommand(CreateListDataCommand(), e, listCache, logger);
             }
         }
 

@@ -41,11 +41,11 @@ namespace Ftp.Net.Command
     /// <summary>
     /// NLST によるリスト取得です。
     /// </summary>
-    internal class NamedTransferCommand : ListCommand2
+    internal class CachedNlstCommand : CachedListingCommand
     {
         private readonly NlstCommand list;
 
-        public NamedTransferCommand(DataCommand data, string option, bool extended, IPathString target, ListCache cache, Logger logger)
+        public CachedNlstCommand(DataCommand data, string option, bool extended, IPathString target, ListCache cache, Logger logger)
             : base(target, cache, logger)
         {
             list = new NlstCommand(data, option, target);
@@ -53,7 +53,7 @@ namespace Ftp.Net.Command
             AddCommand(list);
         }
 
-        protected override string GetPath()
+        protected override string GetListingText()
         {
             return Encoding.GetString(list.Data.ToArray());
         }
@@ -62,11 +62,11 @@ namespace Ftp.Net.Command
     /// <summary>
     /// LIST によるリスト取得です。
     /// </summary>
-    internal class PassiveTransferCommand : ListCommand2
+    internal class CachedListCommand : CachedListingCommand
     {
         private readonly ListCommand list;
 
-        public PassiveTransferCommand(DataCommand data, IPathString target, ListCache cache, Logger logger)
+        public CachedListCommand(DataCommand data, IPathString target, ListCache cache, Logger logger)
             : base(target, cache, logger)
         {
             list = new ListCommand(data, target);
@@ -74,7 +74,7 @@ namespace Ftp.Net.Command
             AddCommand(list);
         }
 
-        protected override string GetPath()
+        protected override string GetListingText()
         {
             return Encoding.GetString(list.Data.ToArray());
         }
