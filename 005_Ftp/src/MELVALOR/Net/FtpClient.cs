@@ -805,7 +805,7 @@ namespace MELVALOR.Net
 
                 logon.Initialize();
 
-                FtpCommand[] commands = { new LogonCommand2(logon, welcome) };
+                FtpCommand[] commands = { new LogonCommand(logon, welcome) };
                 foreach (FtpCommand command in commands)
                 {
                     connection.Send(command);
@@ -844,7 +844,7 @@ namespace MELVALOR.Net
             {
                 connection.ConnectionStateChanged -= OnConnectionStateChanged;
 
-                try { LogonCommand logoff = new LogonCommand(logon); connection.Send(logoff); }
+                try { LogoffCommand logoff = new LogoffCommand(logon); connection.Send(logoff); }
                 catch (Exception) { }
 
                 connection.Disconnect();

@@ -345,9 +345,9 @@ namespace MELVALOR.Net
 					Monitor.PulseAll(m_lockSendCommandFinish);
 				}
 
-				if(m_SendCommand.IsDataCommand)
+				if(m_SendCommand.EndsConnectionThread)
 				{
-					// A data command ends the worker thread, and anything queued after it is not
+					// The logoff ends the worker thread, and anything queued after it is not
 					// sent by this thread.
 					break;
 				}

@@ -219,7 +219,7 @@ get {
 return isAuthenticated;
 }
 }
-public virtual bool IsDataCommand {
+public virtual bool EndsConnectionThread {
 get {
 return false;
 }

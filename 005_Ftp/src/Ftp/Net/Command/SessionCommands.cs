@@ -56,12 +56,12 @@ namespace Ftp.Net.Command
     /// <summary>
     /// ログオンのやり取りを<see cref="IFtpLogon"/>に従って行います。230 で成功です。
     /// </summary>
-    internal class LogonCommand2 : FtpCommand
+    internal class LogonCommand : FtpCommand
     {
         private readonly IFtpLogon m_LogonObject;
         private readonly string m_Welcome;
 
-        public LogonCommand2(IFtpLogon LogonObject, string Welcome)
+        public LogonCommand(IFtpLogon LogonObject, string Welcome)
         {
             m_LogonObject = LogonObject;
             m_Welcome = Welcome;

@@ -5,13 +5,13 @@ namespace Ftp.Net.Command
 	/// <summary>
 	/// CommandExit
 	/// </summary>
-	internal class LogonCommand : FtpCommand
+	internal class LogoffCommand : FtpCommand
 	{
         /// <summary>
         /// このプロパティがtrueの場合、コネクションスレッドは
         /// このコマンドの送信後に終了します。
         /// </summary>
-        public override bool IsDataCommand
+        public override bool EndsConnectionThread
         {
             // Returning true makes the connection thread stop after this command.
             get { return true; }
@@ -19,9 +19,9 @@ namespace Ftp.Net.Command
 
 		private IFtpLogon m_LogonObject;
 		/// <summary>
-		/// LogonCommandを初期化。
+		/// LogoffCommandを初期化。
 		/// </summary>
-		public LogonCommand(IFtpLogon LogonObject)
+		public LogoffCommand(IFtpLogon LogonObject)
 		{
 			m_LogonObject = LogonObject;
 		}
