@@ -253,14 +253,14 @@ namespace MELVALOR.Net
             m_Thread.Name = "MELVALOR コネクションスレッド";
             m_Thread.Start();
 
-            SystemTypeCommand reading = new SystemTypeCommand();
+            WelcomeCommand reading = new WelcomeCommand();
             // Send waits until the worker thread has run the command, so IsFailed is final here.
             Send(reading);
             if (reading.IsFailed)
             {
                 throw new ServerConnectException();
             }
-            return reading.SystemType;
+            return reading.Welcome;
         }
 
 		/// <summary>

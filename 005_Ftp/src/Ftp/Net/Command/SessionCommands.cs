@@ -7,13 +7,13 @@ namespace Ftp.Net.Command
     /// <summary>
     /// 接続直後のサーバーの挨拶(220)を読みます。何も送信しません。
     /// </summary>
-    internal class SystemTypeCommand : FtpCommand
+    internal class WelcomeCommand : FtpCommand
     {
-        private string systemType;
+        private string welcome;
 
-        public string SystemType
+        public string Welcome
         {
-            get { return systemType; }
+            get { return welcome; }
         }
 
         protected override bool Execute()
@@ -22,7 +22,7 @@ namespace Ftp.Net.Command
             {
                 return false;
             }
-            systemType = Reply.Text;
+            welcome = Reply.Text;
             return true;
         }
     }
