@@ -196,8 +196,8 @@ private MessageSendHandler sendHandle;
 public readonly MessageQueue Messages;
 private int ReceiveTimeout;
 private Stream net;
-private bool isConnected;
-private bool isAuthenticated;
+private bool isReady;
+private bool isFailed;
 protected FtpCommandException Error;
 protected FtpReply Reply;
 private string responseParam = string.Empty;
@@ -211,12 +211,12 @@ sendHandle(this,args);
 }
 public bool IsReady {
 get {
-return isConnected;
+return isReady;
 }
 }
 public bool IsFailed {
 get {
-return isAuthenticated;
+return isFailed;
 }
 }
 public virtual bool EndsConnectionThread {

@@ -89,8 +89,8 @@ namespace Ftp.Net.Command
                 Error = new FtpCommandException(ResponseCode.NoResponse, e.Message);
                 result = false;
             }
-            isAuthenticated = !result;
-            isConnected = true;
+            isFailed = !result;
+            isReady = true;
             OnFinished();
         }
 
