@@ -68,13 +68,13 @@ private ArrayList responseArray;
 /// Counts recorded codes whose latest line was not marked with '-'. Receive treats any count above
 /// zero as a reply that is ready.
 /// </summary>
-public int PendingLineCount {
+public int CompleteLineCount {
 get {
 int count;
 count = 0;
 {
 IEnumerator enumerator = responseArray.GetEnumerator();
-while (enumerator.MoveNext()) {ReplyLine line = (ReplyLine)enumerator.Current;if (!line.IsComplete) {
+while (enumerator.MoveNext()) {ReplyLine line = (ReplyLine)enumerator.Current;if (!line.IsContinued) {
 count++;}
 }
 }return count;
@@ -116,10 +116,10 @@ responseArray = new ArrayList();
 responseMessage = string.Empty;
 responseCode = 0;
 }
-public bool HasPendingCode(ResponseCode code) {
+public bool HasCompleteCode(ResponseCode code) {
 {
 IEnumerator enumerator = responseArray.GetEnumerator();
-while (enumerator.MoveNext()) {ReplyLine line = (ReplyLine)enumerator.Current;if (line.Code==(int)code&&!line.IsComplete) {
+while (enumerator.MoveNext()) {ReplyLine line = (ReplyLine)enumerator.Current;if (line.Code==(int)code&&!line.IsContinued) {
 return true;}
 }
 }return false;
@@ -153,14 +153,14 @@ ReplyLine newLine = new ReplyLine(code);
 IEnumerator enumerator = responseArray.GetEnumerator();
 while (enumerator.MoveNext()) {ReplyLine existing = (ReplyLine)enumerator.Current;if (existing.Code==code) {
 existing.AddResponse(text);
-existing.IsComplete = isContinued;
+existing.IsContinued = isContinued;
 newLine = null;
 break;
 }
 }
 }if (newLine!=null) {
 newLine.AddResponse(text);
-newLine.IsComplete = isContinued;
+newLine.IsContinued = isContinued;
 responseArray.Add(newLine);
 }responseMessage = responseMessage+line;
 responseCode = code;
@@ -181,7 +181,7 @@ return true;
 }
 private partial class ReplyLine {
 public readonly int Code;
-public bool IsComplete;
+public bool IsContinued;
 private string ftpMessage;
 public ReplyLine(int code) {
 this.Code = code;
@@ -237,7 +237,7 @@ private bool Receive() {
 for (int leftPrev = -1; leftPrev!=responseParam.Length;) {
 leftPrev = responseParam.Length;
 responseParam = Reply.ConsumeLine(responseParam,crlf);
-if (0<Reply.PendingLineCount) {
+if (0<Reply.CompleteLineCount) {
 return true;
 }
 }
@@ -287,7 +287,7 @@ DoReceive(new MessageArgs(received,MessageTypes.Receive));
 while (countPrev!=responseParam.Length) {
 countPrev = responseParam.Length;
 responseParam = Reply.ConsumeLine(responseParam,crlf);
-if (0<Reply.PendingLineCount) {
+if (0<Reply.CompleteLineCount) {
 responseParam = responseParam+remainder;
 return true;
 }
