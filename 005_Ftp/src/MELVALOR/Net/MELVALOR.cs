@@ -410,8 +410,8 @@ private ConnectionEventHandler completed;
 protected bool isActive;
 protected bool isConnected;
 protected bool isClosed;
-private int startPort;
-private int endPort;
+private int sendBufferSize;
+private int receiveBufferSize;
 protected System.Net.Sockets.TcpClient client = null;
 private bool isFinished;
 protected DataConnectionOptions settings;
@@ -450,8 +450,8 @@ return isClosed;
 }
 public DataConnectionBase(DataConnectionOptions settings) {
 this.settings = settings;
-this.startPort = settings.StartPort;
-this.endPort = settings.EndPort;
+this.sendBufferSize = settings.SendBufferSize;
+this.receiveBufferSize = settings.ReceiveBufferSize;
 this.isFinished = false;
 this.certificateValidation = settings.CertificateValidation;
 }
@@ -459,8 +459,8 @@ this.certificateValidation = settings.CertificateValidation;
 internal class DataConnectionOptions {
 public readonly PortEntry PortRange;
 public readonly IPAddress LocalAddress;
-public readonly int StartPort;
-public readonly int EndPort;
+public readonly int SendBufferSize;
+public readonly int ReceiveBufferSize;
 public readonly int Timeout;
 public readonly bool UseAlternateAddress;
 public readonly IPAddress PublicAddress;
@@ -483,12 +483,12 @@ return new IPEndPoint(serverAddress,passiveEndPoint.Port);
 return passiveEndPoint;
 }
 }
-public DataConnectionOptions(PortEntry PortRange, IPAddress LocalAddress, IPAddress ServerAddress, int StartPort, int EndPort, int Timeout, bool UseAlternateAddress, IPAddress PublicAddress, SslProtocols SslProtocol, TransferRateLimiter RateLimiter, string HostName, RemoteCertificateValidationCallback CertificateValidation) {
+public DataConnectionOptions(PortEntry PortRange, IPAddress LocalAddress, IPAddress ServerAddress, int SendBufferSize, int ReceiveBufferSize, int Timeout, bool UseAlternateAddress, IPAddress PublicAddress, SslProtocols SslProtocol, TransferRateLimiter RateLimiter, string HostName, RemoteCertificateValidationCallback CertificateValidation) {
 this.PortRange = PortRange;
 this.LocalAddress = LocalAddress;
 serverAddress = ServerAddress;
-this.StartPort = StartPort;
-this.EndPort = EndPort;
+this.SendBufferSize = SendBufferSize;
+this.ReceiveBufferSize = ReceiveBufferSize;
 this.Timeout = Timeout;
 this.UseAlternateAddress = UseAlternateAddress;
 this.PublicAddress = PublicAddress;

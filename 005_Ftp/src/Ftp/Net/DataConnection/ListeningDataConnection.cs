@@ -36,8 +36,7 @@ namespace Ftp.Net.DataConnection
                     ssl.AuthenticateAsClient(settings.HostName, null, settings.SslProtocol, false);
                     source = ssl;
                 }
-                // EndPort carries the receive buffer size.
-                byte[] buffer = new byte[endPort];
+                byte[] buffer = new byte[receiveBufferSize];
                 long total = 0;
                 int count;
                 while (true)
