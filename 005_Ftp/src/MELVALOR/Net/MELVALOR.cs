@@ -541,12 +541,12 @@ internal class PortCommand : DataCommand {
 public PortCommand(Ftp.Net.DataConnection.DataConnectionOptions settings) : base(settings) {
 }
 protected override bool Execute() {
-dataConnection = settings.PortRange.IssueResponsingPort(settings);
+dataConnection = settings.PortRange.OpenListeningConnection(settings);
 if (dataConnection==null) {
 Error = new FtpCommandException(ResponseCode.PortOpenFailed,"Activeポートの準備に失敗しました");
 return false;
 }
-string command = "PORT "+((Ftp.Net.DataConnection.ListeningDataConnection)dataConnection).GetPassiveAddress();
+string command = "PORT "+((Ftp.Net.DataConnection.ListeningDataConnection)dataConnection).GetPortArgument();
 Execute(command);
 switch (Reply.Code) {
 case ResponseCode.SyntaxError:
@@ -631,7 +631,7 @@ nextPort = startPort;
 /// port tried. It returns null if none could be opened. Ports are shared across callers through
 /// GetPort, so two concurrent calls never get the same port in one turn of the range.
 /// </summary>
-internal Ftp.Net.DataConnection.ListeningDataConnection IssueResponsingPort(Ftp.Net.DataConnection.DataConnectionOptions parameter) {
+internal Ftp.Net.DataConnection.ListeningDataConnection OpenListeningConnection(Ftp.Net.DataConnection.DataConnectionOptions parameter) {
 int firstPort = GetPort();
 int port = firstPort;
 int retryCount = 0;

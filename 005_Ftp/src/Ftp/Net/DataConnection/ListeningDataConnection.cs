@@ -132,7 +132,7 @@ namespace Ftp.Net.DataConnection
         /// <summary>
         /// PORT コマンドの引数を返します。
         /// </summary>
-        public string GetPassiveAddress()
+        public string GetPortArgument()
         {
             return settings.FormatPortArgument(localEP.Port);
         }
