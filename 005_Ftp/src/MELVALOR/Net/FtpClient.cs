@@ -304,11 +304,11 @@ namespace MELVALOR.Net
         {
             get
             {
-                return session.IsLoggedIn;
+                return session.NoFullPathAccess;
             }
             set
             {
-                session.IsLoggedIn = value;
+                session.NoFullPathAccess = value;
             }
         }
         

@@ -329,10 +329,10 @@ this.Args = args;
 namespace MELVALOR.Net {
 internal class SessionState {
 public Ftp.PathString.DirectoryPath WorkingDirectory;
-public bool IsLoggedIn;
+public bool NoFullPathAccess;
 public SessionState() {
 WorkingDirectory = null;
-IsLoggedIn = false;
+NoFullPathAccess = false;
 }
 }
 public class MessageArgs : EventArgs {

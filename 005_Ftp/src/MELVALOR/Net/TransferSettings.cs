@@ -416,7 +416,7 @@ namespace MELVALOR.Net
 
         internal FtpCommand CreateChangeDirectoryCommand(DirectoryPath e)
         {
-            if (session.IsLoggedIn)
+            if (session.NoFullPathAccess)
             {
                 return new ChangeDirectoryCommand(e);
             }

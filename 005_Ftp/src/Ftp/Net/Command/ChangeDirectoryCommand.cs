@@ -19,7 +19,7 @@ namespace Ftp.Net.Command
 			//パス上のディレクトリが欠けるのを防ぐために、
 			//ここでままでのパスを移動する。
 			//
-			if(this.Session.IsLoggedIn)
+			if(this.Session.NoFullPathAccess)
 			{
 				// The path is walked one segment at a time from the current directory, so
 				// WorkingDirectory stays accurate after each step.
@@ -70,7 +70,7 @@ namespace Ftp.Net.Command
 			}
 			else
 			{
-				// Before logon a single CWD is sent with the full path, unless the session already
+				// With full-path access a single CWD is sent with the full path, unless the session already
 				// records that directory.
 				if(this.Session.WorkingDirectory.Equals(this.m_Directory))
 				{
