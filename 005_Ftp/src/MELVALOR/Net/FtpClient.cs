@@ -735,9 +735,9 @@ namespace MELVALOR.Net
 
                 connection.MessageSent += OnConnectionMessageSent;
                 connection.MessageReceived += OnConnectionMessageReceived;
-                connection.ConnectionStateChanged += OnConnectionStateChanged;
+                connection.Idle += OnConnectionIdle;
 
-                transferSettings.Session = connection;
+                transferSettings.Connection = connection;
 
                 string welcome;
                 try
@@ -842,7 +842,7 @@ namespace MELVALOR.Net
         {
             if (connected)
             {
-                connection.ConnectionStateChanged -= OnConnectionStateChanged;
+                connection.Idle -= OnConnectionIdle;
 
                 try { LogoffCommand logoff = new LogoffCommand(logon); connection.Send(logoff); }
                 catch (Exception) { }
@@ -944,7 +944,7 @@ namespace MELVALOR.Net
 
         private bool keepAlive;
 
-        private void OnConnectionStateChanged(object e, EventArgs a)
+        private void OnConnectionIdle(object e, EventArgs a)
         {
             if (keepAlive)
             {

@@ -52,16 +52,16 @@ namespace MELVALOR.Net
 			OnMessageSend(e);
 		}
 
-		private System.EventHandler m_CommandTimeout;
-		public event System.EventHandler ConnectionStateChanged
+		private System.EventHandler m_Idle;
+		public event System.EventHandler Idle
 		{
-			[MethodImpl(MethodImplOptions.Synchronized)] add { m_CommandTimeout += value; }
-			[MethodImpl(MethodImplOptions.Synchronized)] remove { m_CommandTimeout -= value; }
+			[MethodImpl(MethodImplOptions.Synchronized)] add { m_Idle += value; }
+			[MethodImpl(MethodImplOptions.Synchronized)] remove { m_Idle -= value; }
 		}
-		private void OnCommandTimeout(System.EventArgs e)
+		private void OnIdle(System.EventArgs e)
 		{
-			if(m_CommandTimeout != null)
-				m_CommandTimeout(this, e);
+			if(m_Idle != null)
+				m_Idle(this, e);
 		}
 
 		private readonly string m_Host;
@@ -70,7 +70,7 @@ namespace MELVALOR.Net
 		private TcpConnection m_Socket;
 		private int m_Timeout;
 		private int m_RefreshTime;
-		private readonly CommandQueue m_Roller;
+		private readonly CommandQueue m_CommandQueue;
 		private Thread m_Thread;
 		private readonly MessageLog m_MessageLog;
 		private Encoding m_Encoding;
@@ -102,7 +102,7 @@ namespace MELVALOR.Net
 		}
 		
 		/// <summary>
-		/// コマンドの待機中に ConnectionStateChanged を通知する間隔（秒）を取得、設定します。
+		/// コマンドの待機中に Idle を通知する間隔（秒）を取得、設定します。
 		/// </summary>
 		public int PollTimeout
 		{
@@ -187,7 +187,7 @@ namespace MELVALOR.Net
 		{
 			m_Host = Host;
 			m_Port = Port;
-            m_Roller = new CommandQueue();
+            m_CommandQueue = new CommandQueue();
 			m_MessageLog = AccessLog;
 			m_lockobj = new Object();
 			m_lockSendCommandFinish = new Object();
@@ -290,7 +290,7 @@ namespace MELVALOR.Net
 		{
 			lock(m_lockobj)
 			{
-				m_Roller.Enqueue(Object);
+				m_CommandQueue.Enqueue(Object);
 				// Wakes the worker thread blocked in Monitor.Wait.
 				Monitor.PulseAll(m_lockobj);
 			}
@@ -318,20 +318,20 @@ namespace MELVALOR.Net
 			{
 				lock(m_lockobj)
 				{
-					while(m_Roller.PendingCount == 0)
+					while(m_CommandQueue.PendingCount == 0)
 					{
 						// The wait length is PollTimeout in seconds. Each idle interval raises
-						// ConnectionStateChanged, and the loop keeps waiting.
+						// Idle, and the loop keeps waiting.
 						if(!Monitor.Wait(m_lockobj, new TimeSpan(0, 0, 0, this.m_RefreshTime)))
 						{
-							OnCommandTimeout(System.EventArgs.Empty);
+							OnIdle(System.EventArgs.Empty);
 						}
 					}
 				}
 
                 // Dequeue runs outside m_lockobj, so Send is never blocked while a command runs.
                 // The queue has its own lock.
-                m_SendCommand = m_Roller.Dequeue();
+                m_SendCommand = m_CommandQueue.Dequeue();
 				m_SendCommand.SendMessage += new MessageSendHandler(this.OnMessageSend);
 				m_SendCommand.MessageReceive += new MessageReceiveHandler(this.OnMessageReceive);
                 m_SendCommand.Execute(m_ServerStream, m_Encoding, m_Session, this.m_Timeout);

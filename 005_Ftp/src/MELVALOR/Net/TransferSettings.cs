@@ -123,7 +123,7 @@ namespace MELVALOR.Net
         /// <summary>
         /// コントロールコネクション情報を設定します。
         /// </summary>
-        public FtpConnection Session
+        public FtpConnection Connection
         {
             set
             {
