@@ -54,7 +54,7 @@ namespace MELVALOR.IO
         {
             TimedCommandBase command = FtpClient.Transfer.CreateTimeCommand(filePath);
             Run(command);
-            return command.ExpiresAt;
+            return command.ModifiedTime;
         }
 
         private void SetTime(DateTime time)

@@ -86,7 +86,7 @@ namespace MELVALOR.Net
         public DateTime GetModifyTime(string path)
         {
             TimedCommandBase command = client.Transfer.CreateTimeCommand(new UnixPath(path));
-            return Run(command) ? command.ExpiresAt : DateTime.MinValue;
+            return Run(command) ? command.ModifiedTime : DateTime.MinValue;
         }
 
         /// <summary>

@@ -3,7 +3,7 @@ using System;
 namespace Ftp.Net.Command
 {
 	/// <summary>
-	/// キャッシュの有効期限を持つコマンドです。
+	/// ファイルの更新時刻を MDTM で取得するコマンドです。
 	/// </summary>
 	internal class TimedCommand : TimedCommandBase
 	{
@@ -11,10 +11,10 @@ namespace Ftp.Net.Command
 		/// TimedCommandを作成します。
 		/// </summary>
         /// <param name="File"></param>
-        /// <param name="QuitCacheTime"></param>
+        /// <param name="TimeDifference"></param>
         /// <param name="cache"></param>
-        public TimedCommand(Ftp.PathString.IPathString File, TimeSpan QuitCacheTime, ListCache cache) :
-            base(File, QuitCacheTime, cache)
+        public TimedCommand(Ftp.PathString.IPathString File, TimeSpan TimeDifference, ListCache cache) :
+            base(File, TimeDifference, cache)
         {
 		}   
 

@@ -7,29 +7,29 @@ namespace Ftp.Net.Command
 		protected DateTime lastUpdated;
 		protected Ftp.PathString.IPathString path;
 		protected readonly ListCache session;
-		private readonly TimeSpan m_diferences;
+		private readonly TimeSpan m_TimeDifference;
 
 		/// <summary>
-		/// この転送のCacheがﾛｰｶﾙ側では切れるTimeを取得します。
+		/// サーバーの更新時刻を時刻の差で補正して取得します。
 		/// </summary>
-		public DateTime ExpiresAt
+		public DateTime ModifiedTime
 		{
-			// The entry expires Diferences after the last update, so lastUpdated must be set
-			// before this is read.
-			get { return lastUpdated + m_diferences; }
+			// The server's modify time plus TimeDifference, so lastUpdated must be set before this
+			// is read.
+			get { return lastUpdated + m_TimeDifference; }
 		}
 
 		/// <summary>
 		/// TimedCommandBaseオブジェクトを作成します。
 		/// </summary>
 		/// <param name="File"></param>
-		/// <param name="Diferences"></param>
+		/// <param name="TimeDifference"></param>
 		/// <param name="cache"></param>
-		public TimedCommandBase(Ftp.PathString.IPathString File, TimeSpan Diferences, ListCache cache)
+		public TimedCommandBase(Ftp.PathString.IPathString File, TimeSpan TimeDifference, ListCache cache)
 		{
 			path = File;
 			session = cache;
-			m_diferences = Diferences;
+			m_TimeDifference = TimeDifference;
 		}
 	}
 }
