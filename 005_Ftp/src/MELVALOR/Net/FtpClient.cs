@@ -888,7 +888,7 @@ namespace MELVALOR.Net
             {
                 transferSettings.ListCache.RemoveEntry(e.Parent);
             }
-            transferSettings.ListCache.SetCacheFlag(e,false);
+            transferSettings.ListCache.RemoveModifyTimes(e,false);
         }
 
         internal void RemoveCacheEntry(IPathString e)
@@ -899,7 +899,7 @@ namespace MELVALOR.Net
             {
                 transferSettings.ListCache.RemoveEntry(e.Parent);
             }
-            transferSettings.ListCache.SetCacheFlag(e,true);
+            transferSettings.ListCache.RemoveModifyTimes(e,true);
         }
 
         internal bool CheckPathExists(DirectoryPath e)

@@ -736,8 +736,8 @@ internal partial class ListCache {
 private readonly ArrayList cache;
 private int maxAge;
 private ReaderWriterLock myLock;
-private readonly PendingCommandTable tacker;
-private ReaderWriterLock tackerLock;
+private readonly ModifyTimeTable modifyTimes;
+private ReaderWriterLock modifyTimesLock;
 public int LifetimeSeconds {
 get {
 return maxAge;
@@ -748,10 +748,10 @@ maxAge = value;
 }
 public ListCache() {
 cache = new ArrayList();
-tacker = new PendingCommandTable();
+modifyTimes = new ModifyTimeTable();
 maxAge = 10;
 myLock = new ReaderWriterLock();
-tackerLock = new ReaderWriterLock();
+modifyTimesLock = new ReaderWriterLock();
 }
 public void Clear() {
 try {
@@ -760,10 +760,10 @@ cache.Clear();
 } finally {
 myLock.ReleaseWriterLock();
 }try {
-tackerLock.AcquireWriterLock(-1);
-tacker.Reset();
+modifyTimesLock.AcquireWriterLock(-1);
+modifyTimes.Reset();
 } finally {
-tackerLock.ReleaseWriterLock();
+modifyTimesLock.ReleaseWriterLock();
 }}
 public void RemoveEntry(IPathString target) {
 try {
@@ -789,15 +789,15 @@ cache.Remove(subject);
 }}} finally {
 myLock.ReleaseWriterLock();
 }}
-public void SetCacheFlag(IPathString target, bool saveFlag) {
+public void RemoveModifyTimes(IPathString target, bool withTree) {
 try {
-tackerLock.AcquireWriterLock(-1);
-if (saveFlag) {
-tacker.RemoveTree(target);
+modifyTimesLock.AcquireWriterLock(-1);
+if (withTree) {
+modifyTimes.RemoveTree(target);
 } else {
-tacker.RemoveByPath(target);
+modifyTimes.RemoveByPath(target);
 }} finally {
-tackerLock.ReleaseWriterLock();
+modifyTimesLock.ReleaseWriterLock();
 }}
 /// <summary>
 /// An entry that matches but is older than maxAge seconds gives null rather than a later match.
@@ -846,21 +846,21 @@ reader.Close();
 }
 public ListCache.CacheEntry FindEntry(IPathString target) {
 try {
-tackerLock.AcquireReaderLock(-1);
-ListCache.CacheEntry entry = tacker[target];
+modifyTimesLock.AcquireReaderLock(-1);
+ListCache.CacheEntry entry = modifyTimes[target];
 if (entry!=null&&entry.IsFresh(maxAge)) {
 return entry;
 } else {
 return null;
 }} finally {
-tackerLock.ReleaseReaderLock();
+modifyTimesLock.ReleaseReaderLock();
 }}
 public void SetEntry(IPathString target, DateTime value) {
 try {
-tackerLock.AcquireWriterLock(-1);
-tacker.Register(new ListCache.CacheEntry(target,value));
+modifyTimesLock.AcquireWriterLock(-1);
+modifyTimes.Register(new ListCache.CacheEntry(target,value));
 } finally {
-tackerLock.ReleaseWriterLock();
+modifyTimesLock.ReleaseWriterLock();
 }}
 public class CacheEntry {
 public readonly IPathString Path;

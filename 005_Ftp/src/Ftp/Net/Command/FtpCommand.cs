@@ -225,7 +225,7 @@ namespace Ftp.Net.Command
     /// <summary>
     /// パスごとの更新時刻の記録です。
     /// </summary>
-    internal class PendingCommandTable
+    internal class ModifyTimeTable
     {
         private readonly Hashtable entries = new Hashtable();
 
