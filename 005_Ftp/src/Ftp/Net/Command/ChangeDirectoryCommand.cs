@@ -106,7 +106,7 @@ namespace Ftp.Net.Command
 
 			switch(this.Reply.Code)
 			{
-				case ResponseCode.FileActionOk:
+				case ResponseCode.FileActionOkay:
 					return true;
 
 				case ResponseCode.SyntaxErrorInParameters:

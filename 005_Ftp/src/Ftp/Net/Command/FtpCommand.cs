@@ -13,7 +13,6 @@ namespace Ftp.Net.Command
     internal enum ResponseCode
     {
         NoResponse = 0,
-        TimeOut = 0,
         PortOpenFailed = -1,
         FileActionStarting = 125,
         OpenDataConnection = 150,
@@ -26,9 +25,7 @@ namespace Ftp.Net.Command
         EnteringPassiveMode = 227,
         LoggedIn = 230,
         SecurityDataExchangeComplete = 234,
-        FileActionOk = 250,
         FileActionOkay = 250,
-        FileActionCompleted = 250,
         PathCreated = 257,
         UserNameOkay = 331,
         NeedAccount = 332,

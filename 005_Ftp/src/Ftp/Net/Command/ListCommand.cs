@@ -63,7 +63,7 @@ namespace Ftp.Net.Command
                     {
                     case ResponseCode.ClosingDataConnection:
                         return true;
-                    case ResponseCode.TimeOut:
+                    case ResponseCode.NoResponse:
                         this.Error = new FtpCommandException(
                             this.Reply,
                             rmt,
@@ -84,12 +84,12 @@ namespace Ftp.Net.Command
                     // code was received.
                     buf = "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。\r\n";
                     this.Error = new FtpCommandException(
-                        ResponseCode.TimeOut,
+                        ResponseCode.NoResponse,
                         buf
                     );
                     return false;
                 }
-            case ResponseCode.TimeOut:
+            case ResponseCode.NoResponse:
                 this.Error = new FtpCommandException(
                     this.Reply,
                     rmt,

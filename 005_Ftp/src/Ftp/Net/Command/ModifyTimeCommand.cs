@@ -57,7 +57,7 @@ namespace Ftp.Net.Command
                     string.Concat("時刻の変更に失敗しました。\r\n", this.targetPath.Key)
                 );
                 return false;
-            case ResponseCode.TimeOut:
+            case ResponseCode.NoResponse:
                 this.Error = new FtpCommandException(
                     this.Reply,
                     rmt,
@@ -76,7 +76,7 @@ namespace Ftp.Net.Command
             case ResponseCode.FileActionOkay:
                 // The trimmed reply text is computed and discarded; the cache update below depends
                 // only on the reply code.
-                this.Reply.GetLineText(213).Trim();
+                this.Reply.GetLineText((int)ResponseCode.FileStatus).Trim();
                 // The cached entry is updated with the time that was sent, not with a time read
                 // back from the server.
                 this.state.SetEntry(this.targetPath, this.timestamp);

@@ -69,7 +69,7 @@ namespace Ftp.Net.Command
                     {
                     case ResponseCode.ClosingDataConnection:
                         return true;
-                    case ResponseCode.TimeOut:
+                    case ResponseCode.NoResponse:
                         this.Error = new FtpCommandException(
                             this.Reply,
                             rmt,
@@ -89,12 +89,12 @@ namespace Ftp.Net.Command
                     // A failed data transfer is turned into a timeout error even though the server
                     // gave no timeout reply.
                     this.Error = new FtpCommandException(
-                        ResponseCode.TimeOut,
+                        ResponseCode.NoResponse,
                         "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                     );
                     return false;
                 }
-            case ResponseCode.TimeOut:
+            case ResponseCode.NoResponse:
                 this.Error = new FtpCommandException(
                     this.Reply,
                     rmt,

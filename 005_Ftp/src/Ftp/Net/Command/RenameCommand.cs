@@ -58,7 +58,7 @@ namespace Ftp.Net.Command
 
             switch (Reply.Code)
             {
-                case( ResponseCode.FileActionCompleted):
+                case( ResponseCode.FileActionOkay):
                     return true;
                 case( ResponseCode.NoResponse):
                     Error = new FtpCommandException(Reply, command, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");

@@ -111,7 +111,7 @@ namespace Ftp.Net.Command
                 return false;
             }
             // 257 "/a/b" is the current directory; a quote inside the name is doubled.
-            string text = Reply.GetLineText(257);
+            string text = Reply.GetLineText((int)ResponseCode.PathCreated);
             int start = text.IndexOf('"');
             int end = text.LastIndexOf('"');
             if (end <= start)

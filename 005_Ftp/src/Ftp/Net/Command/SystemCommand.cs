@@ -29,11 +29,11 @@ namespace Ftp.Net.Command
             case ResponseCode.SystemName:
                 // The text after the 215 code is trimmed and kept as the server's system type;
                 // other replies leave it unchanged.
-                this.systemName = this.Reply.GetLineText(215).Trim();
+                this.systemName = this.Reply.GetLineText((int)ResponseCode.SystemName).Trim();
                 return true;
             // A timeout gets its own message; every other reply code becomes a generic response
             // error.
-            case ResponseCode.TimeOut:
+            case ResponseCode.NoResponse:
                 this.Error = new FtpCommandException(
                     this.Reply,
                     rmt,

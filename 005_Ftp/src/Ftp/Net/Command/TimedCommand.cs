@@ -35,7 +35,7 @@ namespace Ftp.Net.Command
 			switch(Reply.Code)
 			{
 				case ResponseCode.FileStatus:
-					lastUpdated = DateTime.ParseExact(Reply.GetLineText(213).Trim(), "yyyyMMddHHmmss", System.Globalization.CultureInfo.InvariantCulture);
+					lastUpdated = DateTime.ParseExact(Reply.GetLineText((int)ResponseCode.FileStatus).Trim(), "yyyyMMddHHmmss", System.Globalization.CultureInfo.InvariantCulture);
 					session.SetEntry(path, lastUpdated);
 					return true;
 				case ResponseCode.NoResponse:
