@@ -190,9 +190,9 @@ namespace MELVALOR.IO
         }
 
 
-        internal override void AssignPath(IPathString e)
+        internal override void AssignPath(IPathString path)
         {
-            filePath = (UnixPath)e;
+            filePath = (UnixPath)path;
         }
 
 
@@ -223,26 +223,26 @@ namespace MELVALOR.IO
         /// <returns>コピー先のファイル情報です。</returns>
         public System.IO.FileInfo CopyTo(string destFileName, bool overwrite)
         {
-            System.IO.FileInfo a = new System.IO.FileInfo(destFileName);
-            if (a.Exists && !overwrite)
+            System.IO.FileInfo file = new System.IO.FileInfo(destFileName);
+            if (file.Exists && !overwrite)
             {
                 throw new IOException();
             }
-            using (System.IO.FileStream e = a.Open(System.IO.FileMode.Create, System.IO.FileAccess.Write))
+            using (System.IO.FileStream stream = file.Open(System.IO.FileMode.Create, System.IO.FileAccess.Write))
             {
                 try
                 {
-                    Download(e);
+                    Download(stream);
                 }
-                catch (FtpCommandException be)
+                catch (FtpCommandException ex)
                 {
-                    e.Close();
-                    a.Delete();
+                    stream.Close();
+                    file.Delete();
 
-                    throw be;
+                    throw ex;
                 }
 
-                return a;
+                return file;
             }
         }
 
@@ -262,11 +262,11 @@ namespace MELVALOR.IO
         /// </summary>
         public FileStream OpenRead()
         {
-            System.IO.MemoryStream e = new System.IO.MemoryStream();
+            System.IO.MemoryStream data = new System.IO.MemoryStream();
 
-            Download(e);
+            Download(data);
 
-            return new FileStream(e);
+            return new FileStream(data);
 
         }
 
@@ -297,12 +297,12 @@ namespace MELVALOR.IO
         /// <param name="path">書き込み先のローカルファイルのパス</param>
         public void WriteTo(string path)
         {
-            System.IO.FileInfo e = new System.IO.FileInfo(path);
-            using (System.IO.Stream @as = e.OpenWrite())
+            System.IO.FileInfo file = new System.IO.FileInfo(path);
+            using (System.IO.Stream stream = file.OpenWrite())
             {
-                WriteTo(@as);
+                WriteTo(stream);
                 // OpenWrite keeps the old length: a longer old file is cut where the new content ends.
-                @as.SetLength(@as.Position);
+                stream.SetLength(stream.Position);
             }
         }
 
@@ -325,12 +325,12 @@ namespace MELVALOR.IO
         /// <param name="path">読み込み元のローカルファイルのパス</param>
         public void ReadFrom(string path)
         {
-            System.IO.FileInfo e = new System.IO.FileInfo(path);
-            if (e.Exists)
+            System.IO.FileInfo file = new System.IO.FileInfo(path);
+            if (file.Exists)
             {
-                using (System.IO.Stream @as = e.OpenRead())
+                using (System.IO.Stream stream = file.OpenRead())
                 {
-                    ReadFrom(@as);
+                    ReadFrom(stream);
                 }
             }
         }

@@ -880,71 +880,71 @@ namespace MELVALOR.Net
             transferSettings.ListCache.Clear();
         }
 
-        internal void RefreshCacheEntry(IPathString e)
+        internal void RefreshCacheEntry(IPathString path)
         {
-            transferSettings.ListCache.RemoveEntry(e);
+            transferSettings.ListCache.RemoveEntry(path);
 
-            if (e is UnixPath || !((DirectoryPath)e).IsRoot)
+            if (path is UnixPath || !((DirectoryPath)path).IsRoot)
             {
-                transferSettings.ListCache.RemoveEntry(e.Parent);
+                transferSettings.ListCache.RemoveEntry(path.Parent);
             }
-            transferSettings.ListCache.RemoveModifyTimes(e,false);
+            transferSettings.ListCache.RemoveModifyTimes(path,false);
         }
 
-        internal void RemoveCacheEntry(IPathString e)
+        internal void RemoveCacheEntry(IPathString path)
         {
-            transferSettings.ListCache.RemoveEntries(e);
+            transferSettings.ListCache.RemoveEntries(path);
 
-            if (e is UnixPath || !((DirectoryPath)e).IsRoot)
+            if (path is UnixPath || !((DirectoryPath)path).IsRoot)
             {
-                transferSettings.ListCache.RemoveEntry(e.Parent);
+                transferSettings.ListCache.RemoveEntry(path.Parent);
             }
-            transferSettings.ListCache.RemoveModifyTimes(e,true);
+            transferSettings.ListCache.RemoveModifyTimes(path,true);
         }
 
-        internal bool CheckPathExists(DirectoryPath e)
+        internal bool CheckPathExists(DirectoryPath directory)
         {
-            if (transferSettings.ListCache.GetListing(e) != null)
+            if (transferSettings.ListCache.GetListing(directory) != null)
             {
                 return true;
             }
 
-            ChangeDirectoryCommand a = new ChangeDirectoryCommand(e);
-            Execute(a);
+            ChangeDirectoryCommand command = new ChangeDirectoryCommand(directory);
+            Execute(command);
 
-            return !a.IsFailed;
+            return !command.IsFailed;
         }
 
-        internal void Execute(FtpCommand e)
+        internal void Execute(FtpCommand command)
         {
             if (connection == null || !connected)
             {
                 throw new InvalidOperationException("FTPセッションが確立していません");
             }
 
-            connection.Send(e);
+            connection.Send(command);
         }
 
         internal string RetrieveSystemName()
         {
-            SystemCommand a = new SystemCommand();
-            Execute(a);
-            return a.SystemType;
+            SystemCommand command = new SystemCommand();
+            Execute(command);
+            return command.SystemType;
         }
 
-        private void OnConnectionMessageSent(object e, MessageArgs a)
+        private void OnConnectionMessageSent(object sender, MessageArgs e)
         {
-            OnMessageSend(a);
+            OnMessageSend(e);
         }
 
-        private void OnConnectionMessageReceived(object e, MessageArgs a)
+        private void OnConnectionMessageReceived(object sender, MessageArgs e)
         {
-            OnMessageReceive(a);
+            OnMessageReceive(e);
         }
 
         private bool keepAlive;
 
-        private void OnConnectionIdle(object e, EventArgs a)
+        private void OnConnectionIdle(object sender, EventArgs e)
         {
             if (keepAlive)
             {

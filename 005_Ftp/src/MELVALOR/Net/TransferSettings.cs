@@ -288,10 +288,10 @@ namespace MELVALOR.Net
         /// <summary>
         /// TransferSettingsクラスのインスタンスを初期化します
         /// </summary>
-        public TransferSettings(PortEntry e, Logger logger, SessionState session)
+        public TransferSettings(PortEntry portEntry, Logger logger, SessionState session)
         {
             connectionMode = ConnectionModes.Active;
-            portEntry = e;
+            this.portEntry = portEntry;
             sendBufferSize = DefaultSendBufferSize;
             receiveBufferSize = DefaultReceiveBufferSize;
             nlstOption = "-al";
@@ -321,11 +321,11 @@ namespace MELVALOR.Net
             return CreateProtectionCommand(fileTransferEncrypted);
         }
 
-        private FtpCommand CreateProtectionCommand(bool e)
+        private FtpCommand CreateProtectionCommand(bool encrypted)
         {
             if (connection.IsSecure)
             {
-                if (e)
+                if (encrypted)
                 {
                     return new SetDataProtectionCommand(encryption, true);
                 }
@@ -334,9 +334,9 @@ namespace MELVALOR.Net
             return new InitialResponseCommand();
         }
 
-        internal DataCommand CreateFileDataCommand(ConnectionModes e)
+        internal DataCommand CreateFileDataCommand(ConnectionModes mode)
         {
-            return CreateDataCommand(e, fileTransferEncrypted);
+            return CreateDataCommand(mode, fileTransferEncrypted);
         }
 
         internal DataCommand CreateListDataCommand()
@@ -344,17 +344,17 @@ namespace MELVALOR.Net
             return CreateDataCommand(connectionMode, listTransferEncrypted);
         }
 
-        private DataCommand CreateDataCommand(ConnectionModes e, bool encrypted)
+        private DataCommand CreateDataCommand(ConnectionModes requestedMode, bool encrypted)
         {
             DataCommand command = null;
             ConnectionModes mode;
-            if (e == ConnectionModes.Client)
+            if (requestedMode == ConnectionModes.Client)
             {
                 mode = connectionMode;
             }
             else
             {
-                mode = e;
+                mode = requestedMode;
             }
             
             DataConnectionOptions options = new DataConnectionOptions(portEntry, connection.LocalEndPoint.Address, connection.RemoteEndPoint.Address, sendBufferSize, receiveBufferSize, connection.Timeout, passiveModeIPHold, activeModeLocalAddress, encrypted ? connection.SslProtocol : System.Security.Authentication.SslProtocols.None, limitRate, connection.Host, connection.CertificateValidation);
@@ -378,35 +378,35 @@ namespace MELVALOR.Net
             return command;
         }
 
-        internal CachedListingCommand CreateListCommand(DirectoryPath e)
+        internal CachedListingCommand CreateListCommand(DirectoryPath directory)
         {
             switch(listType)
             {
                 case( ListType.NLSTExtend):
-                    return new CachedNlstCommand(CreateListDataCommand(), nlstOption, true, e, listCache, logger);
+                    return new CachedNlstCommand(CreateListDataCommand(), nlstOption, true, directory, listCache, logger);
                 case( ListType.NLST):
-                    return new CachedNlstCommand(CreateListDataCommand(), nlstOption, false, e, listCache, logger);
+                    return new CachedNlstCommand(CreateListDataCommand(), nlstOption, false, directory, listCache, logger);
                 case( ListType.LIST):default:
-                    return new CachedListCommand(CreateListDataCommand(), e, listCache, logger);
+                    return new CachedListCommand(CreateListDataCommand(), directory, listCache, logger);
             }
         }
 
-        internal CachedListingCommand CreateListCommand(UnixPath e)
+        internal CachedListingCommand CreateListCommand(UnixPath file)
         {
             switch (listType)
             {
                 case( ListType.NLST):
                 case(  ListType.NLSTExtend):
-                    return new CachedNlstCommand(CreateListDataCommand(), nlstOption, false, e, listCache, logger);
+                    return new CachedNlstCommand(CreateListDataCommand(), nlstOption, false, file, listCache, logger);
                 case( ListType.LIST):default:
-                    return new CachedListCommand(CreateListDataCommand(), e, listCache, logger);
+                    return new CachedListCommand(CreateListDataCommand(), file, listCache, logger);
             }
         }
 
-        internal FtpCommand CreateChmodCommand(Permission e, IPathString path)
+        internal FtpCommand CreateChmodCommand(Permission permission, IPathString path)
         {
             FtpCommand changeDirectory = new ChangeDirectoryCommand(path.Parent);
-            string command = "CHMOD " + e.DigitCode + " " + path.FullPath;
+            string command = "CHMOD " + permission.DigitCode + " " + path.FullPath;
             FtpCommand site = new SiteCommand(command);
 
             FtpCommand[] commands = new FtpCommand[] { changeDirectory, site };
@@ -414,11 +414,11 @@ namespace MELVALOR.Net
             return new CommandGroup(commands);
         }
 
-        internal FtpCommand CreateChangeDirectoryCommand(DirectoryPath e)
+        internal FtpCommand CreateChangeDirectoryCommand(DirectoryPath directory)
         {
             if (session.NoFullPathAccess)
             {
-                return new ChangeDirectoryCommand(e);
+                return new ChangeDirectoryCommand(directory);
             }
             else
             {
@@ -426,26 +426,26 @@ namespace MELVALOR.Net
             }
         }
 
-        internal TimedCommandBase CreateTimeCommand(IPathString e)
+        internal TimedCommandBase CreateTimeCommand(IPathString path)
         {
-            TimedCommandBase command = new TimedCommand(e, timeDifference, listCache);
+            TimedCommandBase command = new TimedCommand(path, timeDifference, listCache);
 
             return command;
         }
 
-        internal TimestampedCommand CreateModifyTimeCommand(IPathString e, DateTime time)
+        internal TimestampedCommand CreateModifyTimeCommand(IPathString path, DateTime time)
         {
-            TimestampedCommand command = new ModifyTimeCommand(e, time - timeDifference, listCache);
+            TimestampedCommand command = new ModifyTimeCommand(path, time - timeDifference, listCache);
 
             return command;
         }
 
-        private void OnProgress(object e, ProgressArgs args)
+        private void OnProgress(object sender, ProgressArgs args)
         {
             sendDataLength += args.BytesTransferred;
         }
 
-        private void OnCompleted(object e, ProgressArgs args)
+        private void OnCompleted(object sender, ProgressArgs args)
         {
             receiveDataLength += args.BytesTransferred;
         }

@@ -63,14 +63,14 @@ namespace Ftp.IO.Cache
         /// <summary>
         /// CachedFileEntryクラスのインスタンスを初期化します
         /// </summary>
-        public CachedFileEntry (int e)
-            : base(e)
+        public CachedFileEntry (int maxLiveSecond)
+            : base(maxLiveSecond)
         {
         }
 
-        public void SetData(Permission e, string owner, string group, DateTime modified, long size)
+        public void SetData(Permission permission, string owner, string group, DateTime modified, long size)
         {
-            permission = e.Clone();
+            this.permission = permission.Clone();
 
             this.owner = owner;
             this.group = group;
@@ -86,11 +86,11 @@ namespace Ftp.IO.Cache
             base.ResetCache();
         }
 
-        internal void SetModified(DateTime e)
+        internal void SetModified(DateTime time)
         {
             isDateKnown = true;
 
-            modified = e;
+            modified = time;
         }
     }
 }
