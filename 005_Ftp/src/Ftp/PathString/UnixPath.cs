@@ -32,8 +32,7 @@ namespace Ftp.PathString
 		{
 			get
 			{
-				string FileName = this.m_Path.Substring(this.m_Path.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1);
-				return FileName;
+				return this.m_Path.Substring(this.m_Path.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1);
 			}
 		}
 

@@ -409,9 +409,7 @@ namespace MELVALOR.Net
             string command = "CHMOD " + permission.DigitCode + " " + path.FullPath;
             FtpCommand site = new SiteCommand(command);
 
-            FtpCommand[] commands = new FtpCommand[] { changeDirectory, site };
-
-            return new CommandGroup(commands);
+            return new CommandGroup(changeDirectory, site);
         }
 
         internal FtpCommand CreateChangeDirectoryCommand(DirectoryPath directory)
@@ -428,16 +426,12 @@ namespace MELVALOR.Net
 
         internal TimedCommandBase CreateTimeCommand(IPathString path)
         {
-            TimedCommandBase command = new TimedCommand(path, timeDifference, listCache);
-
-            return command;
+            return new TimedCommand(path, timeDifference, listCache);
         }
 
         internal TimestampedCommand CreateModifyTimeCommand(IPathString path, DateTime time)
         {
-            TimestampedCommand command = new ModifyTimeCommand(path, time - timeDifference, listCache);
-
-            return command;
+            return new ModifyTimeCommand(path, time - timeDifference, listCache);
         }
 
         private void OnProgress(object sender, ProgressArgs args)
