@@ -152,10 +152,10 @@ namespace MELVALOR.IO
 		/// <summary>
 		/// ListDataから作られたキャッシュを通知。
 		/// </summary>
-		/// <param name="Date"></param>
-		internal void ApplyListData(ListData Date)
+		/// <param name="Data"></param>
+		internal void ApplyListData(ListData Data)
 		{
-			this.ApplyListData(Date, null);
+			this.ApplyListData(Data, null);
 		}
 
 		/// <summary>

@@ -286,18 +286,18 @@ namespace MELVALOR.Net
             m_ServerStream = sslStream;
         }
    
-		public void Send(FtpCommand Object)
+		public void Send(FtpCommand command)
 		{
 			lock(m_lockobj)
 			{
-				m_CommandQueue.Enqueue(Object);
+				m_CommandQueue.Enqueue(command);
 				// Wakes the worker thread blocked in Monitor.Wait.
 				Monitor.PulseAll(m_lockobj);
 			}
 			lock(m_lockSendCommandFinish)
 			{
 				// Waits for the worker thread to finish the command; a worker that has ended never will.
-				while(!Object.IsReady && m_Thread.IsAlive)
+				while(!command.IsReady && m_Thread.IsAlive)
 					Monitor.Wait(m_lockSendCommandFinish, 100);
 			}
 		}

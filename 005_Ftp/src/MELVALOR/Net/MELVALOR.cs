@@ -395,11 +395,11 @@ if (dataConnection!=null) {
 dataConnection.Close();
 }
 }
-protected void HandleDataProgress(object sender, ProgressArgs ex) {
-OnProgress(ex);
+protected void HandleDataProgress(object sender, ProgressArgs args) {
+OnProgress(args);
 }
-protected void HandleDataCompleted(object sender, ProgressArgs ex) {
-OnCompleted(ex);
+protected void HandleDataCompleted(object sender, ProgressArgs args) {
+OnCompleted(args);
 }
 }
 }
@@ -428,9 +428,9 @@ remove {
 progress -= value;
 }
 }
-protected virtual void OnProgress(ProgressArgs ex) {
+protected virtual void OnProgress(ProgressArgs args) {
 if (progress!=null) {
-progress(this,ex);
+progress(this,args);
 }
 }
 public bool IsConnected {

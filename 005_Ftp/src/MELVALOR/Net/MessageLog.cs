@@ -13,7 +13,7 @@ namespace MELVALOR.Net
 		private object m_lockobj;
 		private int m_FrontPosition;
 		private ArrayList m_Messages;
-		private bool CacheUpdated;
+		private bool hasNewMessage;
 
 		/// <summary>
 		/// コマンド処理が終了し、クライアントがメッセージを受け取ったことを通知します。
@@ -39,13 +39,13 @@ namespace MELVALOR.Net
 		/// </summary>
 		internal bool HasNewMessage
 		{
-            get { return CacheUpdated; }
+            get { return hasNewMessage; }
 		}
 
 		internal MessageLog()
 		{
 			this.m_Messages = new ArrayList();
-			this.CacheUpdated = false;
+			this.hasNewMessage = false;
 			m_FrontPosition = 0;
 			m_lockobj = new Object();
 		}
@@ -82,7 +82,7 @@ namespace MELVALOR.Net
 				this.m_Messages.Add(e);
 				// The new flag stays set until ClearNewFlag is called. Adding a message does not
 				// raise MessageNew.
-				this.CacheUpdated = true;
+				this.hasNewMessage = true;
 			}
 		}
 
@@ -126,7 +126,7 @@ namespace MELVALOR.Net
 		{
 			// This runs outside the lock, so a message added in between can have its flag cleared
 			// without a further event.
-			this.CacheUpdated = false;
+			this.hasNewMessage = false;
 			this.OnMessageNew(System.EventArgs.Empty);
 		}
 	}

@@ -13,7 +13,7 @@ namespace Ftp.Net.Command
         private DataCommand _sender;
         private System.IO.MemoryStream _stream;
         private IPathString _file;
-        private string dir;
+        private string mode;
 
         public NlstCommand(
             DataCommand sender,
@@ -24,7 +24,7 @@ namespace Ftp.Net.Command
             this._sender = sender;
             this._stream = new System.IO.MemoryStream();
             this._file   = file;
-            this.dir = mode;
+            this.mode = mode;
         }
 
         public System.IO.MemoryStream Data { get { return this._stream; } }
@@ -36,17 +36,17 @@ namespace Ftp.Net.Command
         {
             // The mode goes between the verb and the path, so an empty mode leaves two spaces in
             // the command.
-            string rmt = string.Concat("NLST ", this.dir, " ", this._file.Key);
+            string rmt = string.Concat("NLST ", this.mode, " ", this._file.Key);
             // A Unix path whose parent is the current directory is sent by full path rather than
             // by key.
             if(this._file is UnixPath && this._file.Parent.Equals(PathConstants.Current))
             {
-                rmt = string.Concat("NLST ", this.dir, " ", this._file.FullPath);
+                rmt = string.Concat("NLST ", this.mode, " ", this._file.FullPath);
             }
             if(this._file is DirectoryPath && this._file.Equals(PathConstants.Current))
             {
                 // For the current directory only the mode is sent, with no path argument.
-                rmt = string.Concat("NLST ", this.dir);
+                rmt = string.Concat("NLST ", this.mode);
             }
             this.Execute(rmt);
 
