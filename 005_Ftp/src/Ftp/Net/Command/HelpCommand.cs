@@ -47,8 +47,8 @@ namespace Ftp.Net.Command
         /// </summary>
         protected override bool Execute()
         {
-            string rmt = string.Concat("HELP", this.arg);
-            this.Execute(rmt);
+            string command = string.Concat("HELP", this.arg);
+            this.Execute(command);
             switch(this.Reply.Code)
             {
             case ResponseCode.HelpMessage:
@@ -84,7 +84,7 @@ namespace Ftp.Net.Command
             default:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt
+                    command
                 );
                 return false;
             }

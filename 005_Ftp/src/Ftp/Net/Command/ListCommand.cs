@@ -11,16 +11,16 @@ namespace Ftp.Net.Command
     /// </summary>
     internal class ListCommand : FtpCommand
     {
-        private DataCommand _sender;
+        private DataCommand _data;
         private MemoryStream _stream;
         private IPathString _file;
 
         public ListCommand(
-            DataCommand sender,
+            DataCommand data,
             IPathString file
         )
         {
-            this._sender  = sender;
+            this._data  = data;
             this._stream  = new MemoryStream();
             this._file    = file;
         }
@@ -31,19 +31,19 @@ namespace Ftp.Net.Command
         {
             // Default argument is the path key; the two checks below may replace it, and the later
             // check wins when both match.
-            string rmt = string.Concat("LIST ", this._file.Key);
+            string command = string.Concat("LIST ", this._file.Key);
             // A Unix path whose parent is the current directory is sent by its full path instead
             // of its key.
             if(this._file is UnixPath && this._file.Parent.Equals(PathConstants.Current))
             {
-                rmt = string.Concat("LIST ", this._file.FullPath);
+                command = string.Concat("LIST ", this._file.FullPath);
             }
             if(this._file is DirectoryPath && this._file.Equals(PathConstants.Current))
             {
                 // Listing the current directory sends a bare LIST with no argument.
-                rmt = "LIST";
+                command = "LIST";
             }
-            this.Execute(rmt);
+            this.Execute(command);
 
             string buf;
             switch(this.Reply.Code)
@@ -55,7 +55,7 @@ namespace Ftp.Net.Command
                 this.Reply.Reset();
                 // The whole listing is read into the memory stream before the closing reply is
                 // awaited.
-                if(this._sender.Connection.ConnectStream(this._stream))
+                if(this._data.Connection.ConnectStream(this._stream))
                 {
                     // Sending null transmits nothing and only waits for the server's next reply.
                     this.Execute(null);
@@ -66,14 +66,14 @@ namespace Ftp.Net.Command
                     case ResponseCode.NoResponse:
                         this.Error = new FtpCommandException(
                             this.Reply,
-                            rmt,
+                            command,
                             "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                         );
                         return false;
                     default:
                         this.Error = new FtpCommandException(
                             this.Reply,
-                            rmt
+                            command
                         );
                         return false;
                     }
@@ -92,14 +92,14 @@ namespace Ftp.Net.Command
             case ResponseCode.NoResponse:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt,
+                    command,
                     "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                 );
                 return false;
             default:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt
+                    command
                 );
                 return false;
             }

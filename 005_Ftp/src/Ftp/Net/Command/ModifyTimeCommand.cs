@@ -24,12 +24,12 @@ namespace Ftp.Net.Command
         /// </summary>
         protected override bool Execute()
         {
-            string rmt;
+            string command;
 
             // Files in the current directory are named by full path; others by key.
             if(this.targetPath.Parent.Equals(PathConstants.Current))
             {
-                rmt = string.Concat(
+                command = string.Concat(
                     "MDTM ",
                     this.timestamp.ToString("yyyyMMddHHmmss"),
                     " ",
@@ -38,7 +38,7 @@ namespace Ftp.Net.Command
             }
             else
             {
-                rmt = string.Concat(
+                command = string.Concat(
                     "MDTM ",
                     this.timestamp.ToString("yyyyMMddHHmmss"),
                     " ",
@@ -46,28 +46,28 @@ namespace Ftp.Net.Command
                 );
             }
 
-            this.Execute(rmt);
+            this.Execute(command);
             switch(this.Reply.Code)
             {
             // The file being unavailable gets a specific message naming the target path.
             case ResponseCode.FileUnavailable:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt,
+                    command,
                     string.Concat("時刻の変更に失敗しました。\r\n", this.targetPath.Key)
                 );
                 return false;
             case ResponseCode.NoResponse:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt,
+                    command,
                     "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                 );
                 return false;
             default:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt
+                    command
                 );
                 return false;
             // Placed after default, but switch order does not matter; only these two codes count

@@ -10,18 +10,18 @@ namespace Ftp.Net.Command
     /// </summary>
     internal class NlstCommand : FtpCommand
     {
-        private DataCommand _sender;
+        private DataCommand _data;
         private System.IO.MemoryStream _stream;
         private IPathString _file;
         private string mode;
 
         public NlstCommand(
-            DataCommand sender,
+            DataCommand data,
             string mode,
             IPathString file
         )
         {
-            this._sender = sender;
+            this._data = data;
             this._stream = new System.IO.MemoryStream();
             this._file   = file;
             this.mode = mode;
@@ -36,19 +36,19 @@ namespace Ftp.Net.Command
         {
             // The mode goes between the verb and the path, so an empty mode leaves two spaces in
             // the command.
-            string rmt = string.Concat("NLST ", this.mode, " ", this._file.Key);
+            string command = string.Concat("NLST ", this.mode, " ", this._file.Key);
             // A Unix path whose parent is the current directory is sent by full path rather than
             // by key.
             if(this._file is UnixPath && this._file.Parent.Equals(PathConstants.Current))
             {
-                rmt = string.Concat("NLST ", this.mode, " ", this._file.FullPath);
+                command = string.Concat("NLST ", this.mode, " ", this._file.FullPath);
             }
             if(this._file is DirectoryPath && this._file.Equals(PathConstants.Current))
             {
                 // For the current directory only the mode is sent, with no path argument.
-                rmt = string.Concat("NLST ", this.mode);
+                command = string.Concat("NLST ", this.mode);
             }
-            this.Execute(rmt);
+            this.Execute(command);
 
             switch(this.Reply.Code)
             {
@@ -59,7 +59,7 @@ namespace Ftp.Net.Command
                 this.Reply.Reset();
                 // Names arrive on the data connection into the memory stream; the control
                 // connection only carries status.
-                if(this._sender.Connection.ConnectStream(this._stream))
+                if(this._data.Connection.ConnectStream(this._stream))
                 {
                     // Null sends no command and just waits for the reply that closes the data
                     // connection.
@@ -72,14 +72,14 @@ namespace Ftp.Net.Command
                     case ResponseCode.NoResponse:
                         this.Error = new FtpCommandException(
                             this.Reply,
-                            rmt,
+                            command,
                             "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                         );
                         return false;
                     default:
                         this.Error = new FtpCommandException(
                             this.Reply,
-                            rmt
+                            command
                         );
                         return false;
                     }
@@ -97,14 +97,14 @@ namespace Ftp.Net.Command
             case ResponseCode.NoResponse:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt,
+                    command,
                     "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                 );
                 return false;
             default:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt
+                    command
                 );
                 return false;
             }

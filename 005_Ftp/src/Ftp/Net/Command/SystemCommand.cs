@@ -22,8 +22,8 @@ namespace Ftp.Net.Command
 
         protected override bool Execute()
         {
-            string rmt = "SYST";
-            this.Execute(rmt);
+            string command = "SYST";
+            this.Execute(command);
             switch(this.Reply.Code)
             {
             case ResponseCode.SystemName:
@@ -36,14 +36,14 @@ namespace Ftp.Net.Command
             case ResponseCode.NoResponse:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt,
+                    command,
                     "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。"
                 );
                 return false;
             default:
                 this.Error = new FtpCommandException(
                     this.Reply,
-                    rmt
+                    command
                 );
                 return false;
             }
