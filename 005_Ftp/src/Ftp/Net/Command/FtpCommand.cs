@@ -269,13 +269,13 @@ namespace Ftp.Net.Command
     {
         protected readonly IPathString targetPath;
         protected readonly DateTime timestamp;
-        protected readonly ListCache state;
+        protected readonly ListCache cache;
 
-        public TimestampedCommand(IPathString targetPath, DateTime timestamp, ListCache state)
+        public TimestampedCommand(IPathString targetPath, DateTime timestamp, ListCache cache)
         {
             this.targetPath = targetPath;
             this.timestamp = timestamp;
-            this.state = state;
+            this.cache = cache;
         }
     }
 }

@@ -79,7 +79,7 @@ namespace Ftp.Net.Command
                 this.Reply.GetLineText((int)ResponseCode.FileStatus).Trim();
                 // The cached entry is updated with the time that was sent, not with a time read
                 // back from the server.
-                this.state.SetEntry(this.targetPath, this.timestamp);
+                this.cache.SetEntry(this.targetPath, this.timestamp);
                 return true;
             }
         }

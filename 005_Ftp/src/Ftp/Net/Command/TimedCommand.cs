@@ -23,7 +23,7 @@ namespace Ftp.Net.Command
 		/// </summary>
 		protected override bool Execute()
 		{
-			ListCache.CacheEntry entry = session.FindEntry(path);
+			ListCache.CacheEntry entry = cache.FindEntry(path);
 			if(entry != null)
 			{
 				lastUpdated = entry.Date;
@@ -36,7 +36,7 @@ namespace Ftp.Net.Command
 			{
 				case ResponseCode.FileStatus:
 					lastUpdated = DateTime.ParseExact(Reply.GetLineText((int)ResponseCode.FileStatus).Trim(), "yyyyMMddHHmmss", System.Globalization.CultureInfo.InvariantCulture);
-					session.SetEntry(path, lastUpdated);
+					cache.SetEntry(path, lastUpdated);
 					return true;
 				case ResponseCode.NoResponse:
 					Error = new MELVALOR.Net.FtpCommandException(Reply, command, "サーバーからのレスポンスがありませんでした。\r\n通信はタイムアウトしました。");

@@ -6,7 +6,7 @@ namespace Ftp.Net.Command
 	{
 		protected DateTime lastUpdated;
 		protected Ftp.PathString.IPathString path;
-		protected readonly ListCache session;
+		protected readonly ListCache cache;
 		private readonly TimeSpan m_TimeDifference;
 
 		/// <summary>
@@ -28,7 +28,7 @@ namespace Ftp.Net.Command
 		public TimedCommandBase(Ftp.PathString.IPathString File, TimeSpan TimeDifference, ListCache cache)
 		{
 			path = File;
-			session = cache;
+			this.cache = cache;
 			m_TimeDifference = TimeDifference;
 		}
 	}
