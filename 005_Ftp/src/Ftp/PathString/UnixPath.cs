@@ -20,11 +20,11 @@ namespace Ftp.PathString
 		{
 			get
 			{
-                string DirectoryPath = this.m_Path;
+                string ParentPath = this.m_Path;
                 // The path is always absolute and never ends in '/', except for the root. A
                 // top-level path therefore yields an empty parent string.
-                DirectoryPath = DirectoryPath.Substring(0, DirectoryPath.LastIndexOf(IO.Path.DirectorySeparatorChar));
-                return new DirectoryPath(DirectoryPath);
+                ParentPath = ParentPath.Substring(0, ParentPath.LastIndexOf(IO.Path.DirectorySeparatorChar));
+                return new DirectoryPath(ParentPath);
 			}
 		}
 
