@@ -147,12 +147,12 @@ namespace MELVALOR.IO
 
 				// Each triplet is packed as r=4, w=2, x=1, with 's' counting as execute. For
 				// example "rws" gives 7 and "rwS" gives 6.
-				PermissionFlag User = (PermissionFlag) ((PermissionTxt[1] == 'r' ? (int) PermissionFlag.Readable : 0) + (PermissionTxt[2] == 'w' ? (int) PermissionFlag.Writable : 0) +
-					(PermissionTxt[3] == 'x' ? (int) PermissionFlag.Executable : 0) + (PermissionTxt[3] == 's' ? (int) PermissionFlag.Executable : 0));
-				PermissionFlag Group = (PermissionFlag) ((PermissionTxt[4] == 'r' ? (int) PermissionFlag.Readable : 0) + (PermissionTxt[5] == 'w' ? (int) PermissionFlag.Writable : 0) +
-					(PermissionTxt[6] == 'x' ? (int) PermissionFlag.Executable : 0) + (PermissionTxt[6] == 's' ? (int) PermissionFlag.Executable : 0));
-				PermissionFlag Other = (PermissionFlag) ((PermissionTxt[7] == 'r' ? (int) PermissionFlag.Readable : 0) + (PermissionTxt[8] == 'w' ? (int) PermissionFlag.Writable : 0)
-					+ (PermissionTxt[9] == 'x' ? (int) PermissionFlag.Executable : 0) + (PermissionTxt[9] == 't' ? (int) PermissionFlag.Executable : 0));
+				PermissionFlag User = (PermissionFlag) ((PermissionTxt[1] == 'r' ? 4 : 0) + (PermissionTxt[2] == 'w' ? 2 : 0) +
+					(PermissionTxt[3] == 'x' ? 1 : 0) + (PermissionTxt[3] == 's' ? 1 : 0));
+				PermissionFlag Group = (PermissionFlag) ((PermissionTxt[4] == 'r' ? 4 : 0) + (PermissionTxt[5] == 'w' ? 2 : 0) +
+					(PermissionTxt[6] == 'x' ? 1 : 0) + (PermissionTxt[6] == 's' ? 1 : 0));
+				PermissionFlag Other = (PermissionFlag) ((PermissionTxt[7] == 'r' ? 4 : 0) + (PermissionTxt[8] == 'w' ? 2 : 0)
+					+ (PermissionTxt[9] == 'x' ? 1 : 0) + (PermissionTxt[9] == 't' ? 1 : 0));
 				Newone.Permission = new Permission(Newone.IsDirectory, User, Group, Other,
 					Suid, Sgid, Sticky);
 				
